@@ -1,0 +1,26 @@
+Option Strict On
+Option Explicit On
+
+Imports Microsoft.Office.Core
+Imports Microsoft.Office.Interop
+Imports Microsoft.Office.Interop.Excel
+
+
+Public Class MyExcelProperties
+
+    Private Shared op As Microsoft.Office.Interop.Excel.Application
+
+    ''' <summary>
+    ''' Returns Nothing until first set; each assignment replaces the instance seen by every
+    ''' caller in the AppDomain.
+    ''' </summary>
+    Public Shared Property MyExcel() As Microsoft.Office.Interop.Excel.Application
+        Get
+            Return MyExcelProperties.op
+        End Get
+        Set(ByVal Value As Microsoft.Office.Interop.Excel.Application)
+            MyExcelProperties.op = Value
+        End Set
+    End Property
+
+End Class
