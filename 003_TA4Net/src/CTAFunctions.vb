@@ -2845,7 +2845,7 @@ Public Class CTAFunctions
 
         If m_bRestricted Then
             If DEMAInBound > axlTAMaxRestrictedArraySize Then
-                DEMAInBound = 60
+                DEMAInBound = axlTAMaxRestrictedArraySize
             End If
         End If
 
@@ -2908,7 +2908,7 @@ Public Class CTAFunctions
 
         If m_bRestricted Then
             If TEMAInBound > axlTAMaxRestrictedArraySize Then
-                TEMAInBound = 80
+                TEMAInBound = axlTAMaxRestrictedArraySize
             End If
         End If
 
