@@ -646,11 +646,11 @@ Partial Public Class DraviVanForm
         RestartSelectorColor()
     End Sub
     Private Sub ChooseColor(ByVal sender As Object, ByVal [e] As System.EventArgs)
-        ColorDialog.Color = Ma_ButtonColor.BackColor
-        ColorDialog.FullOpen = False
+        ColorDialog1.Color = Ma_ButtonColor.BackColor
+        ColorDialog1.FullOpen = False
         ' Cancel keeps the current colour, which is also the colour the dialog opens on.
-        If ColorDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Ma_ButtonColor.BackColor = ColorDialog.Color
+        If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            Ma_ButtonColor.BackColor = ColorDialog1.Color
         End If
     End Sub
     Private Sub RestartParameters(ByVal sender As Object, ByVal [e] As System.EventArgs)

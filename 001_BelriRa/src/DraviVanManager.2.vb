@@ -5,7 +5,27 @@ Imports EncryptData
 
 Partial Public Class DraviVanManager
 
-    Private Shared fk As String
+    ''' <summary>
+    ''' OrtogonallyData scans the sheet from this cell; ShortModuleName finds the last used cell
+    ''' from it, or by the last HeaderDate cell when the last cell is blank or holds MsgNoRange.
+    ''' </summary>
+    Private Const AddrTicker As String = "A1"
+    Private Const HeaderDate As String = "Date"
+    Private Const MsgNoRange As String = "#N/A"
+
+    ''' <summary>
+    ''' The header names and user groups live in the add-in's settings.
+    ''' </summary>
+    Private Shared ReadOnly Property Setting As My.MySettings
+        Get
+            Return My.Settings
+        End Get
+    End Property
+    Friend Shared ReadOnly Property GetInstance As My.MySettings
+        Get
+            Return My.Settings
+        End Get
+    End Property
 
     Private Function OrtogonallyData(ByRef FieldHeaderOpen As String, ByRef FieldHeaderHigh As String, ByRef FieldHeaderLow As String, _
                                      ByRef FieldHeaderClose As String, ByRef FieldHeaderVolume As String, _
@@ -242,7 +262,7 @@ ConvertIaddressExit:
     ''' </summary>
     Private Shared Function FreeVersionExpired() As Boolean
         FreeVersionExpired = True
-        Dim rResult As New EncryptData.cReg(GroupNameProduct, fk)
+        Dim rResult As New EncryptData.cReg(GroupNameProduct, secredIDstring)
         If rResult.IsTrial Then
             ' A warning with the days left appears when two or fewer remain.
             If rResult.RestDays <= 0 Then

@@ -23,7 +23,7 @@ Partial Public Class DraviVanManager
         ' exit. Every wrapper below keeps the same shape.
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         ' The registration check sits above Try, so an exception from that check is not caught
         ' here and reaches the caller. An unregistered call returns Nothing with no message box
@@ -63,7 +63,7 @@ Partial Public Class DraviVanManager
         ' a library exception or an odd result.
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             Val = mTA4Net.AroonOscillator(HLOCV, CLng(Lag))
@@ -88,7 +88,7 @@ Partial Public Class DraviVanManager
     Public Shared Function AroonUp(ByVal HG As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' This uses the High series alone, while AroonOscillator takes the full HLOCV block.
@@ -114,7 +114,7 @@ Partial Public Class DraviVanManager
     Public Shared Function AverageChanges(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' The Close series and Lag are passed as given. Lag only widens to Long.
@@ -140,7 +140,7 @@ Partial Public Class DraviVanManager
     Public Shared Function AverageNegativeChanges(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' The Close series and Lag are passed as given. Lag only widens to Long.
@@ -166,7 +166,7 @@ Partial Public Class DraviVanManager
     Public Shared Function AverageOfVolumeROC(ByVal VL As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' This takes the Volume series as a one-dimensional array rather than the HLOCV block.
@@ -192,7 +192,7 @@ Partial Public Class DraviVanManager
     Public Shared Function AveragePositiveChanges(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' The Close series and Lag are passed as given. Lag only widens to Long.
@@ -218,7 +218,7 @@ Partial Public Class DraviVanManager
     Public Shared Function AverageTrueRange(ByVal HLOCV As [Double](,), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' The HLOCV block and Lag are passed with no shape check.
@@ -242,10 +242,10 @@ Partial Public Class DraviVanManager
     ''' <param name="Lag">Lag Time period range (number of periods)</param>
     ''' <returns>Double[], height=size of input array</returns>
     ''' <remarks>New function from version 6.5.5.TA4Net library. Returns Double[], Lag will set the array leading NO DATA (double.Nan) values.</remarks>
-    Public Shared Function BalanceOfPower(ByVal HLOCV As [Double](,), Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axlmovtypeSMA, Optional ByVal Lag As Integer = 14) As [Double]()
+    Public Shared Function BalanceOfPower(ByVal HLOCV As [Double](,), Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple, Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' The average type comes before Lag both here and in the wrapper's signature.
@@ -272,7 +272,7 @@ Partial Public Class DraviVanManager
     Public Shared Function BillWilliamsProfitunity(ByVal HLOCV As [Double](,)) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' There is no Lag, so the library gets only the HLOCV block and the result carries no
@@ -298,10 +298,10 @@ Partial Public Class DraviVanManager
     ''' <param name="Deviation"> Default=7</param>
     ''' <returns>Double[] Upper,Middle,Lower . Height=3*size of input array</returns>
     ''' <remarks>New function from version 6.5.5.TA4Net library. Returns Double[], Lag will set the array leading NO DATA (double.Nan) values.</remarks>
-    Public Shared Function BollingerBand(ByVal CL As [Double](), Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axlmovtypeSMA, Optional ByVal Lag As Integer = 14, Optional ByVal Deviation As Integer = 7) As [Double]()
+    Public Shared Function BollingerBand(ByVal CL As [Double](), Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple, Optional ByVal Lag As Integer = 14, Optional ByVal Deviation As Integer = 7) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' The library takes Lag, Deviation and then the average type, but this wrapper
@@ -332,7 +332,7 @@ Partial Public Class DraviVanManager
     Public Shared Function BollingerBandPercent(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14, Optional ByVal Deviation As Integer = 7) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' Lag goes before Deviation, the same order as the parameters. No average type
@@ -360,7 +360,7 @@ Partial Public Class DraviVanManager
     Public Shared Function BollingerBandWidth(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14, Optional ByVal Deviation As Integer = 7) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' Lag goes before Deviation, the same order as the parameters. No average type
@@ -387,7 +387,7 @@ Partial Public Class DraviVanManager
     Public Shared Function BreadthAdvanceDecline(ByVal HLOCV As [Double](,), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' The HLOCV block and Lag are passed with no shape check.
@@ -411,17 +411,17 @@ Partial Public Class DraviVanManager
     ''' <param name="Lag">Lag Time period range (number of periods)</param>
     ''' <returns>Double[], height=size of input array</returns>
     ''' <remarks>New function from version 6.5.5.TA4Net library. Returns Double[], Lag will set the array leading NO DATA (double.Nan) values.</remarks>
-    Public Shared Function CCI(ByVal HLOCV As [Double](,), Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axlmovtypeEMA, Optional ByVal Lag As Integer = 14) As [Double]()
+    Public Shared Function CCI(ByVal HLOCV As [Double](,), Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential, Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' A simple moving average type is never handed to the library. Exit Try jumps past the
             ' call, so Val stays Nothing and no message box appears. The default is EMA, so only
             ' an explicit SMA argument takes this path, and the caller sees the same Nothing as
             ' for an unregistered product.
-            If MovingAvaregeType = TA4Net.CTAFunctions.axltaMovingAverageType.axlmovtypeSMA Then
+            If MovingAvaregeType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple Then
                 Exit Try
             End If
             ' Reached for every type except SMA. The type goes before Lag here, the same order as
@@ -449,7 +449,7 @@ Partial Public Class DraviVanManager
     Public Shared Function ChaikinADOscillator(ByVal HLOCV As [Double](,), Optional ByVal Lag1 As Integer = 12, Optional ByVal Lag2 As Integer = 26) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' Lag1 and Lag2 are not compared with each other here. The library receives them
@@ -477,7 +477,7 @@ Partial Public Class DraviVanManager
         ' Unlike most wrappers here, the default Lag is 21 rather than 14.
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             Val = mTA4Net.ChaikinMoneyFlow(HLOCV, CLng(Lag))
@@ -502,7 +502,7 @@ Partial Public Class DraviVanManager
     Public Shared Function Change(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' The Close series and Lag are passed as given. Lag only widens to Long.
@@ -529,7 +529,7 @@ Partial Public Class DraviVanManager
     Public Shared Function CorrelationCoefficient(ByVal OP As [Double](), ByVal CL As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' OP goes first and CL second. Their lengths are not compared here, so any mismatch is
@@ -557,7 +557,7 @@ Partial Public Class DraviVanManager
     Public Shared Function Covariance(ByVal OP As [Double](), ByVal CL As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' The argument order matches CorrelationCoefficient, OP and then CL, and no length
@@ -583,7 +583,7 @@ Partial Public Class DraviVanManager
     Public Shared Function CumulativeSum(ByVal CL As [Double]()) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' There is no Lag, so only the series is passed and no window parameter reaches the
@@ -611,7 +611,7 @@ Partial Public Class DraviVanManager
         ' The default Lag is 26 here, not the 14 used by ExpMovAvg and MovAvg.
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             Val = mTA4Net.DEMA(CL, CLng(Lag))
@@ -634,10 +634,10 @@ Partial Public Class DraviVanManager
     ''' <param name="MovingAvaregeType">Moving Average Types. Default = SimpleMovingAverage</param>
     ''' <returns>Double[], height=size of input array</returns>
     ''' <remarks>New function from version 6.5.5.TA4Net library. Returns Double[], Lag will set the array leading NO DATA (double.Nan) values.</remarks>
-    Public Shared Function EaseOfMovement(ByVal HLOCV As [Double](,), Optional ByVal Lag As Integer = 14, Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axlmovtypeSMA) As [Double]()
+    Public Shared Function EaseOfMovement(ByVal HLOCV As [Double](,), Optional ByVal Lag As Integer = 14, Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' Lag comes before the type here, matching this wrapper's own parameter order.
@@ -663,10 +663,10 @@ Partial Public Class DraviVanManager
     ''' <param name="MovingAvaregeType">Moving Average Types. Dafault = SimpleMovingAverage</param>
     ''' <returns>Double[] Upper,Lower . Height=2*size of input array</returns>
     ''' <remarks>New function from version 6.5.5.TA4Net library. Returns Double[], Lag will set the array leading NO DATA (double.Nan) values.</remarks>
-    Public Shared Function Envelope(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14, Optional ByVal Percent As Integer = 20, Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axlmovtypeSMA) As [Double]()
+    Public Shared Function Envelope(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14, Optional ByVal Percent As Integer = 20, Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' Percent is declared Integer and converted with CDbl, so the library always receives
@@ -694,7 +694,7 @@ Partial Public Class DraviVanManager
     Public Shared Function ExpMovAvg(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' The Close series and Lag are passed as given. Lag only widens to Long.
@@ -721,7 +721,7 @@ Partial Public Class DraviVanManager
     Public Shared Function ExpMovAvgDiff(ByVal CL As [Double](), Optional ByVal Lag1 As Integer = 12, Optional ByVal Lag2 As Integer = 26) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' Lag1 and Lag2 reach the library in declared order, 12 and 26 by default, with no
@@ -748,7 +748,7 @@ Partial Public Class DraviVanManager
     Public Shared Function ExpMovAvgFactor(ByVal CL As [Double](), Optional ByVal Factor As Double = 0.15) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' Factor passes through unchanged as a Double. No range check is made here, so values
@@ -776,7 +776,7 @@ Partial Public Class DraviVanManager
     Public Shared Function ExpMovAvgFactorDiff(ByVal CL As [Double](), Optional ByVal Factor As Double = 0.15, Optional ByVal Factor2 As Double = 0.075) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' Factor is passed before Factor2, with defaults 0.15 and 0.075. Neither is
@@ -802,7 +802,7 @@ Partial Public Class DraviVanManager
     Public Shared Function FosbackUnchangedIssues(ByVal HLOCV As [Double](,)) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' Only the HLOCV block is passed, with no period parameter.
@@ -828,7 +828,7 @@ Partial Public Class DraviVanManager
     Public Shared Function HighValue(ByVal HG As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
         Try
             ' This uses the High series alone, and Lag passes through unchanged apart from
             ' widening.
@@ -853,7 +853,7 @@ Partial Public Class DraviVanManager
     Public Shared Function HughesBreadthIndex(ByVal HLOCV As [Double](,)) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
         Try
             ' Only the HLOCV block is passed, with no period parameter.
             Val = mTA4Net.HughesBreadthIndex(HLOCV)
@@ -878,7 +878,7 @@ Partial Public Class DraviVanManager
     Public Shared Function LinearWeightedMovAvg(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' The library member is named LineWeightedMovAvg, not LinearWeightedMovAvg. Renaming
@@ -906,7 +906,7 @@ Partial Public Class DraviVanManager
     Public Shared Function LinearWeightedMovAvgDiff(ByVal CL As [Double](), Optional ByVal Lag1 As Integer = 12, Optional ByVal Lag2 As Integer = 26) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
 
         Try
             ' This calls LineWeightedMovAvgDiff under the library's own name. Lag1 and Lag2 go in
@@ -933,7 +933,7 @@ Partial Public Class DraviVanManager
     Public Shared Function LowValue(ByVal LW As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
         Try
             ' This uses the Low series alone, and Lag passes through unchanged apart from
             ' widening.
@@ -960,7 +960,7 @@ Partial Public Class DraviVanManager
     Public Shared Function MACD(ByVal CL As [Double](), Optional ByVal Lag1 As Integer = 12, Optional ByVal Lag2 As Integer = 26) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
         Try
             ' Lag1 and Lag2 are passed as given, 12 and 26 by default. Only these two periods are
             ' passed, so no signal period or average type can be chosen through this wrapper.
@@ -985,7 +985,7 @@ Partial Public Class DraviVanManager
     Public Shared Function MarketFacilitationIndex(ByVal HLOCV As [Double](,)) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
         Try
             ' Only the HLOCV block is passed. Its shape is not checked before the call.
             Val = mTA4Net.MarketFacilitationIndex(HLOCV)
@@ -1009,7 +1009,7 @@ Partial Public Class DraviVanManager
     Public Shared Function McClellanOscillator(ByVal CL As [Double]()) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
         Try
             ' Only the series is passed, with no period parameter, so any window used is the
             ' library's own.
@@ -1034,7 +1034,7 @@ Partial Public Class DraviVanManager
     Public Shared Function McClellanSumIndex(ByVal CL As [Double]()) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
         Try
             ' Only the series is passed, with no period parameter, so any window used is the
             ' library's own.
@@ -1060,7 +1060,7 @@ Partial Public Class DraviVanManager
     Public Shared Function Mean(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
         Try
             ' The Close series and Lag are passed as given. Lag only widens to Long.
             Val = mTA4Net.Mean(CL, CLng(Lag))
@@ -1084,7 +1084,7 @@ Partial Public Class DraviVanManager
     Public Shared Function MedianPrice(ByVal HLOCV As [Double](,)) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
         Try
             ' Only the HLOCV block is passed. Its shape is not checked before the call.
             Val = mTA4Net.MedianPrice(HLOCV)
@@ -1109,7 +1109,7 @@ Partial Public Class DraviVanManager
     Public Shared Function Momentum(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
         Try
             ' The Close series and Lag are passed as given. Lag only widens to Long.
             Val = mTA4Net.Momentum(CL, CLng(Lag))
@@ -1134,7 +1134,7 @@ Partial Public Class DraviVanManager
     Public Shared Function MorrisDailyPressure(ByVal HLOCV As [Double](,), Optional ByVal Lag As Integer = 10) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
         Try
             ' The default Lag is 10 here, not 14.
             Val = mTA4Net.MorrisDailyPressure(HLOCV, CLng(Lag))
@@ -1159,7 +1159,7 @@ Partial Public Class DraviVanManager
     Public Shared Function MovAvg(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
-        If IsNotRegistered() Then Return Nothing
+        If FreeVersionExpired() Then Return Nothing
         Try
             ' This calls MovAvg with the series and Lag only. No average type parameter is
             ' offered, unlike BalanceOfPower or Envelope.

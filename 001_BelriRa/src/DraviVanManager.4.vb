@@ -4,16 +4,16 @@ Partial Public Class DraviVanManager
 
 
   ''' <summary>
-  ''' Every indicator wrapper below follows this same contract. When CheckReadWriteMemory returns
+  ''' Every indicator wrapper below follows this same contract. When FreeVersionExpired returns
   ''' True, nothing is computed and Nothing is returned. When the library call throws, the message
   ''' is shown and Nothing is returned. The caller gets Nothing in both cases and cannot tell them
   ''' apart from the return value. Lag values are passed on unchecked, so any range rule is
   ''' enforced by mTA4Net alone.
   ''' </summary>
   Public Shared Function MovAvgDiff(CL() As Double, Optional Lag1 As Integer = 12, Optional Lag2 As Integer = 26) As Double()
-    ' The guard runs outside the Try block. An exception raised by CheckReadWriteMemory itself
+    ' The guard runs outside the Try block. An exception raised by FreeVersionExpired itself
     ' therefore skips the dialog and propagates to the caller.
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     ' If the call below throws, the assignment never happens, so X keeps this Nothing and that
@@ -31,7 +31,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function NegativeChanges(CL() As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -44,7 +44,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function NegativeChangesSum(CL() As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -62,7 +62,7 @@ Partial Public Class DraviVanManager
   ''' library exception in the dialog.
   ''' </summary>
   Public Shared Function Nicoski(HLOCV(,) As Double, Optional Lag As Integer = 30) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -75,7 +75,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function OBVOscillator(HLOCV(,) As Double, Optional Lag As Integer = 21) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -88,7 +88,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function OBVwithAverageVolume(HLOCV(,) As Double, Optional Lag As Integer = 15) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -104,7 +104,7 @@ Partial Public Class DraviVanManager
   ''' Unlike most wrappers, this one takes no lag. The whole HLOCV array is the only input.
   ''' </summary>
   Public Shared Function OnBalanceVolume(HLOCV(,) As Double) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -117,7 +117,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function PercentChange(CL() As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -130,7 +130,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function Performance(CL() As Double) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -143,7 +143,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function PositiveChanges(CL() As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -156,7 +156,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function PositiveChangesSum(CL() As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -169,7 +169,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function PositiveNegativeChangesDiff(CL() As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -186,8 +186,8 @@ Partial Public Class DraviVanManager
   ''' oscillators use the same default, so changing it in one place makes the related pairs
   ''' disagree unless the caller passes the type explicitly.
   ''' </summary>
-  Public Shared Function PriceOscillatorPercentDiff(CL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMAExponential) As Double()
-    If CheckReadWriteMemory() Then
+  Public Shared Function PriceOscillatorPercentDiff(CL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -199,8 +199,8 @@ Partial Public Class DraviVanManager
     Return X
   End Function
 
-  Public Shared Function PriceOscillatorPointsDiff(CL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMAExponential) As Double()
-    If CheckReadWriteMemory() Then
+  Public Shared Function PriceOscillatorPointsDiff(CL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -212,8 +212,8 @@ Partial Public Class DraviVanManager
     Return X
   End Function
 
-  Public Shared Function QstickIndicator(HLOCV(,) As Double, Optional Lag As Integer = 14, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMAExponential) As Double()
-    If CheckReadWriteMemory() Then
+  Public Shared Function QstickIndicator(HLOCV(,) As Double, Optional Lag As Integer = 14, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -226,7 +226,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function RSI(CL() As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -239,7 +239,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function StandardDeviation(CL() As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -256,7 +256,7 @@ Partial Public Class DraviVanManager
   ''' without complaint because both are Integer.
   ''' </summary>
   Public Shared Function StochasticOscillator(HLOCV(,) As Double, Optional Lag As Integer = 12, Optional Slowing As Integer = 26) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -269,7 +269,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function SumLag(CL() As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -282,7 +282,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function TEMA(CL() As Double, Optional Lag As Integer = 26) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -295,7 +295,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function TrueRange(HLOCV(,) As Double) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -308,7 +308,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function TypicalPrice(HLOCV(,) As Double) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -321,7 +321,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function Variance(CL() As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -334,7 +334,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function Volatility(CL() As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -347,7 +347,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function VolatilityChaikin(HLOCV(,) As Double, Optional Lag As Integer = 10, Optional LagROC As Integer = 12) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -363,8 +363,8 @@ Partial Public Class DraviVanManager
   ''' VL is a one-dimensional volume series, not the HLOCV array. The caller must pass the volume
   ''' column alone.
   ''' </summary>
-  Public Shared Function VolumeOscillatorPercentDiff(VL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMAExponential) As Double()
-    If CheckReadWriteMemory() Then
+  Public Shared Function VolumeOscillatorPercentDiff(VL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -376,8 +376,8 @@ Partial Public Class DraviVanManager
     Return X
   End Function
 
-  Public Shared Function VolumeOscillatorPointsDiff(VL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMAExponential) As Double()
-    If CheckReadWriteMemory() Then
+  Public Shared Function VolumeOscillatorPointsDiff(VL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -390,7 +390,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function WeightedClose(HLOCV(,) As Double) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -403,7 +403,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function WilderRSI(CL() As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
@@ -416,7 +416,7 @@ Partial Public Class DraviVanManager
   End Function
 
   Public Shared Function WilliamsR(HLOCV(,) As Double, Optional Lag As Integer = 14) As Double()
-    If CheckReadWriteMemory() Then
+    If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing

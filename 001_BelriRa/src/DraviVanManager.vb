@@ -1044,7 +1044,7 @@ SelectView:
         ' wizard, and any other value ends the loop.
         Select Case NumberShowView
             Case axlEnums.EnumFormMatch.ShowStep2
-                LoadAddress(AddressOpen, AddressHigh, AddressLow, AddressClose, AddressVolume, AddressAdjClose, AddressOpenInt, AddressEmptyRange)
+                OrtogonallyData(AddressOpen, AddressHigh, AddressLow, AddressClose, AddressVolume, AddressAdjClose, AddressOpenInt, AddressEmptyRange)
                 ' Reset before the analysis form opens; without it a leftover ShowStep2 would
                 ' reopen the form after every close.
                 NumberShowView = axlEnums.EnumFormMatch.None
@@ -1150,7 +1150,7 @@ SelectView:
         Dim AddressAdjClose As String = Nothing
         Dim AddressOpenInt As String = Nothing
         Dim AddressEmptyRange As String = Nothing
-        LoadAddress(AddressOpen, AddressHigh, AddressLow, AddressClose, AddressVolume, AddressAdjClose, AddressOpenInt, AddressEmptyRange)
+        OrtogonallyData(AddressOpen, AddressHigh, AddressLow, AddressClose, AddressVolume, AddressAdjClose, AddressOpenInt, AddressEmptyRange)
 
 
         ' Open, High, Low, Close and Volume must all be non-Nothing. AdjClose, OpenInt and

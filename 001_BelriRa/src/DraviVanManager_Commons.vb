@@ -36,7 +36,7 @@ Partial Public Class DraviVanManager
             Select Case indexGroup
                 Case TypeFunctions.AllFunctions
                     For Each NameFunctions In ArrayFunctions
-                        .AddItem(NameFunctions)
+                        .Add(NameFunctions)
                         ListComments.Add(ArrayComments(ListCount))
                         ListIndexFunctions.Add(ListCount)
                         ' strCkeckedAllFunction holds one character per function, and Mid is
@@ -58,7 +58,7 @@ Partial Public Class DraviVanManager
                             ' order of the Case values.
                             Case 2, 3, 4, 5, 12, 25, 28, 29, 30, 31, 35, 36, 38, 46, 47, 50, 58, 61, 68
 
-                                .AddItem(NameFunction)
+                                .Add(NameFunction)
 
                                 ListComments.Add(ArrayComments(ListCount))
                                 ListIndexFunctions.Add(ListCount)
@@ -74,7 +74,7 @@ Partial Public Class DraviVanManager
                         Select Case ListCount
                             Case 10, 13, 14, 16, 15, 69, 72, 73
 
-                                .AddItem(NameFunction)
+                                .Add(NameFunction)
 
                                 ListComments.Add(ArrayComments(ListCount))
                                 ListIndexFunctions.Add(ListCount)
@@ -90,7 +90,7 @@ Partial Public Class DraviVanManager
                     For Each NameFunction In ArrayFunctions
                         Select Case ListCount
                             Case 0, 1, 11, 17, 32, 34, 40, 41, 44, 45, 51, 52, 53, 55, 59, 60, 62, 65, 76, 77, 79
-                                .AddItem(NameFunction)
+                                .Add(NameFunction)
 
                                 ListComments.Add(ArrayComments(ListCount))
                                 ListIndexFunctions.Add(ListCount)
@@ -108,7 +108,7 @@ Partial Public Class DraviVanManager
                         Select Case ListCount
                             Case 8, 19, 20, 26, 39, 74, 75
 
-                                .AddItem(NameFunction)
+                                .Add(NameFunction)
 
                                 ListComments.Add(ArrayComments(ListCount))
                                 ListIndexFunctions.Add(ListCount)
@@ -123,7 +123,7 @@ Partial Public Class DraviVanManager
                     For Each NameFunction In ArrayFunctions
                         Select Case ListCount
                             Case 27
-                                .AddItem(NameFunction)
+                                .Add(NameFunction)
 
                                 ListComments.Add(ArrayComments(ListCount))
                                 ListIndexFunctions.Add(ListCount)
@@ -138,7 +138,7 @@ Partial Public Class DraviVanManager
                     For Each NameFunction In ArrayFunctions
                         Select Case ListCount
                             Case 6, 7, 9, 21, 24, 33, 37, 42, 43, 48, 49, 54, 56, 57, 67, 70
-                                .AddItem(NameFunction)
+                                .Add(NameFunction)
 
                                 ListComments.Add(ArrayComments(ListCount))
                                 ListIndexFunctions.Add(ListCount)
@@ -153,7 +153,7 @@ Partial Public Class DraviVanManager
                     For Each NameFunction In ArrayFunctions
                         Select Case ListCount
                             Case 22, 23, 64, 71
-                                .AddItem(NameFunction)
+                                .Add(NameFunction)
 
                                 ListComments.Add(ArrayComments(ListCount))
                                 ListIndexFunctions.Add(ListCount)
@@ -169,7 +169,7 @@ Partial Public Class DraviVanManager
                     For Each NameFunction In ArrayFunctions
                         Select Case ListCount
                             Case 18, 63, 66, 78, 80
-                                .AddItem(NameFunction)
+                                .Add(NameFunction)
 
                                 ListComments.Add(ArrayComments(ListCount))
                                 ListIndexFunctions.Add(ListCount)
@@ -190,10 +190,10 @@ Partial Public Class DraviVanManager
                         Dim GroupDetailItem As String
 
                         For Each GroupDetailItem In DataGridetail
-                            ' A user-group row is "GroupName;i,j,k". The first field is the name
-                            ' and the second is a comma-separated list of ArrayFunctions indexes.
+                            ' A user-group row is GroupName"i|j|k|. The first field is the name
+                            ' and the second is a "|"-separated list of ArrayFunctions indexes.
                             ' Any further fields are ignored.
-                            Dim arrGroupDetailItem() As String = Split(GroupDetailItem, ";")
+                            Dim arrGroupDetailItem() As String = Split(GroupDetailItem, ControlChars.Quote)
                             Dim arrLBound As Integer = LBound(arrGroupDetailItem)
                             Dim arrUBound As Integer = UBound(arrGroupDetailItem)
                             If Len(arrGroupDetailItem(arrLBound)) > 0 Then
@@ -201,7 +201,7 @@ Partial Public Class DraviVanManager
                                 ' field, or with an empty one, add nothing. Every row whose name
                                 ' matches contributes its entries.
                                 If StrComp(arrGroupDetailItem(arrLBound), NameGroup, vbTextCompare) = 0 AndAlso arrLBound + 1 <= arrUBound AndAlso Len(arrGroupDetailItem(arrLBound + 1)) > 0 Then
-                                    Dim arrFunctions() As String = Split(arrGroupDetailItem(arrLBound + 1), ",")
+                                    Dim arrFunctions() As String = Split(arrGroupDetailItem(arrLBound + 1), "|")
                                     Dim ListFunction As New List(Of String)
                                     Dim NameLUF As String
                                     For Each NameLUF In arrFunctions
@@ -215,7 +215,7 @@ Partial Public Class DraviVanManager
                                             ' is skipped, and no comment or index is recorded for
                                             ' it.
                                             If Not NameFunction Is Nothing Then
-                                                .AddItem(NameFunction)
+                                                .Add(NameFunction)
                                                 ListComments.Add(ArrayComments(ListCount))
                                                 ListIndexFunctions.Add(ListCount)
 
@@ -288,7 +288,7 @@ Partial Public Class DraviVanManager
             Dim GroupDetailItem As String
 
             For Each GroupDetailItem In DataGridetail
-                Dim arrGroupDetailItem() As String = Split(GroupDetailItem, ";")
+                Dim arrGroupDetailItem() As String = Split(GroupDetailItem, ControlChars.Quote)
                 Dim arrLBound As Integer = LBound(arrGroupDetailItem)
                 Dim arrUBound As Integer = UBound(arrGroupDetailItem)
                 ' Rows with an empty name are skipped, so their slots at the end of the array stay

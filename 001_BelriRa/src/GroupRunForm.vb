@@ -16,6 +16,14 @@ Public Class GroupRunForm
 #Region "Public & Shared Properties and Variables"
 
     ''' <summary>
+    ''' The parts of the formula and comment texts: arguments are joined with AdressSeparator,
+    ''' the settings in a comment follow Prequel, and a function without settings gets NameTimeCycles.
+    ''' </summary>
+    Private Const AdressSeparator As String = ","
+    Private Const Prequel As String = "('"
+    Private Const NameTimeCycles As String = "()"
+
+    ''' <summary>
     ''' Holds the description text for each item of CheckedListBoxFunctions, in item order.
     ''' DraviVanManager.LoadListFunction fills it, and it is read by the selected index when an
     ''' item is selected.

@@ -16,7 +16,7 @@ Imports Microsoft.VisualBasic.CallType
 Imports BelriRa.FunctionsBase
 Imports BelriRa.axlEnums
 Imports BelriRa.DraviVanManager
-Imports BelriRa.MyGlobal
+Imports BelriRa.MyExcelProperties
 
 
 Imports TA4Net
@@ -101,16 +101,16 @@ Public Class ServiceFunctions
         ' Any failure, including a bad address or sheet name, returns Nothing.
         Try
             X = Nothing
-            If TypeName(Argument) = "Object" Then
+            If TypeName(Argument) = "String" Then
                 ' A text address of the form "Sheet!Range" is read from that worksheet. Without
                 ' "!", it is resolved against the active sheet.
                 I = InStr(CType(Argument, String), "!", CompareMethod.Text)
                 If I > 0 Then
                     ArrySheet = Mid(CType(Argument, String), 1, I - 1)
                     ArryParameter = Mid(CType(Argument, String), I + 1)
-                    Argument = MyExcel.Worksheets(ArrySheet).Range(ArryParameter).Value()
+                    Array1 = MyExcel.Worksheets(ArrySheet).Range(ArryParameter).Value()
                 Else
-                    Argument = MyExcel.ActiveSheet.Range(Argument).Value()
+                    Array1 = MyExcel.ActiveSheet.Range(Argument).Value()
                 End If
             ElseIf TypeName(Argument) = "Range" Then
                 X = Argument
@@ -126,7 +126,7 @@ Public Class ServiceFunctions
                 Return Argument
             End If
 
-            If TypeName(Array1) = "Object()" Then n = UBound(Array1, IIf(IsHorizontal, 2, 1))
+            If TypeName(Array1) = "Object(,)" Then n = UBound(Array1, IIf(IsHorizontal, 2, 1))
 
             ' A holds n values, starting at index 0.
             ReDim A(n - 1)
@@ -367,13 +367,13 @@ x:
                 If NewArr(0, J) Is Nothing Then Continue For
                 If IsNumeric(NewArr(0, J)) Then
                     ' Numbers that match none of the four flags stay numeric.
-                    If NewArr(0, J) = CTAFunctions.axltaBillWilliamsProfitunityFlag.Green Then
+                    If NewArr(0, J) = CTAFunctions.axltaBillWilliamsProfitunityFlag.axltaGreenBar Then
                         NewArr(0, J) = DraviVanManager.textBillWilliamsProfitunity_Green
-                    ElseIf NewArr(0, J) = CTAFunctions.axltaBillWilliamsProfitunityFlag.Fade Then
+                    ElseIf NewArr(0, J) = CTAFunctions.axltaBillWilliamsProfitunityFlag.axltaFadeBar Then
                         NewArr(0, J) = DraviVanManager.textBillWilliamsProfitunity_Fade
-                    ElseIf NewArr(0, J) = CTAFunctions.axltaBillWilliamsProfitunityFlag.Fake Then
+                    ElseIf NewArr(0, J) = CTAFunctions.axltaBillWilliamsProfitunityFlag.axltaFakeBar Then
                         NewArr(0, J) = DraviVanManager.textBillWilliamsProfitunity_Fake
-                    ElseIf NewArr(0, J) = CTAFunctions.axltaBillWilliamsProfitunityFlag.Squat Then
+                    ElseIf NewArr(0, J) = CTAFunctions.axltaBillWilliamsProfitunityFlag.axltaSquatBar Then
                         NewArr(0, J) = DraviVanManager.textBillWilliamsProfitunity_Squat
                     End If
                 End If
@@ -382,13 +382,13 @@ x:
             For I = LBound(NewArr, 1) To UBound(NewArr, 1)
                 If NewArr(I, 0) Is Nothing Then Continue For
                 If IsNumeric(NewArr(I, 0)) Then
-                    If NewArr(I, 0) = CTAFunctions.axltaBillWilliamsProfitunityFlag.Green Then
+                    If NewArr(I, 0) = CTAFunctions.axltaBillWilliamsProfitunityFlag.axltaGreenBar Then
                         NewArr(I, 0) = DraviVanManager.textBillWilliamsProfitunity_Green
-                    ElseIf NewArr(I, 0) = CTAFunctions.axltaBillWilliamsProfitunityFlag.Fade Then
+                    ElseIf NewArr(I, 0) = CTAFunctions.axltaBillWilliamsProfitunityFlag.axltaFadeBar Then
                         NewArr(I, 0) = DraviVanManager.textBillWilliamsProfitunity_Fade
-                    ElseIf NewArr(I, 0) = CTAFunctions.axltaBillWilliamsProfitunityFlag.Fake Then
+                    ElseIf NewArr(I, 0) = CTAFunctions.axltaBillWilliamsProfitunityFlag.axltaFakeBar Then
                         NewArr(I, 0) = DraviVanManager.textBillWilliamsProfitunity_Fake
-                    ElseIf NewArr(I, 0) = CTAFunctions.axltaBillWilliamsProfitunityFlag.Squat Then
+                    ElseIf NewArr(I, 0) = CTAFunctions.axltaBillWilliamsProfitunityFlag.axltaSquatBar Then
                         NewArr(I, 0) = DraviVanManager.textBillWilliamsProfitunity_Squat
                     End If
                 End If

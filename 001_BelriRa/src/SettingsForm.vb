@@ -1,5 +1,5 @@
 Imports MlRuntime.MlFunctions
-Imports axlEnums
+Imports BelriRa.axlEnums
 
 Public Class SettingsForm
 

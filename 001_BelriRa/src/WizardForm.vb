@@ -1,5 +1,5 @@
 Imports Microsoft.Office.Interop
-Imports axlEnums
+Imports BelriRa.axlEnums
 Imports KeyFunctions.clsFunction
 Imports System.ComponentModel
 Imports MlRuntime
@@ -14,6 +14,10 @@ Public Class WizardForm
     ''' </summary>
     Private GroupSearchString As New List(Of String)
     Private listFuncSearchString As New List(Of Integer)
+    ''' <summary>
+    ''' The help workbook, in the product's folder.
+    ''' </summary>
+    Private Const cstFileWorkbookHelp As String = "DraviVanHelp.xlsx"
 #End Region
 
     Public Sub New()

@@ -54,10 +54,10 @@ Public Class AXLPackageMacrosManager
 
         ' The warm-up count is keyed on the function and its Lag, so it must be computed with the
         ' same Lag the library used.
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.Acceleration, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyAcceleration, Lag)
 
         ' Order is passed back here so the result is written in the same order the input was read.
-        Acceleration = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        Acceleration = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -76,7 +76,7 @@ Public Class AXLPackageMacrosManager
 
         ' No warm-up count is passed. Which leading cells stay empty therefore rests on the NaN
         ' values above and on ArrayToRange's default.
-        AccumulationDistribution = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage)
+        AccumulationDistribution = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values)
     End Function
 
     ''' <summary>
@@ -91,7 +91,7 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        AdvanceDeclineLine = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage)
+        AdvanceDeclineLine = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values)
     End Function
 
     ''' <summary>
@@ -105,9 +105,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.AroonDown, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyAroonDown, Lag)
 
-        AroonDown = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        AroonDown = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -123,10 +123,10 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.AroonOscillator, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyAroonOscillator, Lag)
 
 
-        AroonOscillator = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        AroonOscillator = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -140,9 +140,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.AroonUp, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyAroonUp, Lag)
 
-        AroonUp = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        AroonUp = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -157,9 +157,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.AverageChanges, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyAverageChanges, Lag)
 
-        AverageChanges = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        AverageChanges = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     Public Function AverageNegativeChanges(CL As Object, Optional Lag As Integer = 14, Optional Order As Integer = 0) As Object Implements IMacrosManager.AverageNegativeChanges
@@ -170,9 +170,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.AverageNegativeChanges, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyAverageNegativeChanges, Lag)
 
-        AverageNegativeChanges = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        AverageNegativeChanges = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -187,9 +187,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.AverageOfVolumeROC, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyAverageOfVolumeROC, Lag)
 
-        AverageOfVolumeROC = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        AverageOfVolumeROC = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     Public Function AveragePositiveChanges(CL As Object, Optional Lag As Integer = 14, Optional Order As Integer = 0) As Object Implements IMacrosManager.AveragePositiveChanges
@@ -200,9 +200,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.AveragePositiveChanges, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyAveragePositiveChanges, Lag)
 
-        AveragePositiveChanges = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        AveragePositiveChanges = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -216,9 +216,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.AverageTrueRange, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyAverageTrueRange, Lag)
 
-        AverageTrueRange = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        AverageTrueRange = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -238,14 +238,14 @@ Public Class AXLPackageMacrosManager
         ' value, NotValid included, raises the parameter error before the library is called. This
         ' same three-way test is copied into every macro that takes Method, so a newly supported
         ' average type has to be added to each copy.
-        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.NotValid Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.ExpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.SimpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.LinWeiMovAvg) Then Throw New AXLFunParametersNotValidException
+        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         Dim dblResult() As Double = DraviVanManager.BalanceOfPower(dblOPHGLWCL, BBMethod, Lag)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.BalanceOfPower, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyBalanceOfPower, Lag)
 
-        BalanceOfPower = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        BalanceOfPower = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -262,7 +262,7 @@ Public Class AXLPackageMacrosManager
 
         ' This is the only macro that writes with NoFunctionsTA instead of TimeAverage. It also
         ' passes no warm-up count.
-        BillWilliamsProfitunity = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.NoFunctionsTA)
+        BillWilliamsProfitunity = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.BillWilliamsProfitunity)
     End Function
 
     ''' <summary>
@@ -274,17 +274,17 @@ Public Class AXLPackageMacrosManager
         If dblCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
         Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
-        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.NotValid Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.ExpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.SimpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.LinWeiMovAvg) Then Throw New AXLFunParametersNotValidException
+        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         Dim dblResult() As Double = DraviVanManager.BollingerBand(dblCL, BBMethod, Lag, Deviation)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
         ' Deviation goes to the warm-up count as well as to the computation, so the blanked rows
         ' depend on both Lag and Deviation.
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.BollingerBand, Lag, Deviation)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyBollingerBand, Lag, Deviation)
 
 
-        BollingerBand = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        BollingerBand = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -300,9 +300,9 @@ Public Class AXLPackageMacrosManager
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
         ' As in BollingerBand, Deviation is part of the warm-up count.
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.BollingerBandPercent, Lag, Deviation)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyBollingerBandPercent, Lag, Deviation)
 
-        BollingerBandPercent = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        BollingerBandPercent = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     Public Function BollingerBandWidth(CL As Object, Optional Lag As Integer = 14, Optional Deviation As Integer = 7, Optional Order As Integer = 0) As Object Implements IMacrosManager.BollingerBandWidth
@@ -313,9 +313,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.BollingerBandWidth, Lag, Deviation)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyBollingerBandWidth, Lag, Deviation)
 
-        BollingerBandWidth = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        BollingerBandWidth = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -329,9 +329,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.BreadthAdvanceDecline, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyBreadthAdvanceDecline, Lag)
 
-        BreadthAdvanceDecline = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        BreadthAdvanceDecline = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -343,16 +343,16 @@ Public Class AXLPackageMacrosManager
         If dblHGLWCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
         Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
-        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.NotValid Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.ExpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.SimpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.LinWeiMovAvg) Then Throw New AXLFunParametersNotValidException
+        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         ' The library call order is (data, method, Lag); EaseOfMovement and Envelope put the
         ' method last.
         Dim dblResult() As Double = DraviVanManager.CCI(dblHGLWCL, BBMethod, Lag)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.CCI, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyCCI, Lag)
 
-        CCI = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        CCI = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -364,12 +364,12 @@ Public Class AXLPackageMacrosManager
         If dblHGLWCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
         Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
-        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.NotValid Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.ExpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.SimpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.LinWeiMovAvg) Then Throw New AXLFunParametersNotValidException
+        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         Dim dblResult() As Double = DraviVanManager.CCI(dblHGLWCL, BBMethod, Lag)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.CCIAlert, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyCCIAlert, Lag)
 
         ' The alert band is fixed at -100 and 100. CCIAlert has no MinAlert or MaxAlert arguments,
         ' unlike the RSI, stochastic and Williams alert macros, so changing the band means
@@ -390,9 +390,9 @@ Public Class AXLPackageMacrosManager
 
         ' Both lags feed the warm-up count. Keep them paired with the values passed to the library
         ' above.
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.ChaikinADOscillator, Lag, Lag2)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyChaikinADOscillator, Lag, Lag2)
 
-        ChaikinADOscillator = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        ChaikinADOscillator = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -406,9 +406,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.ChaikinMoneyFlow, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyChaikinMoneyFlow, Lag)
 
-        ChaikinMoneyFlow = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        ChaikinMoneyFlow = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     Public Function Change(CL As Object, Optional Lag As Integer = 14, Optional Order As Integer = 0) As Object Implements IMacrosManager.Change
@@ -419,9 +419,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.Change, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyChange, Lag)
 
-        Change = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        Change = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -441,9 +441,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.CorrelationCoefficient, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyCorrelationCoefficient, Lag)
 
-        CorrelationCoefficient = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        CorrelationCoefficient = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -461,9 +461,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.Covariance, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyCovariance, Lag)
 
-        Covariance = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        Covariance = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -478,7 +478,7 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        CumulativeSum = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage)
+        CumulativeSum = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values)
     End Function
 
     ''' <summary>
@@ -492,9 +492,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.DEMA, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyDEMA, Lag)
 
-        DEMA = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        DEMA = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -506,7 +506,7 @@ Public Class AXLPackageMacrosManager
         If dblHGLWCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
         Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
-        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.NotValid Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.ExpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.SimpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.LinWeiMovAvg) Then Throw New AXLFunParametersNotValidException
+        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         ' The library call here takes (data, Lag, method), while CCI and BalanceOfPower take
         ' (data, method, Lag). This file runs with Option Strict off, as the untyped parameter of
         ' ArgumentToValue shows. An Integer and the enum convert implicitly in either direction,
@@ -515,9 +515,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.EaseOfMovement, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyEaseOfMovement, Lag)
 
-        EaseOfMovement = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        EaseOfMovement = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -528,16 +528,16 @@ Public Class AXLPackageMacrosManager
         If dblCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
         Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
-        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.NotValid Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.ExpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.SimpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.LinWeiMovAvg) Then Throw New AXLFunParametersNotValidException
+        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         ' The argument order is (data, Lag, Percent, method). Percent is an Integer and plays no
         ' part in the warm-up count.
         Dim dblResult() As Double = DraviVanManager.Envelope(dblCL, Lag, Percent, BBMethod)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.Envelope, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyEnvelope, Lag)
 
-        Envelope = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        Envelope = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -552,9 +552,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.ExpMovAvg, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyExpMovAvg, Lag)
 
-        ExpMovAvg = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        ExpMovAvg = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -569,9 +569,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.ExpMovAvgDiff, Lag, Lag2)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyExpMovAvgDiff, Lag, Lag2)
 
-        ExpMovAvgDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        ExpMovAvgDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -587,9 +587,9 @@ Public Class AXLPackageMacrosManager
 
         ' Factor is not passed to the warm-up count, so the number of blanked rows is the same for
         ' every Factor.
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.ExpMovAvgFactor)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyExpMovAvgFactor)
 
-        ExpMovAvgFactor = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        ExpMovAvgFactor = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -605,9 +605,9 @@ Public Class AXLPackageMacrosManager
 
         ' Neither factor reaches the warm-up count, so the blanked rows do not depend on Factor or
         ' Factor2.
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.ExpMovAvgFactorDiff)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyExpMovAvgFactorDiff)
 
-        ExpMovAvgFactorDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        ExpMovAvgFactorDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -621,7 +621,7 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        FosbackUnchangedIssues = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage)
+        FosbackUnchangedIssues = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values)
     End Function
 
     ''' <summary>
@@ -635,9 +635,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.HighValue, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyHighValue, Lag)
 
-        HighValue = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        HighValue = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -651,7 +651,7 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        HughesBreadthIndex = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage)
+        HughesBreadthIndex = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values)
     End Function
 
     ''' <summary>
@@ -665,9 +665,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.LinearWeightedMovAvg, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyLinearWeightedMovAvg, Lag)
 
-        LinearWeightedMovAvg = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        LinearWeightedMovAvg = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -681,9 +681,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.LinearWeightedMovAvgDiff, Lag, Lag2)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyLinearWeightedMovAvgDiff, Lag, Lag2)
 
-        LinearWeightedMovAvgDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        LinearWeightedMovAvgDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -697,9 +697,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.LowValue, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyLowValue, Lag)
 
-        LowValue = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        LowValue = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -717,9 +717,9 @@ Public Class AXLPackageMacrosManager
 
         ' No lag reaches the warm-up count, so it depends on the MACD key alone. If the 12/26 pair
         ' above changes, this count will not change with it.
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.MACD)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyMACD)
 
-        MACD = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        MACD = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -733,7 +733,7 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        MarketFacilitationIndex = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage)
+        MarketFacilitationIndex = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values)
     End Function
 
     ''' <summary>
@@ -747,9 +747,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.McClellanOscillator)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyMcClellanOscillator)
 
-        McClellanOscillator = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        McClellanOscillator = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -763,9 +763,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.McClellanSumIndex)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyMcClellanSumIndex)
 
-        McClellanSumIndex = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        McClellanSumIndex = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -779,9 +779,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.Mean, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyMean, Lag)
 
-        Mean = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        Mean = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -795,7 +795,7 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        MedianPrice = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage)
+        MedianPrice = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values)
     End Function
 
     ''' <summary>
@@ -809,9 +809,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.Momentum, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyMomentum, Lag)
 
-        Momentum = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        Momentum = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -825,9 +825,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.MorrisDailyPressure, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyMorrisDailyPressure, Lag)
 
-        MorrisDailyPressure = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        MorrisDailyPressure = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -841,9 +841,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.MovAvg, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyMovAvg, Lag)
 
-        MovAvg = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        MovAvg = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -857,9 +857,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.MovAvgDiff, Lag, Lag2)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyMovAvgDiff, Lag, Lag2)
 
-        MovAvgDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        MovAvgDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -873,9 +873,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.NegativeChanges, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyNegativeChanges, Lag)
 
-        NegativeChanges = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        NegativeChanges = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     Public Function NegativeChangesSum(CL As Object, Optional Lag As Integer = 14, Optional Order As Integer = 0) As Object Implements IMacrosManager.NegativeChangesSum
@@ -886,9 +886,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.NegativeChangesSum, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyNegativeChangesSum, Lag)
 
-        NegativeChangesSum = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        NegativeChangesSum = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -902,9 +902,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.Nicoski, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyNicoski, Lag)
 
-        Nicoski = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        Nicoski = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -918,9 +918,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.OBVOscillator, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyOBVOscillator, Lag)
 
-        OBVOscillator = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        OBVOscillator = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -934,9 +934,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.OBVwithAverageVolume, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyOBVwithAverageVolume, Lag)
 
-        OBVwithAverageVolume = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        OBVwithAverageVolume = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -951,9 +951,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.OnBalanceVolume)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyOnBalanceVolume)
 
-        OnBalanceVolume = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        OnBalanceVolume = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -967,9 +967,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.PercentChange, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyPercentChange, Lag)
 
-        PercentChange = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        PercentChange = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -983,9 +983,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.Performance)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyPerformance)
 
-        Performance = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        Performance = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -999,9 +999,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.PositiveChanges, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyPositiveChanges, Lag)
 
-        PositiveChanges = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        PositiveChanges = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     Public Function PositiveChangesSum(CL As Object, Optional Lag As Integer = 14, Optional Order As Integer = 0) As Object Implements IMacrosManager.PositiveChangesSum
@@ -1012,9 +1012,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.PositiveChangesSum, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyPositiveChangesSum, Lag)
 
-        PositiveChangesSum = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        PositiveChangesSum = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1028,9 +1028,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.PositiveNegativeChangesDiff, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyPositiveNegativeChangesDiff, Lag)
 
-        PositiveNegativeChangesDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        PositiveNegativeChangesDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1042,15 +1042,15 @@ Public Class AXLPackageMacrosManager
         If dblCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
         Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
-        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.NotValid Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.ExpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.SimpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.LinWeiMovAvg) Then Throw New AXLFunParametersNotValidException
+        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         ' The oscillator calls take the method last, after both lags.
         Dim dblResult() As Double = DraviVanManager.PriceOscillatorPercentDiff(dblCL, Lag, Lag2, BBMethod)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.PriceOscillatorPercentDiff, Lag, Lag2)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyPriceOscillatorPercentDiff, Lag, Lag2)
 
-        PriceOscillatorPercentDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        PriceOscillatorPercentDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1061,14 +1061,14 @@ Public Class AXLPackageMacrosManager
         If dblCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
         Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
-        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.NotValid Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.ExpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.SimpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.LinWeiMovAvg) Then Throw New AXLFunParametersNotValidException
+        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         Dim dblResult() As Double = DraviVanManager.PriceOscillatorPointsDiff(dblCL, Lag, Lag2, BBMethod)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.PriceOscillatorPointsDiff, Lag, Lag2)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyPriceOscillatorPointsDiff, Lag, Lag2)
 
-        PriceOscillatorPointsDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        PriceOscillatorPointsDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1080,14 +1080,14 @@ Public Class AXLPackageMacrosManager
         If dblOPCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
         Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
-        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.NotValid Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.ExpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.SimpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.LinWeiMovAvg) Then Throw New AXLFunParametersNotValidException
+        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         Dim dblResult() As Double = DraviVanManager.QstickIndicator(dblOPCL, Lag, BBMethod)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.QstickIndicator, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyQstickIndicator, Lag)
 
-        QstickIndicator = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        QstickIndicator = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1101,9 +1101,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.RSI, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyRSI, Lag)
 
-        RSI = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        RSI = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1121,7 +1121,7 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.RSIAlert, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyRSIAlert, Lag)
 
         RSIAlert = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Alert, lMinLagToNull, MinAlert, MaxAlert)
     End Function
@@ -1137,9 +1137,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.StandardDeviation, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyStandardDeviation, Lag)
 
-        StandardDeviation = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        StandardDeviation = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1154,9 +1154,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.StochasticOscillator, Lag, Slowing)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyStochasticOscillator, Lag, Slowing)
 
-        StochasticOscillator = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        StochasticOscillator = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1174,7 +1174,7 @@ Public Class AXLPackageMacrosManager
         ' The warm-up count is keyed on StochasticOscillator, not on an alert key. This macro
         ' therefore blanks exactly the same leading rows as StochasticOscillator does for the same
         ' Lag and Slowing.
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.StochasticOscillator, Lag, Slowing)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyStochasticOscillator, Lag, Slowing)
 
         StochasticOscillatorAlert = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Alert, lMinLagToNull, MinAlert, MaxAlert)
     End Function
@@ -1190,9 +1190,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.SumLag, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keySumLag, Lag)
 
-        SumLag = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        SumLag = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1206,9 +1206,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.TEMA, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyTEMA, Lag)
 
-        TEMA = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        TEMA = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1223,9 +1223,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.TrueRange)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyTrueRange)
 
-        TrueRange = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        TrueRange = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1239,7 +1239,7 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        TypicalPrice = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage)
+        TypicalPrice = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values)
     End Function
 
     ''' <summary>
@@ -1253,9 +1253,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.Variance, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyVariance, Lag)
 
-        Variance = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        Variance = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1269,9 +1269,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.Volatility, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyVolatility, Lag)
 
-        Volatility = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        Volatility = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1286,9 +1286,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.VolatilityChaikin, Lag, LagROC)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyVolatilityChaikin, Lag, LagROC)
 
-        VolatilityChaikin = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        VolatilityChaikin = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1300,14 +1300,14 @@ Public Class AXLPackageMacrosManager
         If dblVL Is Nothing Then Throw New AXLFunParametersNotValidException
 
         Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
-        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.NotValid Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.ExpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.SimpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.LinWeiMovAvg) Then Throw New AXLFunParametersNotValidException
+        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         Dim dblResult() As Double = DraviVanManager.VolumeOscillatorPercentDiff(dblVL, Lag, Lag2, BBMethod)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.VolumeOscillatorPercentDiff, Lag, Lag2)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyVolumeOscillatorPercentDiff, Lag, Lag2)
 
-        VolumeOscillatorPercentDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        VolumeOscillatorPercentDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1318,14 +1318,14 @@ Public Class AXLPackageMacrosManager
         If dblVL Is Nothing Then Throw New AXLFunParametersNotValidException
 
         Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
-        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.NotValid Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.ExpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.SimpMovAvg And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.LinWeiMovAvg) Then Throw New AXLFunParametersNotValidException
+        If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         Dim dblResult() As Double = DraviVanManager.VolumeOscillatorPointsDiff(dblVL, Lag, Lag2, BBMethod)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.VolumeOscillatorPointsDiff, Lag, Lag2)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyVolumeOscillatorPointsDiff, Lag, Lag2)
 
-        VolumeOscillatorPointsDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        VolumeOscillatorPointsDiff = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1339,7 +1339,7 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        WeightedClose = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage)
+        WeightedClose = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values)
     End Function
 
     ''' <summary>
@@ -1353,9 +1353,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.WilderRSI, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyWilderRSI, Lag)
 
-        WilderRSI = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        WilderRSI = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1370,7 +1370,7 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.WilderRSIAlert, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyWilderRSIAlert, Lag)
 
         WilderRSIAlert = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Alert, lMinLagToNull, MinAlert, MaxAlert)
     End Function
@@ -1386,9 +1386,9 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.WilliamsR, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyWilliamsR, Lag)
 
-        WilliamsR = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.TimeAverage, lMinLagToNull)
+        WilliamsR = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Values, lMinLagToNull)
     End Function
 
     ''' <summary>
@@ -1403,7 +1403,7 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.WilliamsRAlert, Lag)
+        Dim lMinLagToNull As Integer = ServiceFunctions.CountMinLagNull(axlEnums.keyFunctions.keyWilliamsRAlert, Lag)
 
         WilliamsRAlert = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.Alert, lMinLagToNull, MinAlert, MaxAlert)
     End Function

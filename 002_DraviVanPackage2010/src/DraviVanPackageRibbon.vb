@@ -16,6 +16,10 @@ Public Class DraviVanPackageRibbon
     Private Sub DraviVanPackageRibbon_Load(ByVal sender As Object, ByVal e As RibbonUIEventArgs) Handles Me.Load
 
         LoadLanguages()
+        ' The worksheet macros read these too, so they are set once the add-in has loaded.
+        BelriRa.DraviVanManager.GroupNameProduct = GroupNameProduct
+        BelriRa.DraviVanManager.GroupProduct = GroupProduct
+        LoadAllConstantLanguage()
 
     End Sub
 

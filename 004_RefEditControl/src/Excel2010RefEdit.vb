@@ -302,6 +302,15 @@ Public Class Excel2010RefEdit
     '       Hinzugedchte Klassen bzw Variablen  :  
     '       Ändeurngshistoire :  20.10.2010
     '=======================================================================================================================
+    Private Sub Add_EventHandler()
+        '-------------------------------------------------------------------------------------
+        xlWorkSheet = xlAppSheet.ActiveSheet
+        ChangeRangeEventHandler = New Excel.DocEvents_SelectionChangeEventHandler(AddressOf AddSelectionChange)
+        AddHandler xlWorkSheet.SelectionChange, ChangeRangeEventHandler
+        '-------------------------------------------------------------------------------------
+
+    End Sub
+
     Private Sub Kill_EventHandler()
         '-------------------------------------------------------------------------------------
         RemoveHandler xlWorkSheet.SelectionChange, ChangeRangeEventHandler

@@ -5,7 +5,8 @@ Public Class ShortForm
         ' Windows フォーム デザイナで必要です。
         InitializeComponent()
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
-        DisableCloseButton.Disable(Me)
+        ' The system menu it edits exists only on Windows; elsewhere the close button stays.
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then DisableCloseButton.Disable(Me)
     End Sub
 
     Private _currentRefEditControl As Excel2010RefEdit
