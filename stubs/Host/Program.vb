@@ -9,33 +9,21 @@ Imports System.Globalization
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Tools.Ribbon
 
-Module Program
+Public Module Program
 
     Sub Main(ByVal args As String())
-        Dim app As New Excel.Application
-        app.Workbooks.Add()
-        Dim sheet As Excel.Worksheet = app.ActiveSheet
-        Dim lines As String() = IO.File.ReadAllLines(args(0))
-        For r As Integer = 0 To lines.Length - 1
-            Dim fields As String() = lines(r).Split(","c)
-            For c As Integer = 0 To fields.Length - 1
-                sheet.Cells(r + 1, c + 1).Value = ToValue(fields(c))
-            Next
-        Next
-        Dim addIn As New DraviVanPackage2010.ThisAddIn(app)
-        addIn.Startup()
-        Dim ribbon As RibbonBase = addIn.CreateRibbonExtensibilityObject()
-        ribbon.PerformLoad()
+        Dim app As Excel.Application = OpenCsv(args(0))
+        Dim addIn As DraviVanPackage2010.ThisAddIn = StartAddIn(app)
 
         If args(1) = "click" Then
-            Dim control As RibbonControl = FindControl(ribbon, args(2))
+            Dim control As RibbonControl = FindControl(Ribbon, args(2))
             If TypeOf control Is RibbonDropDown Then
                 CType(control, RibbonDropDown).SelectItem(CInt(args(3)))
             Else
                 CType(control, RibbonButton).PerformClick()
             End If
-            Dim used As Excel.Range = sheet.Range("A1", sheet.Cells.SpecialCells(11))
-            PrintCsv(used.Value)
+            Dim sheet As Excel.Worksheet = app.ActiveSheet
+            PrintCsv(sheet.Range("A1", sheet.Cells.SpecialCells(11)).Value)
         Else
             Dim arguments As New List(Of Object)
             For Each text As String In args.Skip(3)
@@ -50,13 +38,40 @@ Module Program
         End If
     End Sub
 
+    ''' <summary>The ribbon of the add-in that StartAddIn loaded.</summary>
+    Public Ribbon As RibbonBase
+
+    ''' <summary>A new workbook whose active sheet holds the CSV file, numbers as numbers.</summary>
+    Public Function OpenCsv(ByVal path As String) As Excel.Application
+        Dim app As New Excel.Application
+        app.Workbooks.Add()
+        Dim sheet As Excel.Worksheet = app.ActiveSheet
+        Dim lines As String() = IO.File.ReadAllLines(path)
+        For r As Integer = 0 To lines.Length - 1
+            Dim fields As String() = lines(r).Split(","c)
+            For c As Integer = 0 To fields.Length - 1
+                sheet.Cells(r + 1, c + 1).Value = ToValue(fields(c))
+            Next
+        Next
+        Return app
+    End Function
+
+    ''' <summary>Loads the add-in as Excel does: its start, then its ribbon and the ribbon's Load.</summary>
+    Public Function StartAddIn(ByVal app As Excel.Application) As DraviVanPackage2010.ThisAddIn
+        Dim addIn As New DraviVanPackage2010.ThisAddIn(app)
+        addIn.Startup()
+        Ribbon = addIn.CreateRibbonExtensibilityObject()
+        Ribbon.PerformLoad()
+        Return addIn
+    End Function
+
     Private Function ToValue(ByVal text As String) As Object
         Dim number As Double
         If Double.TryParse(text, NumberStyles.Float, CultureInfo.InvariantCulture, number) Then Return number
         Return text
     End Function
 
-    Private Function FindControl(ByVal ribbon As RibbonBase, ByVal name As String) As RibbonControl
+    Public Function FindControl(ByVal ribbon As RibbonBase, ByVal name As String) As RibbonControl
         For Each tab As RibbonTab In ribbon.Tabs
             For Each group As RibbonGroup In tab.Groups
                 For Each item As RibbonControl In group.Items

@@ -1,0 +1,32 @@
+Imports System.Reflection
+
+''' <summary>
+''' Answers the modal windows that the code under test opens: each one is recorded (caption and
+''' text), handed to OnShown if a test set it, then closed.
+''' </summary>
+Public Class Dialogs
+    Implements IDisposable
+
+    Public ReadOnly Seen As New List(Of String)
+    Public OnShown As Action(Of Form)
+    Private WithEvents Timer As New Timer With {.Interval = 50}
+
+    Public Sub New()
+        Timer.Start()
+    End Sub
+
+    Private Sub Timer_Tick(sender As Object, e As EventArgs) Handles Timer.Tick
+        For Each shown As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not shown.Modal OrElse shown.Tag Is Me Then Continue For
+            shown.Tag = Me
+            Dim text As FieldInfo = shown.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Seen.Add(shown.Text & "|" & If(text Is Nothing, shown.GetType().Name, text.GetValue(shown)))
+            If OnShown IsNot Nothing Then OnShown(shown)
+            shown.Close()
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Timer.Dispose()
+    End Sub
+End Class
