@@ -58,20 +58,18 @@ Partial Public Class DraviVanForm
         paramValueDescriptionsdict.Clear()
         paramTextValueDescriptionsdict.Clear()
 
-        ' The loop below only visits direct children of tabRange and keeps grpRange, so grpRange's
-        ' own children have to be emptied separately here.
-        grpRange.Controls.Clear()
+        ' The rows of the previous indicator: inputs here, the output row in the loop below.
+        PanelInputs.Controls.Clear()
 
-        ' This is the tab's live collection, so RemoveAt below takes controls off the tab itself.
-        Dim ctrlsCollection As Control.ControlCollection = tabRange.Controls
+        ' This is the panel's live collection, so RemoveAt below takes controls off the panel itself.
+        Dim ctrlsCollection As Control.ControlCollection = PanelOutput.Controls
 
         ' Walks backwards because RemoveAt shifts every later item down by one, and a forward loop
-        ' would skip the control after each removed one. With children [grpRange, A, B], i runs 2,
-        ' 1, 0: B goes, then A, and grpRange stays.
+        ' would skip the control after each removed one. With children [ButtonLevelRanges, A, B], i
+        ' runs 2, 1, 0: B goes, then A, and ButtonLevelRanges stays.
         For i As Integer = ctrlsCollection.Count - 1 To 0 Step -1
-            ' Only a control with the name grpRange survives. Renaming that group box would make
-            ' this loop remove it along with the rest.
-            If (ctrlsCollection.Item(i).Name <> "grpRange") Then
+            ' Only the designer's ButtonLevelRanges survives.
+            If (ctrlsCollection.Item(i).Name <> ButtonLevelRanges.Name) Then
                 ctrlsCollection.RemoveAt(i)
             End If
         Next

@@ -37,7 +37,7 @@ Partial Public Class DraviVanForm
             ' The nudEntryIntTA and txtBoxInizioRange controls must match that indicator, with one
             ' range box per data series and one numeric box per parameter in the order each Case
             ' reads them.
-            keyFunction = Configuration.FindConfiguration().indexFunction
+            keyFunction = My.Settings.indexFunction
             ' Resetting these each call keeps a value from an earlier indicator from appearing in
             ' a later formula or label that does not assign it.
             parameter2Int = 0
@@ -56,15 +56,15 @@ Partial Public Class DraviVanForm
             ' The method combo array may be absent or have an empty first slot. In that case
             ' method keeps the Integer default of 0, and that 0 is still written into the formulas
             ' that take a method argument.
-            If cmbBoxMetodoUltimo IsNot Nothing AndAlso cmbBoxMetodoUltimo(0) IsNot Nothing Then
-                method = DraviVanManager.GetMethod(cmbBoxMetodoUltimo(0).SelectedIndex)
+            If Ma_ComboboxOutputTypeList IsNot Nothing AndAlso Ma_ComboboxOutputTypeList(0) IsNot Nothing Then
+                method = DraviVanManager.GetMethod(Ma_ComboboxOutputTypeList(0).SelectedIndex)
                 strMethodName = DraviVanManager.GetNameMethod(method)
             End If
             ' The combo index is cast straight to the enum, so the combo items must be listed in
             ' the same sequence as the Order values. CStr on an enum produces its underlying
             ' number rather than its name, so the formula receives a digit such as 0 or 1. With
             ' nothing selected the index is -1, and that number is passed through unchanged.
-            order = CType(cmbOrdinamento.SelectedIndex, axlEnums.Order)
+            order = CType(Ma_ComboBoxOrderSort.SelectedIndex, axlEnums.Order)
             Select Case keyFunction
                 ' CInt on the Decimal value of a NumericUpDown rounds to the nearest even whole
                 ' number when a value falls halfway, so 2.5 becomes 2 and 3.5 becomes 4. This case

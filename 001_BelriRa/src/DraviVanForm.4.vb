@@ -18,7 +18,7 @@ Partial Public Class DraviVanForm
     'Local variables
     Try
       ' The selected function key decides which ranges, spinners and output kind are used below.
-      Dim etkf As axlEnums.keyFunctions = Myself.indexFunction
+      Dim etkf As axlEnums.keyFunctions = My.Settings.indexFunction
 
       Dim valueTemp() As Double = Nothing
       Dim valueTemp1() As Double = Nothing
@@ -41,16 +41,16 @@ Partial Public Class DraviVanForm
 
       ' If there is no method selector, int_Method stays 0 and str_Method stays Nothing. The
       ' method-based cases then still run, using method 0 and a name with no method text.
-      If choice_method IsNot Nothing Then
-        If choice_method(0) IsNot Nothing Then
-          int_Method = DraviVanManager.GetMethod(choice_method(0).SelectedIndex)
+      If Ma_ComboboxOutputTypeList IsNot Nothing Then
+        If Ma_ComboboxOutputTypeList(0) IsNot Nothing Then
+          int_Method = DraviVanManager.GetMethod(Ma_ComboboxOutputTypeList(0).SelectedIndex)
           str_Method = DraviVanManager.GetNameMethod(int_Method)
         End If
       End If
 
       ' The selected index is taken directly as an Order value. Whatever it holds is passed
       ' unchanged both to data preparation and to output conversion.
-      Dim order As axlEnums.Order = choice_orderdata.SelectedIndex
+      Dim order As axlEnums.Order = Ma_ComboBoxOrderSort.SelectedIndex
       Dim data() As Double = Nothing
       ' Values is the default result kind. Only BillWilliamsProfitunity and the alert cases
       ' replace it. It is set before the Select, so a value left by an earlier call does not carry
@@ -465,7 +465,7 @@ Partial Public Class DraviVanForm
           If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, choice_data(0).Text, Nothing, Nothing, choice_data(1).Text, Nothing, order) Then
             int_Sample1 = nupkd_formSelectionElementFunction(0).Value
             data = DraviVanManager.QstickIndicator(valuesHLOCV, int_Sample1, int_Method)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & str_Method & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & str_Method & GetLanguage(kSep3) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
           End If
         Case axlEnums.keyFunctions.keyRSI
           If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
@@ -591,7 +591,7 @@ Partial Public Class DraviVanForm
             ResultFunction = axlEnums.EnumTypeFunctionsTA.Alert
             MinValueAlert = nupkd_formSelectionElementFunction(1).Value
             MaxValueAlert = nupkd_formSelectionElementFunction(2).Value
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & "N1N=" & MinValueAlert.ToString & GetLanguage(kSep3) & MaxValueAlert.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & MinValueAlert.ToString & GetLanguage(kSep3) & MaxValueAlert.ToString & GetLanguage(kClosingRoundIxvovo)
           End If
         Case axlEnums.keyFunctions.keyWilliamsR
           If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, Nothing, order) Then
@@ -608,7 +608,7 @@ Partial Public Class DraviVanForm
             ResultFunction = axlEnums.EnumTypeFunctionsTA.Alert
             MinValueAlert = nupkd_formSelectionElementFunction(1).Value
             MaxValueAlert = nupkd_formSelectionElementFunction(2).Value
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & "N1N=" & MinValueAlert.ToString & GetLanguage(kSep3) & MaxValueAlert.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & MinValueAlert.ToString & GetLanguage(kSep3) & MaxValueAlert.ToString & GetLanguage(kClosingRoundIxvovo)
           End If
       End Select
 

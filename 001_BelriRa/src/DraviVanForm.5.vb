@@ -260,7 +260,7 @@ Partial Public Class DraviVanForm
                         .AutoSize = True
                         .Text = Ma_ListNameWorksheets(item - 1) + ":"
                     End With
-                    UserForm.Controls.Add(Ma_LabelForCombobox(item - 1))
+                    PanelInputs.Controls.Add(Ma_LabelForCombobox(item - 1))
                     ' Create a new combobox list and add the items
                     Ma_Combobox(item - 1) = New Windows.Forms.ComboBox
                     With Ma_Combobox(item - 1)
@@ -278,7 +278,7 @@ Partial Public Class DraviVanForm
                                         .ToArray())
                         .Name = Ma_ListNameWorksheets(item - 1).ToString()
                     End With
-                    UserForm.Controls.Add(Ma_Combobox(item - 1))
+                    PanelInputs.Controls.Add(Ma_Combobox(item - 1))
                     Ma_Selector(item - 1) = New RefEditControl.Excel2010RefEdit
                     With Ma_Selector(item - 1)
                         .Tag = My.Resources.TextSelectedColumnInputData + CStr(item)
@@ -300,7 +300,7 @@ Partial Public Class DraviVanForm
                         End If
                     End With
 
-                    UserForm.Controls.Add(Ma_Selector(item - 1))
+                    PanelInputs.Controls.Add(Ma_Selector(item - 1))
                     ' Adding the event handlers
                     AddHandler Ma_Selector(item - 1).RefEditGotFocus, AddressOf SetLabel
                     AddHandler Ma_Selector(item - 1).RefEditTextChanged, AddressOf SetComboboxSelectedtem
@@ -323,7 +323,7 @@ Partial Public Class DraviVanForm
                         .AutoSize = True
                         .Text = Ma_ListNameDigits(item - 1) + ":"
                     End With
-                    UserForm.Controls.Add(Ma_LabelForNumericalUpDowns(item - 1))
+                    PanelInputs.Controls.Add(Ma_LabelForNumericalUpDowns(item - 1))
                     Ma_NumericalUpDown(item - 1) = New Windows.Forms.NumericUpDown
                     ' Each entry of Ma_ListValueDigits is paired by index with Ma_ListNameDigits
                     ' and holds five fields split by TextDelimiter: minimum, maximum, increment,
@@ -344,7 +344,7 @@ Partial Public Class DraviVanForm
                         .Size = New Size(comboboxcolumn, 21)
                         .Name = Ma_ListNameDigits(item - 1).ToString()
                     End With
-                    UserForm.Controls.Add(Ma_NumericalUpDown(item - 1))
+                    PanelInputs.Controls.Add(Ma_NumericalUpDown(item - 1))
                     'Add a height to draw the next item in the label and combobox
                     y_location = y_location + row_height
                 Next
@@ -360,7 +360,7 @@ Partial Public Class DraviVanForm
                         .AutoSize = True
                         .Text = Ma_ListNameLists(item - 1) + ":"
                     End With
-                    UserForm.Controls.Add(Ma_LabelForComboboxOutputList(item - 1))
+                    PanelInputs.Controls.Add(Ma_LabelForComboboxOutputList(item - 1))
                     ' Creating a combobox
                     Ma_ComboboxOutputTypeList(item - 1) = New Windows.Forms.ComboBox
                     With Ma_ComboboxOutputTypeList(item - 1)
@@ -375,7 +375,7 @@ Partial Public Class DraviVanForm
                         .Items.AddRange(DraviVanManager.ArrayTypeMethod)
                         .Name = Ma_ListNameLists(item - 1).ToString()
                     End With
-                    UserForm.Controls.Add(Ma_ComboboxOutputTypeList(item - 1))
+                    PanelInputs.Controls.Add(Ma_ComboboxOutputTypeList(item - 1))
                     'Add a height to draw the next item in the label and combobox
                     y_location = y_location + row_height
                 Next
@@ -391,7 +391,7 @@ Partial Public Class DraviVanForm
                 .AutoSize = True
                 .Text = My.Resources.TextListOutput
             End With
-            UserForm.Controls.Add(Ma_LabelForComboBoxOrderSort)
+            PanelInputs.Controls.Add(Ma_LabelForComboBoxOrderSort)
             If Not (Ma_ComboBoxOrderSort Is Nothing) Then
                 Ma_ComboBoxOrderSort = Nothing
             End If
@@ -406,7 +406,7 @@ Partial Public Class DraviVanForm
                 .Items.AddRange(DraviVanManager.ArrayOrder)
                 .Name = My.Resources.TextComboListOrder
             End With
-            UserForm.Controls.Add(Ma_ComboBoxOrderSort)
+            PanelInputs.Controls.Add(Ma_ComboBoxOrderSort)
 
             ' Create label, combobox and selector for the range not selected
             Ma_LabelForCombobox(Ma_ListHeaders.Count) = New Windows.Forms.Label
@@ -416,7 +416,7 @@ Partial Public Class DraviVanForm
                 .AutoSize = True
                 .Text = My.Resources.TextOrigin
             End With
-            UserFormOutput.Controls.Add(Ma_LabelForCombobox(Ma_ListHeaders.Count))
+            PanelOutput.Controls.Add(Ma_LabelForCombobox(Ma_ListHeaders.Count))
             Ma_Combobox(Ma_ListHeaders.Count) = New Windows.Forms.ComboBox
             With Ma_Combobox(Ma_ListHeaders.Count)
                 .Tag = My.Resources.TextComboBoxHeadersInputData + CStr(Ma_ListHeaders.Count + 1)
@@ -431,7 +431,7 @@ Partial Public Class DraviVanForm
                 End If
                 .Name = My.Resources.TextComboBoxHeadersNoSelected
             End With
-            UserFormOutput.Controls.Add(Ma_Combobox(Ma_ListHeaders.Count))
+            PanelOutput.Controls.Add(Ma_Combobox(Ma_ListHeaders.Count))
 
             ' Create the selector for the range not selected
             Ma_Selector(Ma_ListHeaders.Count) = New RefEditControl.Excel2010RefEdit
@@ -448,7 +448,7 @@ Partial Public Class DraviVanForm
                 .ParentFormRefEdit = Me
                 .RefEditValue = Ma_TextEmptyRange
             End With
-            UserFormOutput.Controls.Add(Ma_Selector(Ma_ListHeaders.Count))
+            PanelOutput.Controls.Add(Ma_Selector(Ma_ListHeaders.Count))
             ' Adding the event handlers
             AddHandler Ma_Selector(Ma_ListHeaders.Count).RefEditGotFocus, _
                 AddressOf SetLabel
@@ -471,7 +471,7 @@ Partial Public Class DraviVanForm
                 .AutoSize = True
                 .Text = My.Resources.TextSetOfHeaders
             End With
-            UserFormOutput.Controls.Add(labelHeaders)
+            PanelOutput.Controls.Add(labelHeaders)
             If Not (Ma_ComboBoxTypeOutput Is Nothing) Then
                 Ma_ComboBoxTypeOutput = Nothing
             End If
@@ -486,7 +486,7 @@ Partial Public Class DraviVanForm
                 .Items.AddRange(DraviVanManager.ArrayTypeOutput)
                 .Name = My.Resources.TextComboListFrm
             End With
-            UserFormOutput.Controls.Add(Ma_ComboBoxTypeOutput)
+            PanelOutput.Controls.Add(Ma_ComboBoxTypeOutput)
 
             If Not (Ma_ButtonColor Is Nothing) Then
                 Ma_ButtonColor = Nothing
@@ -501,7 +501,7 @@ Partial Public Class DraviVanForm
                 .Name = My.Resources.TextButtonColor
                 .Text = Nothing
             End With
-            UserFormOutput.Controls.Add(Ma_ButtonColor)
+            PanelOutput.Controls.Add(Ma_ButtonColor)
             AddHandler Ma_ButtonColor.Click, AddressOf ChooseColor
             ' This is True only when every control was built. Any exception is swallowed and False
             ' is returned, with the controls created up to that point left on the forms.
@@ -540,7 +540,7 @@ Partial Public Class DraviVanForm
         ' TextSelectedColumnInputData plus the 1-based row. Mid from position 8 requires that
         ' prefix to be exactly seven characters.
         Dim [as] As Integer = CInt(Mid(e.Parent.Tag.ToString(), 8))
-        Me.ErrorProvider1.SetError(Ma_Selector([as] - 1), String.Empty)
+        Me.ErrorProvider.SetError(Ma_Selector([as] - 1), String.Empty)
     End Sub
     ''' <summary>
     ''' Set the selected item in the selector
@@ -574,9 +574,9 @@ Partial Public Class DraviVanForm
                 Dim headertop As String = CStr(range.Cells(1, System.Reflection.Missing.Value).Address(False, False))
                 Dim headerbottom As String = CStr(MyExcelProperties.MyExcel.Range(headertop).Cells(countRow, System.Reflection.Missing.Value).Address(False, False))
                 strTemp = headertop + ":" + headerbottom
-                Me.ErrorProvider1.SetError(combobox, String.Empty)
+                Me.ErrorProvider.SetError(combobox, String.Empty)
             Else
-                Me.ErrorProvider1.SetError(combobox, DraviVanManager.TextErrorAddres)
+                Me.ErrorProvider.SetError(combobox, DraviVanManager.TextErrorAddres)
             End If
         End If
         Return strTemp
@@ -640,10 +640,10 @@ Partial Public Class DraviVanForm
     Private Sub SetItemStringGotfocus(ByVal sender As Object, ByVal [e] As System.EventArgs)
         Dim index As Integer = CInt(Mid(sender.Tag.ToString(), 9))
         ' Paired with the LostFocus handler, which calls RestartSelectorColor.
-        SetAddressColor(sender.Text.ToString())
+        eu(CStr(sender.Text))
     End Sub
     Private Sub SetItemStringLostfocus(ByVal sender As Object, ByVal [e] As System.EventArgs)
-        RestartSelectorColor()
+        fi()
     End Sub
     Private Sub ChooseColor(ByVal sender As Object, ByVal [e] As System.EventArgs)
         ColorDialog1.Color = Ma_ButtonColor.BackColor
@@ -684,11 +684,10 @@ Partial Public Class DraviVanForm
             ' Load the headers or columns originally selected by the user
             RestartCombobox()
             Ma_ComboBoxTypeOutput.SelectedIndex = Da_DraviVan.ComboBoxTypeOutput
-            Ma_CheckBoxFormatConditions.Checked = Da_DraviVan.CheckBoxFormatConditions
+            CheckBoxFormatConditions.Checked = Da_DraviVan.CheckBoxFormatConditions
             DraviVanManager.LoadComboBox(ComboBoxTableStyle, DraviVanManager.ArrayTableStill, Da_DraviVan.TableStyleIndex)
-            NumericUpDownDecimalPlaces.Value = Da_DraviVan.DownloadDecimalPlaces
-            CheckBoxSaveSettings.Checked = Da_DraviVan.SaveSettings
-            RestartCheckBoxSaveSettings()
+            NumericUpDownPredictionDecimalPlaces.Value = Da_DraviVan.DownloadDecimalPlaces
+            chboxSaveSettings.Checked = Da_DraviVan.SaveSettings
             Ma_ButtonColor.BackColor = Da_DraviVan.BackColor
             Ma_ComboBoxOrderSort.SelectedIndex = Da_DraviVan.ComboBoxOrder
             Da_DraviVan = Nothing

@@ -11,13 +11,10 @@ Partial Public Class DraviVanForm
 #Region "Fields"
     Private dn As List(Of String) 'Список диапазонов исходных данных
     Private dq As List(Of String) 'Список адресов выходных диапазонов
-    Private dt As List(Of String) 'Список наименований входных параметров
     Private du As List(Of String) 'Список наименований выходных параметров
     Private dv As List(Of Integer) 'Список типов выходного диапазона
-    Private dw() As ComboBox 'Массив комбобоксов
-    Private dz() As NumericUpDown 'Массив числовых полей
     Private eb() As ComboBox  'Массив комбобоксов
-    Private eh() As selBorders 'Массив обрамлений выделяемой области
+    Private eh(3) As selBorders 'Массив обрамлений выделяемой области
     Private ei As String 'Последний обрамленный диапазон
     Private et As String 'Адрес выходного диапазона в форме
 #End Region
@@ -157,7 +154,7 @@ Partial Public Class DraviVanForm
         Dim ff As Boolean = False
         Dim i, ilba, ilbb As Integer 'lookback periods
         Dim periods As Integer 'Число строк в диапазоне
-        Dim iFunction As keyFunctions = CType(dy().indexFunction, keyFunctions)
+        Dim iFunction As keyFunctions = CType(My.Settings.indexFunction, keyFunctions)
         periods = si()
         ilba = 0 : ilbb = 0 : i = 0
         Dim averageLag As Integer = 0
@@ -407,9 +404,9 @@ Partial Public Class DraviVanForm
         If (String.IsNullOrEmpty(strAddress)) Then
             ' An empty address marks the combo through the error provider. A filled one clears any
             ' earlier mark.
-            errorProvider1.SetError(intAddress, TextEmptyAddres)
+            ErrorProvider.SetError(intAddress, TextEmptyAddres)
         Else
-            errorProvider1.SetError(intAddress, String.Empty)
+            ErrorProvider.SetError(intAddress, String.Empty)
             ff = True
         End If
         Return ff
@@ -420,9 +417,9 @@ Partial Public Class DraviVanForm
         ' Same pattern as the empty check, but for address format; the mark is cleared as soon as
         ' the address passes.
         If (CheckRangeAddress(strAddress) = False) Then
-            errorProvider1.SetError(intAddress, TextErrorAddres)
+            ErrorProvider.SetError(intAddress, TextErrorAddres)
         Else
-            errorProvider1.SetError(intAddress, String.Empty)
+            ErrorProvider.SetError(intAddress, String.Empty)
             ff = True
         End If
         Return ff

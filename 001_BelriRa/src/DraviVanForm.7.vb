@@ -12,13 +12,17 @@ Partial Public Class DraviVanForm
         ''' function. The array must have at least as many entries as the matching Case reads (up to
         ''' index 3 for the stochastic alert), or an IndexOutOfRangeException is raised.
         ''' </summary>
-        Private numericUpDowns() As NumericUpDown
+        Private Function numericUpDowns() As NumericUpDown()
+            Return Ma_NumericalUpDown
+        End Function
         ''' <summary>
         ''' Only index 0 is ever read. Its SelectedIndex is stored as the averaging method, so the
         ''' item order in the list is part of the meaning of the saved settings. With no item
         ''' selected, -1 is stored.
         ''' </summary>
-        Private comboBoxes() As ComboBox
+        Private Function comboBoxes() As ComboBox()
+            Return Ma_ComboboxOutputTypeList
+        End Function
 
 #End Region
 

@@ -1,10 +1,6 @@
 Partial Class DraviVanForm
     Inherits System.Windows.Forms.Form
 
-    Private cbOutputDirection As System.Windows.Forms.ComboBox
-    Private cbParamsOrder As System.Windows.Forms.ComboBox
-    Private btnTableStyle As System.Windows.Forms.Button
-
 
 #Region "FeaturesAndSettingsPage"
 
@@ -25,18 +21,16 @@ Partial Class DraviVanForm
         With My.Settings
             .DraviVanForm = Me.Size
             .DraviVanPosition = Me.Location
-            .SaveSettings = checkSaveSettings.Checked
-            If checkSaveSettings.Checked = True Then
-                .ComboBoxOrder = cbParamsOrder.SelectedIndex
-                .TableStyleIndex = cbTableStyle.SelectedIndex
-                .DownloadDecimalPlaces = CInt(nudDecimalPlaces.Value)
-                .CheckBoxFormatConditions = Me.checkFormatConditions.Checked
-                .ComboBoxTypeOutput = cbOutputDirection.SelectedIndex
-                .BackColor = btnTableStyle.BackColor
-                saveTableStyleList()
+            .SaveSettings = chboxSaveSettings.Checked
+            If chboxSaveSettings.Checked = True Then
+                .ComboBoxOrder = Ma_ComboBoxOrderSort.SelectedIndex
+                .TableStyleIndex = ComboBoxTableStyle.SelectedIndex
+                .DownloadDecimalPlaces = CInt(NumericUpDownPredictionDecimalPlaces.Value)
+                .CheckBoxFormatConditions = Me.CheckBoxFormatConditions.Checked
+                .ComboBoxTypeOutput = Ma_ComboBoxTypeOutput.SelectedIndex
+                .BackColor = Ma_ButtonColor.BackColor
             End If
             .Save()
-            deleteBakFiles()
         End With
     End Sub
 
@@ -50,10 +44,10 @@ Partial Class DraviVanForm
         Dim res As Boolean = Nothing
         Dim arange As String = refObject.RefEditValue
         If String.IsNullOrEmpty(arange) Then
-            ErrorProvider1.SetError(refObject, DraviVanManager.TextEmptyAddres)
+            ErrorProvider.SetError(refObject, DraviVanManager.TextEmptyAddres)
         Else
             ' An empty message clears the error icon.
-            ErrorProvider1.SetError(refObject, String.Empty)
+            ErrorProvider.SetError(refObject, String.Empty)
             res = True
         End If
         Return res
@@ -63,9 +57,9 @@ Partial Class DraviVanForm
         Dim res As Boolean = Nothing
         Dim arange As String = refObject.RefEditValue
         If DraviVanManager.CheckRangeAddress(arange) = False Then
-            ErrorProvider1.SetError(refObject, DraviVanManager.TextErrorAddres)
+            ErrorProvider.SetError(refObject, DraviVanManager.TextErrorAddres)
         Else
-            ErrorProvider1.SetError(refObject, String.Empty)
+            ErrorProvider.SetError(refObject, String.Empty)
             res = True
         End If
         Return res

@@ -342,7 +342,7 @@ Me.ResumeLayout(False)
   ''' <summary>
   ''' Default auto function until another one is chosen.
   ''' </summary>
-  Private _AutoFunction As String = DraviVanManager.PredictAddinAutoFunctionList.PreviousPeakBottom
+  Private _AutoFunction As String
   Private _typeOfAnalysis As Type
   Private _AddinIDsList As New List(Of String)
   Private _AddinDescriptorsList As New List(Of String)
@@ -433,26 +433,26 @@ Me.ResumeLayout(False)
   End Sub
 
   Private Sub HandlerDisposeMainAndPanelForm()
-    If _DefaultRangeInputsList IsNot Nothing Then
-      ' Runs index - 1 from 0 to _DefaultRangeInputsList.Count, one slot past the range inputs, so
+    If Ma_ListHeaders IsNot Nothing Then
+      ' Runs index - 1 from 0 to Ma_ListHeaders.Count, one slot past the range inputs, so
       ' the extra combo at the end, which holds the output symbol, is unhooked too.
-      For index As Integer = 1 To _DefaultRangeInputsList.Count + 1
+      For index As Integer = 1 To Ma_ListHeaders.Count + 1
         ' The control arrays may not have been built if the form is disposed early, so each array
         ' and slot is checked before any handler is removed.
-        If Not _inputParamControls Is Nothing AndAlso Not _inputParamControls(index - 1) Is Nothing Then
-          RemoveHandler _inputParamControls(index - 1).DrawItem, AddressOf combo_DrawItem
-          RemoveHandler _inputParamControls(index - 1).TextChanged, AddressOf combo_SelectionChangeCommitted
-          RemoveHandler _inputParamControls(index - 1).GotFocus, AddressOf combo_GotFocus
-          RemoveHandler _inputParamControls(index - 1).LostFocus, AddressOf combo_LostFocus
+        If Not Ma_Combobox Is Nothing AndAlso Not Ma_Combobox(index - 1) Is Nothing Then
+          RemoveHandler Ma_Combobox(index - 1).DrawItem, AddressOf SetString
+          RemoveHandler Ma_Combobox(index - 1).TextChanged, AddressOf SetAddress
+          RemoveHandler Ma_Combobox(index - 1).GotFocus, AddressOf SetItemStringGotfocus
+          RemoveHandler Ma_Combobox(index - 1).LostFocus, AddressOf SetItemStringLostfocus
         End If
-        If Not _rangeControls Is Nothing AndAlso _rangeControls(index - 1) IsNot Nothing Then
-          RemoveHandler _rangeControls(index - 1).RefEditGotFocus, AddressOf refEdit_GotFocus
+        If Not Ma_Selector Is Nothing AndAlso Ma_Selector(index - 1) IsNot Nothing Then
+          RemoveHandler Ma_Selector(index - 1).RefEditGotFocus, AddressOf SetLabel
         End If
       Next
     End If
 
     If Not _btnLevelRanges Is Nothing Then
-      RemoveHandler _btnLevelRanges.Click, AddressOf HandlerCommandButtonDefineIndicatorRanges
+      RemoveHandler _btnLevelRanges.Click, AddressOf fe
     End If
 
   End Sub
@@ -486,15 +486,16 @@ Me.ResumeLayout(False)
     ' If one of the input address is empty, the selected range is highlighted
     ' and the execution terminated.
 
-    If Not ValidateControlsMainTab() Then Exit Sub
-    If Not ValidateControlsOnLastTab() Then Exit Sub
+    If Not sm() Then Exit Sub
+    If Not sl() Then Exit Sub
     ' functionValue is filled during validation and stays 0 otherwise; only case 1 passes it on to
     ' PrintOutput.
-    If Not ValidateControlsOnFirstTab(functionValue) Then Exit Sub
+    If Not eu(functionValue) Then Exit Sub
     ' Validators run in this order and the first failure exits, leaving the form open so the user
     ' can correct the inputs.
-    If Not ValidateInputRanges() Then Exit Sub
-    If Not ValidateInputParameters() Then Exit Sub
+    If Not sj() Then Exit Sub
+    If Not sk() Then Exit Sub
+    SaveFunctionParameters()
 
     Dim targetAddress As String = Nothing        ' contains the address where the results and indicators will be written
 
@@ -506,38 +507,31 @@ Me.ResumeLayout(False)
 
     ' the ranges and the parameters of the indicator have been successfully validated
 
-    Select Case _ComboBoxAutoFunctions.SelectedIndex
+    Select Case Ma_ComboBoxTypeOutput.SelectedIndex
 
       ' Index 0 writes array formulas at the target address; index 1 evaluates the indicator into
       ' a matrix and writes values. Any other index writes nothing and keeps the form open.
       Case 0
 
-        If Not FetchTargetAddress(targetAddress, funcType) Then Exit Sub
+        If Not GetBodyBuildingFunction(targetAddress, funcType) Then Exit Sub
 
-        ' The output symbol combo sits right after the descriptor combos, at index
-        ' _DescriptorByIndex.Count.
-        Dim outputSymbol As String = _inputParamControls(_DescriptorByIndex.Count).Text
-        ' Joins the OHLC and volume addresses with ";" when a volume range exists, e.g. "A1:D10"
-        ' and "E1:E10" give "A1:D10;E1:E10"; otherwise the OHLC address is used alone.
-        Dim addressOhlcv As String = _AddressOpenHighLowClose & _
-                                     IIf(Not _AddressVolumeRange Is Nothing, _
-                                         ";" & _AddressVolumeRange, _
-                                         CType(Nothing, String))
+        ' The output combo sits right after the input-range combos, at index Ma_ListHeaders.Count.
+        Dim outputSymbol As String = Ma_Combobox(Ma_ListHeaders.Count).Text
 
         Dim tableStyle As ComboBox = ComboBoxTableStyle
         ' SelectedIndex maps straight onto IndexTableStil, so the combo item order must match the
         ' enum order; no selection gives -1.
         Dim TableStyleStyle As DraviVanManager.IndexTableStil = _
           CType(tableStyle.SelectedIndex, DraviVanManager.IndexTableStil)
-        ' The table tab colour is taken from the back colour of the level ranges button.
-        Dim tabColor As Color = _btnLevelRanges.BackColor
+        ' The colour is the one picked with the colour button of the output row.
+        Dim tabColor As Color = Ma_ButtonColor.BackColor
         ' ToArgb packs alpha, red, green and blue into one Integer; opaque white gives -1
         ' (&HFFFFFFFF).
         Dim tabColorARGB As Integer = tabColor.ToArgb
 
         DraviVanManager.PrintOutputFormulaArray(targetAddress, _
                                                   outputSymbol, _
-                                                  addressOhlcv, _
+                                                  strFunctionDescription, _
                                                   TableStyleStyle, _
                                                   tabColorARGB, _
                                                   CheckBoxFormatConditions.Checked, _
@@ -553,20 +547,19 @@ Me.ResumeLayout(False)
 
         ' Fills writeBackMatrix, funcType and the pf/ps values used by PrintOutput; on failure
         ' nothing is written.
-        If Not FetchTargetAddressAndPF_PS_Parameters(writeBackMatrix, funcType, pf_opt, ps_opt) Then Exit Sub
+        If Not CheckSelectionData(writeBackMatrix, funcType, pf_opt, ps_opt) Then Exit Sub
 
-        Dim outputSymbol As String = _inputParamControls(_DescriptorByIndex.Count).Text
-        Dim addressOhlcv As String = _AddressOutput
+        Dim outputSymbol As String = Ma_Combobox(Ma_ListHeaders.Count).Text
 
         Dim tableStyle As ComboBox = ComboBoxTableStyle
         Dim TableStyleStyle As DraviVanManager.IndexTableStil = _
           CType(tableStyle.SelectedIndex, DraviVanManager.IndexTableStil)
-        Dim tabColor As Color = _btnLevelRanges.BackColor
+        Dim tabColor As Color = Ma_ButtonColor.BackColor
         Dim tabColorARGB As Integer = tabColor.ToArgb
 
         DraviVanManager.PrintOutput(writeBackMatrix, _
                                       outputSymbol, _
-                                      addressOhlcv, _
+                                      str_ElementName, _
                                       TableStyleStyle, _
                                       tabColorARGB, _
                                       CheckBoxFormatConditions.Checked, _

@@ -78,9 +78,8 @@ Public Class DraviVanPackageRibbon
     Private Sub LoadLanguages()
 
         Dim culturematch As EnumCultureMatch = EnumCultureMatch.None
-        ' CodeBase is a file URI, and GetDirectoryName leaves its scheme as a six-character prefix
-        ' (for example "file:\C:\Add-in"), which Remove strips to give a plain folder path.
-        Dim startpath As String = IO.Path.GetDirectoryName(GetExecutingAssembly().CodeBase).Remove(0, 6)
+        ' CodeBase is a file URI; its local path gives the folder on Windows and elsewhere alike.
+        Dim startpath As String = IO.Path.GetDirectoryName(New Uri(GetExecutingAssembly().CodeBase).LocalPath)
         Dim directories As New List(Of String)
         Dim currentmatch As EnumCultureMatch = EnumCultureMatch.None
         Dim curculture As CultureInfo = My.Settings.Language

@@ -42,4 +42,14 @@ Friend Module ResourceStrings
             resourceCulture = value
         End Set
     End Property
+    
+    '''<summary>
+    '''  Looks up a localized resource of type System.Drawing.Bitmap.
+    '''</summary>
+    Friend ReadOnly Property cw() As System.Drawing.Bitmap
+        Get
+            Dim obj As Object = ResourceManager.GetObject("cw", resourceCulture)
+            Return CType(obj,System.Drawing.Bitmap)
+        End Get
+    End Property
 End Module
