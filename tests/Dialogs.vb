@@ -1,5 +1,9 @@
 Imports System.Reflection
 
+' The tests share one licence stand-in, one My.Settings and the modal windows that Dialogs answers,
+' so they must not run at the same time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Answers the modal windows that the code under test opens: each one is recorded (caption and
 ''' text), handed to OnShown if a test set it, then closed.
@@ -21,8 +25,11 @@ Public Class Dialogs
             shown.Tag = Me
             Dim text As FieldInfo = shown.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Seen.Add(shown.Text & "|" & If(text Is Nothing, shown.GetType().Name, text.GetValue(shown)))
-            If OnShown IsNot Nothing Then OnShown(shown)
-            shown.Close()
+            ' Run from the window's own message loop, so that the windows it opens are answered too.
+            shown.BeginInvoke(Sub()
+                                  If OnShown IsNot Nothing Then OnShown(shown)
+                                  shown.Close()
+                              End Sub)
         Next
     End Sub
 

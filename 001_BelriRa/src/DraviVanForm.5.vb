@@ -639,7 +639,7 @@ Partial Public Class DraviVanForm
     End Sub
     Private Sub SetItemStringGotfocus(ByVal sender As Object, ByVal [e] As System.EventArgs)
         Dim index As Integer = CInt(Mid(sender.Tag.ToString(), 9))
-        ' Paired with the LostFocus handler, which calls RestartSelectorColor.
+        ' Outlines the range in the sheet; the LostFocus handler puts the old borders back (fi).
         eu(CStr(sender.Text))
     End Sub
     Private Sub SetItemStringLostfocus(ByVal sender As Object, ByVal [e] As System.EventArgs)

@@ -129,7 +129,7 @@ Partial Public Class DraviVanForm
         For i As Integer = 0 To paramDictionary.Count - 1
             Dim v As Double = CDbl(paramDictionary(i))
             Dim dec As Integer = If(v = Fix(v), 0, 3)
-            Ma_ListNameDigits.Add(paramTextDictionary(i) & "Parameter " & CStr(i + 1))
+            Ma_ListNameDigits.Add(paramTextDictionary(i) & "Value " & CStr(i + 1))
             Ma_ListValueDigits.Add(Join(New String() {CStr(If(v < 0, -100, 0)), "1000", CStr(If(dec = 0, 1, 0.01)), paramDictionary(i), CStr(dec)}, My.Resources.TextDelimiter))
         Next
         For i As Integer = 0 To paramTextValueDescriptionsdict.Count - 1

@@ -250,7 +250,7 @@ Partial Public Class DraviVanManager
 
         Dim Count As Integer
 
-        Count = rngOutput.Cells(1).Rows.Count
+        Count = rngOutput.Rows.Count
 
         Dim IsChekBoxNull As Boolean
 
@@ -369,7 +369,7 @@ Partial Public Class DraviVanManager
 
         Dim Count As Integer
 
-        Count = rngOutput.Cells(1).Rows.Count
+        Count = rngOutput.Rows.Count
 
         If Count > 1 Then
 

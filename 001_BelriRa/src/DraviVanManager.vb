@@ -155,93 +155,6 @@ Partial Public Class DraviVanManager
     Private Shared comment_Extra21 As String = Nothing
     Private Shared comment_Extra22 As String = Nothing
 
-    ''' <summary>
-    ''' These fields feed ArrayFunctions the same way: the array keeps the values present when it is
-    ''' built, and later assignments to a field are not seen by the array.
-    ''' </summary>
-    Private Shared funcArrFastStochastic As String = Nothing
-    Private Shared funcArrSlowStochastic As String = Nothing
-    Private Shared funcArrExponentiallyMovingAverage As String = Nothing
-    Private Shared funcArrSimpleMovingAverage As String = Nothing
-    Private Shared funcArrMovingSum As String = Nothing
-    Private Shared funcArrFast As String = Nothing
-    Private Shared funcArrSlow As String = Nothing
-    Private Shared funcOutput As String = Nothing
-    Private Shared funcInput As String = Nothing
-    Private Shared funcInputOutput As String = Nothing
-    Private Shared funcInputHigh As String = Nothing
-    Private Shared funcInputLow As String = Nothing
-    Private Shared funcInputClose As String = Nothing
-    Private Shared funcInputVolume As String = Nothing
-    Private Shared funcInputWMA As String = Nothing
-    Private Shared funcLessLag As String = Nothing
-    Private Shared funcInputPriceVolumeTrend As String = Nothing
-    Private Shared funcInputVarianceValue As String = Nothing
-    Private Shared funcInputAFMA As String = Nothing
-    Private Shared funcInputBeta As String = Nothing
-    Private Shared funcInputHeiken As String = Nothing
-    Private Shared funcInputNumberMA As String = Nothing
-    Private Shared funcInputPriceBasedOnUnit As String = Nothing
-    Private Shared funcInputVortex As String = Nothing
-    Private Shared funcInputDVIAdjustment As String = Nothing
-    Private Shared funcInputDVIShortlength As String = Nothing
-    Private Shared funcInputDVILongLength As String = Nothing
-    Private Shared funcOutputPriceVTParameters As String = Nothing
-    Private Shared funcOutputParabolicSARExtendedParameters As String = Nothing
-    Private Shared funcInputTo As String = Nothing
-    Private Shared funcInputFrom As String = Nothing
-    Private Shared funcInputOutputDataand As String = Nothing
-    Private Shared funcArrCustom1 As String = Nothing
-    Private Shared funcArrCustom2 As String = Nothing
-    Private Shared funcInputSwing As String = Nothing
-    Private Shared funcExtra01 As String = Nothing
-    Private Shared funcExtra02 As String = Nothing
-    Private Shared funcExtra03 As String = Nothing
-    Private Shared funcExtra04 As String = Nothing
-    Private Shared funcExtra05 As String = Nothing
-    Private Shared funcExtra06 As String = Nothing
-    Private Shared funcExtra07 As String = Nothing
-    Private Shared funcExtra08 As String = Nothing
-    Private Shared funcExtra09 As String = Nothing
-    Private Shared funcExtra10 As String = Nothing
-    Private Shared funcExtra11 As String = Nothing
-    Private Shared funcExtra12 As String = Nothing
-    Private Shared funcExtra13 As String = Nothing
-    Private Shared funcExtra14 As String = Nothing
-    Private Shared funcExtra15 As String = Nothing
-    Private Shared funcExtra16 As String = Nothing
-    Private Shared funcExtra17 As String = Nothing
-    Private Shared funcExtra18 As String = Nothing
-    Private Shared funcExtra19 As String = Nothing
-    Private Shared funcExtra20 As String = Nothing
-    Private Shared funcExtra21 As String = Nothing
-    Private Shared funcExtra22 As String = Nothing
-    Private Shared funcExtra23 As String = Nothing
-    Private Shared funcExtra24 As String = Nothing
-    Private Shared funcExtra25 As String = Nothing
-    Private Shared funcExtra26 As String = Nothing
-    Private Shared funcExtra27 As String = Nothing
-    Private Shared funcExtra28 As String = Nothing
-    Private Shared funcExtra29 As String = Nothing
-    Private Shared funcExtra30 As String = Nothing
-    Private Shared funcExtra31 As String = Nothing
-    Private Shared funcExtra32 As String = Nothing
-    Private Shared funcExtra33 As String = Nothing
-    Private Shared funcExtra34 As String = Nothing
-    Private Shared funcExtra35 As String = Nothing
-    Private Shared funcExtra36 As String = Nothing
-    Private Shared funcExtra37 As String = Nothing
-    Private Shared funcExtra38 As String = Nothing
-    Private Shared funcExtra39 As String = Nothing
-    Private Shared funcExtra40 As String = Nothing
-    Private Shared funcExtra41 As String = Nothing
-    Private Shared funcExtra42 As String = Nothing
-    Private Shared funcExtra43 As String = Nothing
-    Private Shared funcExtra44 As String = Nothing
-    Private Shared funcExtra45 As String = Nothing
-    Private Shared funcExtra46 As String = Nothing
-    Private Shared funcExtra47 As String = Nothing
-
     Public Shared textErrorOutputArrayLessLag As String = Nothing
     Public Shared textErrorOutputArrayMin As String = Nothing
     Public Shared textErrorOutputArrayLagLag2 As String = Nothing
@@ -346,7 +259,7 @@ Partial Public Class DraviVanManager
         mrc = Nothing
     End Sub
     ''' <summary>
-    ''' Builds ArrayComments and ArrayFunctions from fixed English text; nothing here goes through
+    ''' Builds ArrayComments from fixed English text and ArrayFunctions from the key names; nothing here goes through
     ''' ProcessUICult. It runs at the end of LoadAllConstantLanguage and may also be called on its
     ''' own.
     ''' </summary>
@@ -710,189 +623,9 @@ Partial Public Class DraviVanManager
                                       comment_Extra22}
 
 
-        ' Every non-empty function text starts with the same "+|" prefix; new entries keep that
-        ' form.
-        funcArrSimpleMovingAverage = "+|" & "Simple Moving Average is an arithmetic moving average."
-        funcArrExponentiallyMovingAverage = "+|" & "Exponential moving average."
-        funcArrCustom1 = "+|" & "Custom input functions. It is not realized in this version."
-        funcArrCustom2 = "+|" & "Custom input functions. It is not realized in this version."
-        funcArrFastStochastic = "+|" & "Input Period of the fastest function"
-        funcArrFast = "+|" & "Input Period of the fastest function."
-        funcArrMovingSum = "+|" & "Moving sum calculates the sum over time period of the N functions."
-        funcArrSlow = "+|" & "Input Period of the slowest function."
-        funcArrSlowStochastic = "+|" & "Input Period of the slowest function"
-        funcOutput = "+|" & "Output data."
-        funcOutputParabolicSARExtendedParameters = "+|" & "Sets the incremental value and maximum amount that acceleration" & vbCrLf & _
-                           "factor can increase. Incremental value is the amount by which the" & vbCrLf & _
-                           "acceleration factor is increased per period. The maximum amount" & vbCrLf & _
-                           "will not allow the acceleration factor to increase above into where" & vbCrLf & _
-                           "the data will become noise instead of a trend indicator."
-        funcOutputPriceVTParameters = "+|" & "Parameters for Price Volume Trend."
-        funcInput = "+|" & "Input data."
-        funcInputAFMA = "+|" & "Input to the number of days of the arithmetic moving average."
-        funcInputBeta = "+|" & "Input to standard deviation."
-        funcInputDVILongLength = "+|" & "Input long period for DVI."
-        funcInputDVIShortlength = "+|" & "Input short period for DVI."
-        funcInputDVIAdjustment = "+|" & "Input percent of steepness for trend lines DVI."
-        funcInputHeiken = "+|" & "Heikin Ashi smooths price data to make trend following easier."
-        funcInputVarianceValue = "+|" & "Input to the number of days of the exponential moving average."
-        funcInputNumberMA = "+|" & "Input to the number of days of the moving average."
-        funcInputPriceVolumeTrend = "+|" & "Volume trend reveals the direction of a stock’s price trend. Can be used" & vbCrLf & _
-        "to look for divergence, confirm a trend, or other technical analysis."
-        funcInputOutputDataand = "+|" & "Output data and input a period(Essentially the same function)."
-        funcInputVortex = "+|" & "Vortex is an indicator that identifies the start of a new trend or" & vbCrLf & _
-        "the continuation of a current trend. When the vortex registers low volatility" & vbCrLf & _
-        "it indicates an upcoming change in price. A vortex indicator is also able to" & vbCrLf & _
-        "identify the direction of the new trend."
-        funcInputHigh = "+|" & "Input High."
-        funcInputLow = "+|" & "Input Low."
-        funcInputOutput = "+|" & "Output Range."
-        funcInputTo = "+|" & "Input to value."
-        funcInputFrom = "+|" & "Input from value."
-        funcInputSwing = "+|" & "Reverse Price Swing." & vbCrLf & _
-        "Identifies a swing based on price action of moving average."
-        funcInputClose = "+|" & "Input Close."
-        funcInputVolume = "+|" & "Input Volume."
-        funcInputWMA = "+|" & "Weighted with the new data. WMA adds a small weighting factor to the last" & vbCrLf & _
-                                "few values in the data set. The exponential average is a form of adding weight to a" & vbCrLf & _
-                                "moving average."
-        funcLessLag = "+|" & "Cycles - is the numbers of days to exclude in Less Lag."
-        ' Empty, like all funcExtra entries after it. ArrayFunctions therefore has 33 non-empty
-        ' texts at positions 0 to 32, and a list loaded from it has the same 33 items at the same
-        ' indexes.
-        funcInputPriceBasedOnUnit = ""
-        funcExtra01 = ""
-        funcExtra02 = ""
-        funcExtra03 = ""
-        funcExtra04 = ""
-        funcExtra05 = ""
-        funcExtra06 = ""
-        funcExtra07 = ""
-        funcExtra08 = ""
-        funcExtra09 = ""
-        funcExtra10 = ""
-        funcExtra11 = ""
-        funcExtra12 = ""
-        funcExtra13 = ""
-        funcExtra14 = ""
-        funcExtra15 = ""
-        funcExtra16 = ""
-        funcExtra17 = ""
-        funcExtra18 = ""
-        funcExtra19 = ""
-        funcExtra20 = ""
-        funcExtra21 = ""
-        funcExtra22 = ""
-        funcExtra23 = ""
-        funcExtra24 = ""
-        funcExtra25 = ""
-        funcExtra26 = ""
-        funcExtra27 = ""
-        funcExtra28 = ""
-        funcExtra29 = ""
-        funcExtra30 = ""
-        funcExtra31 = ""
-        funcExtra32 = ""
-        funcExtra33 = ""
-        funcExtra34 = ""
-        funcExtra35 = ""
-        funcExtra36 = ""
-        funcExtra37 = ""
-        funcExtra38 = ""
-        funcExtra39 = ""
-        funcExtra40 = ""
-        funcExtra41 = ""
-        funcExtra42 = ""
-        funcExtra43 = ""
-        funcExtra44 = ""
-        funcExtra45 = ""
-        funcExtra46 = ""
-        funcExtra47 = ""
-
-        ' The array order differs from the declaration and assignment order above. The array has
-        ' 81 entries: 33 texts, then funcInputPriceBasedOnUnit and 47 extras, all empty. Moving an
-        ' entry changes the index of everything after it.
-        ArrayFunctions = New String() {funcInputSwing, _
-                                       funcArrExponentiallyMovingAverage, _
-                                       funcArrCustom1, _
-                                       funcArrCustom2, _
-                                       funcArrSimpleMovingAverage, _
-                                       funcArrFast, _
-                                       funcArrSlow, _
-                                       funcOutput, _
-                                       funcInputHigh, _
-                                       funcInputLow, _
-                                       funcInputVolume, _
-                                       funcInputClose, _
-                                       funcInputOutputDataand, _
-                                       funcInputVortex, _
-                                       funcOutputPriceVTParameters, _
-                                       funcInputPriceVolumeTrend, _
-                                       funcInputWMA, _
-                                       funcLessLag, _
-                                       funcInputAFMA, _
-                                       funcInputBeta, _
-                                       funcInputHeiken, _
-                                       funcInputVarianceValue, _
-                                       funcInputNumberMA, _
-                                       funcOutputParabolicSARExtendedParameters, _
-                                       funcArrFastStochastic, _
-                                       funcArrSlowStochastic, _
-                                       funcInputDVIAdjustment, _
-                                       funcInputDVIShortlength, _
-                                       funcInputDVILongLength, _
-                                       funcInputTo, _
-                                       funcInputFrom, _
-                                       funcInputOutput, _
-                                       funcArrMovingSum, _
-                                       funcInputPriceBasedOnUnit, _
-                                       funcExtra01, _
-                                       funcExtra02, _
-                                       funcExtra03, _
-                                       funcExtra04, _
-                                       funcExtra05, _
-                                       funcExtra06, _
-                                       funcExtra07, _
-                                       funcExtra08, _
-                                       funcExtra09, _
-                                       funcExtra10, _
-                                       funcExtra11, _
-                                       funcExtra12, _
-                                       funcExtra13, _
-                                       funcExtra14, _
-                                       funcExtra15, _
-                                       funcExtra16, _
-                                       funcExtra17, _
-                                       funcExtra18, _
-                                       funcExtra19, _
-                                       funcExtra20, _
-                                       funcExtra21, _
-                                       funcExtra22, _
-                                       funcExtra23, _
-                                       funcExtra24, _
-                                       funcExtra25, _
-                                       funcExtra26, _
-                                       funcExtra27, _
-                                       funcExtra28, _
-                                       funcExtra29, _
-                                       funcExtra30, _
-                                       funcExtra31, _
-                                       funcExtra32, _
-                                       funcExtra33, _
-                                       funcExtra34, _
-                                       funcExtra35, _
-                                       funcExtra36, _
-                                       funcExtra37, _
-                                       funcExtra38, _
-                                       funcExtra39, _
-                                       funcExtra40, _
-                                       funcExtra41, _
-                                       funcExtra42, _
-                                       funcExtra43, _
-                                       funcExtra44, _
-                                       funcExtra45, _
-                                       funcExtra46, _
-                                       funcExtra47}
+        ' One display name per keyFunctions member, in key order, since the function lists, form
+        ' titles, output titles and user groups all read this array by key.
+        ArrayFunctions = Array.ConvertAll([Enum].GetNames(GetType(axlEnums.keyFunctions)), Function(name) name.Substring(3))
     End Sub
     ''' <summary>
     ''' Rebuilds every shared text and array on each call; the last call wins for all instances.
@@ -1188,15 +921,13 @@ SelectView:
             If myArray IsNot Nothing Then
                 For Each nameFunction As String In myArray
                     ' Because empty entries are dropped, array position and item index match only
-                    ' up to the first empty entry. For ArrayFunctions that means positions 0 to
-                    ' 32.
+                    ' up to the first empty entry.
                     If String.IsNullOrEmpty(nameFunction) = False Then
                         .Items.Add(nameFunction)
                     End If
                 Next
             End If
-            ' An index below zero or past the last item falls back to item 0. For example, index
-            ' 40 on the 33-item ArrayFunctions list shows its first item. Both sides of And are
+            ' An index below zero or past the last item falls back to item 0. Both sides of And are
             ' evaluated, which is harmless here.
             If myIndexPozition > -1 And myIndexPozition <= .Items.Count - 1 Then
                 .Text = .Items.Item(myIndexPozition).ToString

@@ -209,6 +209,7 @@ Public Class GroupRunForm
     ''' Initializing form is carried out here.
     ''' </summary>
     Private Sub GroupRunForm_FormLoad(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+        ml_UpdateControls()
     End Sub
 
     ''' <summary>
@@ -365,15 +366,23 @@ Public Class GroupRunForm
     End Sub
 
     ' CheckedListBoxFunctions ItemCheck
-    Private Sub CheckedListBoxFunctions_ItemCheck(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckedListBoxFunctions.SelectedIndexChanged
+    Private Sub CheckedListBoxFunctions_ItemCheck(ByVal sender As Object, ByVal e As ItemCheckEventArgs) Handles CheckedListBoxFunctions.ItemCheck
 
-        ' Selection change and double-click both run the same sync. The container string and the
-        ' description therefore follow the selected item whichever way it was reached.
-        Call CheckedListBoxFunctions_SelectedIndexChanged()
+        ' ItemCheck comes before the list stores the new state. The state is stored here first,
+        ' with this handler held off meanwhile, so that the container character of the ticked
+        ' item, the count and the method combo read it.
+        RemoveHandler CheckedListBoxFunctions.ItemCheck, AddressOf CheckedListBoxFunctions_ItemCheck
+        CheckedListBoxFunctions.SetItemCheckState(e.Index, e.NewValue)
+        AddHandler CheckedListBoxFunctions.ItemCheck, AddressOf CheckedListBoxFunctions_ItemCheck
+        strCkeckedAllFunction = ChangCkeckedFunction(strCkeckedAllFunction, _ListFunctions(e.Index) + 1, e.NewValue = CheckState.Checked)
+        CountCheckedFunctions()
+        CheckEnabledChangeMethod()
 
     End Sub
 
-    Private Sub CheckedListBoxFunctions_DoubleClick(sender As Object, e As System.EventArgs) Handles CheckedListBoxFunctions.DoubleClick
+    ' Selection change and double-click both run the same sync. The container string and the
+    ' description therefore follow the selected item whichever way it was reached.
+    Private Sub CheckedListBoxFunctions_DoubleClick(sender As Object, e As System.EventArgs) Handles CheckedListBoxFunctions.DoubleClick, CheckedListBoxFunctions.SelectedIndexChanged
 
         Call CheckedListBoxFunctions_SelectedIndexChanged()
 
@@ -1637,6 +1646,9 @@ Public Class GroupRunForm
 
             End With
 
+            ' The worksheet function is named as in the wizard's GetBodyBuildingFunction, "don" and
+            ' the key's name, and the text closes with ")": e.g. "=donRSI(E2:E81,14,0)".
+            Formula = "=don" & Replace(Mid(Method.ToString, 4), "SumIndex", "SummationIndex") & "(" & Mid(Formula, 1, Len(Formula) - 2) & ")"
             ParametrOutputFunction = True
 
         Catch ex As Exception

@@ -82,7 +82,8 @@ Public Class SettingsForm
 
         ' Verify Variables
         If VariableStructureGroup Is Nothing Then
-            ' With no groups in memory the stored list is left as it was rather than cleared.
+            ' No groups in memory (Delete All): the stored list is emptied.
+            My.Settings.ArrayDataGridUserGroup = ArrayDataGridUserGroup
             Exit Sub
         End If
 
@@ -137,12 +138,12 @@ Public Class SettingsForm
 
 #Region "Language"
 
-    Private Sub SettingsForm_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+    Private Sub SettingsForm_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed, Me.FormClosed
         RemoveHandler MlRuntime.MlRuntime.LanguageChanged, AddressOf ml_UpdateControls
     End Sub 'SettingsForm_Disposed
 
     Private Sub SplashForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' do nothing
+        ml_UpdateControls()
     End Sub 'SplashForm_Load
 
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
@@ -215,6 +216,9 @@ Public Class SettingsForm
         ' Load listBoxAllFunctions
         DraviVanManager.LoadListBox(ListBoxAllFunctions, DraviVanManager.ArrayFunctions, 0)
 
+        ' Emptied first: clearing it raises RowLeave, which would write the old names into the
+        ' reloaded groups.
+        DataGridUserGroup.Rows.Clear()
         ' Must run before LoadDataGridViewUserGroup, which fills the grid from this array.
         LoadArrayUserGroups()
 
@@ -591,7 +595,7 @@ Public Class SettingsForm
         End If
     End Sub
 
-    Private Sub DataGridUserGroup_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridUserGroup.CellEndEdit
+    Private Sub DataGridUserGroup_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridUserGroup.CellEndEdit, DataGridUserGroup.RowLeave
         Dim R As Integer = e.RowIndex, CurrentGroup As String
         With DataGridUserGroup
             If R + 1 < DataGridUserGroup.RowCount Then

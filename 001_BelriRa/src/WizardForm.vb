@@ -31,6 +31,7 @@ Public Class WizardForm
 #Region "Events"
 
     Private Sub WizardForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        ml_UpdateControls()
     End Sub
 
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
