@@ -9,6 +9,7 @@ Partial Class DraviVanForm
     ''' time the form opens.
     ''' </summary>
     Private Sub TabPage3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ml_UpdateControls()
         setResetSettings()
     End Sub
 
