@@ -163,9 +163,9 @@ Partial Public Class DraviVanManager
 
         Select Case TypeMethod
             Case 1
-                objTypeMethod = "EMA"
-            Case 2
                 objTypeMethod = "SMA"
+            Case 2
+                objTypeMethod = "EMA"
             Case 3
                 objTypeMethod = "WMA"
         End Select
@@ -176,7 +176,7 @@ Partial Public Class DraviVanManager
 
     ''' <summary>
     ''' Shifts a zero-based choice to the one-based codes GetNameMethod expects. For example, 0
-    ''' gives 1, which names "EMA". Anything outside 0 to 2 gives 0, which has no name.
+    ''' gives 1, which names "SMA", TA4Net's simple average. Anything outside 0 to 2 gives 0, which has no name.
     ''' </summary>
     Public Shared Function GetMethod(ByVal TypeMethod As Integer) As Integer
         Dim Method As Integer = 0

@@ -1,0 +1,178 @@
+Imports Microsoft.Office.Interop
+Imports Microsoft.Office.Tools.Ribbon
+Imports TA4Net
+Imports BelriRa
+
+''' <summary>
+''' The Function Wizard, clicked on the ribbon behind a registered licence: step 1 (WizardForm)
+''' picks MovAvg among the trend indicators, the price ranges of the sheet are found, and step 2
+''' (DraviVanForm) writes the indicator next to the sample's data (column H, rows 2 to 81).
+''' </summary>
+Public Class WizardTests
+    Implements IDisposable
+
+    Private ReadOnly App As Excel.Application = Host.Program.OpenCsv("sample.csv")
+    Private ReadOnly Settings As BelriRa.My.MySettings = BelriRa.My.MySettings.Default
+
+    Public Sub New()
+        EncryptData.cReg.RegisterForTest("Test User", "test@example.org")
+        Host.Program.StartAddIn(App)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        EncryptData.cReg.ResetForTest()
+        Settings.Reset()
+        Settings.Save()
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the wizard's button; step 1 goes to onWizard (by default: MovAvg, Next), step 2 to
+    ''' onStep2; every window is then closed. Asserts belong after the click: an exception in a
+    ''' window's handler would leave it open.
+    ''' </summary>
+    Private Shared Function ClickWizard(ByVal onStep2 As Action(Of DraviVanForm), Optional ByVal onWizard As Action(Of WizardForm) = Nothing) As List(Of String)
+        Using shown As New Dialogs
+            shown.OnShown = Sub(form)
+                                If TypeOf form Is WizardForm Then
+                                    If onWizard Is Nothing Then PickMovAvg(form) Else onWizard(form)
+                                ElseIf TypeOf form Is DraviVanForm AndAlso onStep2 IsNot Nothing Then
+                                    onStep2(form)
+                                End If
+                            End Sub
+            CType(Host.Program.FindControl(Host.Program.Ribbon, "btnDraviVan"), RibbonButton).PerformClick()
+            Return shown.Seen
+        End Using
+    End Function
+
+    Private Shared Sub PickMovAvg(ByVal wizard As WizardForm)
+        wizard.ListBoxCategory.SelectedIndex = axlEnums.TypeFunctions.TrendIndicators
+        wizard.ListBoxFunctions.SelectedItem = "MovAvg"
+        wizard.ButtonNext.PerformClick()
+    End Sub
+
+    ''' <summary>Step 2's rows: the Close input, the first parameter, the output range and its type.</summary>
+    Private Shared Function CloseInput(ByVal form As DraviVanForm) As ComboBox
+        Return form.PanelInputs.Controls("Close")
+    End Function
+    Private Shared Function Lag(ByVal form As DraviVanForm) As NumericUpDown
+        Return form.PanelInputs.Controls.OfType(Of NumericUpDown)().First()
+    End Function
+    Private Shared Sub Finish(ByVal form As DraviVanForm, ByVal typeOutput As axlEnums.typeBuild)
+        CType(form.PanelOutput.Controls("ComboListFormat"), ComboBox).SelectedIndex = typeOutput
+        form.ButtonFinish.PerformClick()
+    End Sub
+
+    Private Shared Function Addresses(ByVal form As DraviVanForm) As String()
+        Return {form.AddressOpen, form.AddressHigh, form.AddressLow, form.AddressClose, form.AddressVolume, form.AddressAdjClose, form.AddressEmptyRange}
+    End Function
+
+    <Fact>
+    Public Sub TrialOverShowsRegistrationAndNoWizard()
+        EncryptData.cReg.ResetForTest()
+        Dim seen As List(Of String) = ClickWizard(Nothing)
+        Assert.Equal({"|" & DraviVanManager.TextTrialExpired, "DraviVan|RegistrationForm"}, seen.ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' The trend category lists its functions by name; Next opens step 2 on the chosen function with
+    ''' the sample's columns and the empty column right of them, and saves the function's key.
+    ''' </summary>
+    <Fact>
+    Public Sub NextHandsTheFunctionAndTheRangesToStep2()
+        Dim items As String() = Nothing
+        Dim found As String() = Nothing
+        Dim title As String = Nothing
+        ClickWizard(Sub(form)
+                        found = Addresses(form)
+                        title = form.Text
+                    End Sub,
+                    Sub(wizard)
+                        wizard.ListBoxCategory.SelectedIndex = axlEnums.TypeFunctions.TrendIndicators
+                        items = wizard.ListBoxFunctions.Items.Cast(Of String)().ToArray()
+                        PickMovAvg(wizard)
+                    End Sub)
+        Assert.Equal(Split("AdvanceDeclineLine AroonDown AroonOscillator AroonUp BillWilliamsProfitunity DEMA ExpMovAvg ExpMovAvgDiff " &
+                           "ExpMovAvgFactor ExpMovAvgFactorDiff LinearWeightedMovAvg LinearWeightedMovAvgDiff MACD MovAvg MovAvgDiff " &
+                           "Nicoski PositiveNegativeChangesDiff QstickIndicator TEMA"), items)
+        Assert.Equal({"B2:B81", "C2:C81", "D2:D81", "E2:E81", "F2:F81", "G2:G81", "H2:H81"}, found)
+        Assert.Equal("MovAvg", title)
+        Assert.Equal(axlEnums.keyFunctions.keyMovAvg, CType(Settings.indexFunction, axlEnums.keyFunctions))
+    End Sub
+
+    ''' <summary>Headers in row 3 under a title, columns in another order: the ranges follow them.</summary>
+    <Fact>
+    Public Sub RangesAreFoundByHeaderInAnyRowAndOrder()
+        Dim order As Integer() = {0, 4, 5, 1, 3, 2, 6}
+        Dim lines As IEnumerable(Of String) = IO.File.ReadAllLines("sample.csv").Select(
+            Function(line) String.Join(",", order.Select(Function(c) line.Split(","c)(c))))
+        Dim path As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(path, {"Prices of XYZ", ""}.Concat(lines))
+        Host.Program.StartAddIn(Host.Program.OpenCsv(path))
+        IO.File.Delete(path)
+        Dim found As String() = Nothing
+        ClickWizard(Sub(form) found = Addresses(form))
+        Assert.Equal({"D4:D83", "F4:F83", "E4:E83", "B4:B83", "C4:C83", "G4:G83", "H4:H83"}, found)
+    End Sub
+
+    ''' <summary>Values: the library's MovAvg of the Close column (41 values, restricted) under its title.</summary>
+    <Fact>
+    Public Sub FinishWritesTheValuesOfTheLibrary()
+        ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildValues))
+        Dim close As Object(,) = App.Range("E2:E81").Value
+        Dim expected As Double() = New CTAFunctions().MovAvg(Enumerable.Range(1, 80).Select(Function(i) CDbl(close(i, 1))).ToArray(), Settings.MovAvg_L)
+        Dim written As Object(,) = App.Range("H2:H81").Value
+        Assert.Equal(41, expected.Length)
+        For i As Integer = 0 To 40
+            If written(i + 1, 1) Is Nothing OrElse TypeOf written(i + 1, 1) Is String Then
+                Assert.Equal(0.0, expected(i))
+            Else
+                Assert.Equal(expected(i), CDbl(written(i + 1, 1)), 9)
+            End If
+        Next
+        Assert.Equal("MovAvg(" & Settings.MovAvg_L & ")", App.Range("H1").Value)
+    End Sub
+
+    <Fact>
+    Public Sub FinishWritesTheArrayFormula()
+        ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildFormulaArray))
+        Assert.Equal("=donMovAvg(E2:E81," & Settings.MovAvg_L & ",0)", App.Range("H2:H81").FormulaArray)
+    End Sub
+
+    ''' <summary>
+    ''' An empty input is marked on its box, a column of dates is reported with its first cell; the
+    ''' form stays open and nothing is written.
+    ''' </summary>
+    <Fact>
+    Public Sub EmptyOrTextInputIsRefused()
+        Dim errorText As String = Nothing
+        Dim openAfter As New List(Of Boolean)
+        Dim seen As List(Of String) = ClickWizard(
+            Sub(form)
+                CloseInput(form).Text = ""
+                Finish(form, axlEnums.typeBuild.BuildValues)
+                errorText = form.ErrorProvider.GetError(CloseInput(form))
+                openAfter.Add(form.Visible)
+                CloseInput(form).Text = "A2:A81"
+                Finish(form, axlEnums.typeBuild.BuildValues)
+                openAfter.Add(form.Visible)
+            End Sub)
+        Assert.Equal(DraviVanManager.TextEmptyAddres, errorText)
+        Assert.Equal({True, True}, openAfter.ToArray())
+        Assert.Contains(seen, Function(s) s.StartsWith(DraviVanManager.TitleProject & "|" & DraviVanManager.TextErrorDataValue) AndAlso s.EndsWith("A2"))
+        Assert.Null(App.Range("H1").Value)
+        Assert.Null(App.Range("H2").Value)
+    End Sub
+
+    ''' <summary>A lag changed on Finish is saved, and the reopened wizard (same function) shows it.</summary>
+    <Fact>
+    Public Sub ParametersAreSavedAndRestored()
+        ClickWizard(Sub(form)
+                        Lag(form).Value = 9
+                        Finish(form, axlEnums.typeBuild.BuildFormulaArray)
+                    End Sub)
+        Assert.Equal(9, Settings.MovAvg_L)
+        Dim shownLag As Decimal
+        ClickWizard(Sub(form) shownLag = Lag(form).Value, Sub(wizard) wizard.ButtonNext.PerformClick())
+        Assert.Equal(9D, shownLag)
+    End Sub
+End Class
