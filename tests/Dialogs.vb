@@ -33,6 +33,18 @@ Public Class Dialogs
         Next
     End Sub
 
+    ''' <summary>Clicks the add-in's ribbon button; returns the windows it opened.</summary>
+    Public Shared Function Click(ByVal name As String, Optional ByVal onShown As Action(Of Form) = Nothing) As List(Of String)
+        Using shown As New Dialogs With {.OnShown = onShown}
+            CType(Host.Program.FindControl(Host.Program.Ribbon, name), Microsoft.Office.Tools.Ribbon.RibbonButton).PerformClick()
+            Return shown.Seen
+        End Using
+    End Function
+
+    Public Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
+        Return CType(form.Controls.Find(name, True)(0), T)
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Timer.Dispose()
     End Sub

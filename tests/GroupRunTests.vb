@@ -1,5 +1,4 @@
 Imports Microsoft.Office.Interop
-Imports Microsoft.Office.Tools.Ribbon
 Imports TA4Net
 Imports BelriRa
 
@@ -26,18 +25,6 @@ Public Class GroupRunTests
         Settings.Save()
     End Sub
 
-    ''' <summary>Clicks Group Run; every window opened is handed to onForm, then closed.</summary>
-    Private Shared Function ClickGroupRun(ByVal onForm As Action(Of Form)) As List(Of String)
-        Using shown As New Dialogs With {.OnShown = onForm}
-            CType(Host.Program.FindControl(Host.Program.Ribbon, "ButtonRunGroup"), RibbonButton).PerformClick()
-            Return shown.Seen
-        End Using
-    End Function
-
-    Private Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
-        Return CType(form.Controls.Find(name, True)(0), T)
-    End Function
-
     Private Function Series(ByVal column As String) As Double()
         Dim values As Object(,) = App.Range(column & "2:" & column & "81").Value
         Return Enumerable.Range(1, 80).Select(Function(i) CDbl(values(i, 1))).ToArray()
@@ -63,16 +50,16 @@ Public Class GroupRunTests
     Public Sub TickedFunctionsAreWrittenAsValues()
         Dim keys = {axlEnums.keyFunctions.keyAccumulationDistribution, axlEnums.keyFunctions.keyBollingerBand, axlEnums.keyFunctions.keyChange}
         Dim preview As String = Nothing
-        Dim seen As List(Of String) = ClickGroupRun(
+        Dim seen As List(Of String) = Dialogs.Click("ButtonRunGroup",
             Sub(form)
-                Dim list As CheckedListBox = Find(Of CheckedListBox)(form, "CheckedListBoxFunctions")
+                Dim list As CheckedListBox = Dialogs.Find(Of CheckedListBox)(form, "CheckedListBoxFunctions")
                 For Each key In keys
                     list.SetItemChecked(key, True)
                 Next
-                preview = Find(Of TextBox)(form, "TextBoxOutput").Text
-                Find(Of ComboBox)(form, "ComboBoxTypeOutput").SelectedIndex = 1
-                Find(Of ComboBox)(form, "ComboBoxMethod").SelectedIndex = 1
-                Find(Of Button)(form, "ButtonRun").PerformClick()
+                preview = Dialogs.Find(Of TextBox)(form, "TextBoxOutput").Text
+                Dialogs.Find(Of ComboBox)(form, "ComboBoxTypeOutput").SelectedIndex = 1
+                Dialogs.Find(Of ComboBox)(form, "ComboBoxMethod").SelectedIndex = 1
+                Dialogs.Find(Of Button)(form, "ButtonRun").PerformClick()
             End Sub)
         Assert.Equal("GroupRunForm", seen.Single().Split("|"c)(1))
         Assert.Equal("H2:J81", preview)
@@ -98,7 +85,7 @@ Public Class GroupRunTests
     Public Sub SavedChoicesWriteTheFormula()
         Settings.CkeckedAllFunction = StrDup(21, "0") & "1" & StrDup(59, "0")
         Settings.ComboBoxTypeOutputGroup = 0
-        ClickGroupRun(Sub(form) Find(Of Button)(form, "ButtonRun").PerformClick())
+        Dialogs.Click("ButtonRunGroup", Sub(form) Dialogs.Find(Of Button)(form, "ButtonRun").PerformClick())
         Assert.Equal("=donChange(E2:E81," & Settings.Change_L & ",0)", App.Range("H2:H81").FormulaArray)
     End Sub
 
@@ -106,6 +93,6 @@ Public Class GroupRunTests
     <Fact>
     Public Sub MissingVolumeIsRefused()
         App.Range("F1").Value = ""
-        Assert.Equal({"DraviVan|" & DraviVanManager.TextErrorRunGroupFunctions}, ClickGroupRun(Nothing).ToArray())
+        Assert.Equal({"DraviVan|" & DraviVanManager.TextErrorRunGroupFunctions}, Dialogs.Click("ButtonRunGroup").ToArray())
     End Sub
 End Class

@@ -1,4 +1,3 @@
-Imports Microsoft.Office.Tools.Ribbon
 Imports BelriRa
 
 ''' <summary>
@@ -21,22 +20,15 @@ Public Class SettingsTests
 
     ''' <summary>Clicks btnSettings; the settings form is handed to onForm, then closed.</summary>
     Private Shared Sub ClickSettings(ByVal onForm As Action(Of Form))
-        Using shown As New Dialogs With {.OnShown = onForm}
-            CType(Host.Program.FindControl(Host.Program.Ribbon, "btnSettings"), RibbonButton).PerformClick()
-            Assert.Equal({"Settings|SettingsForm"}, shown.Seen)
-        End Using
+        Assert.Equal({"Settings|SettingsForm"}, Dialogs.Click("btnSettings", onForm))
     End Sub
-
-    Private Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
-        Return CType(form.Controls.Find(name, True)(0), T)
-    End Function
 
     <Fact>
     Public Sub SaveStoresHeadersAndDecimals()
         ClickSettings(Sub(form)
-                          Find(Of TextBox)(form, "TextBoxClose").Text = "Last"
-                          Find(Of NumericUpDown)(form, "NumericUpDownPredictionDecimalPlaces").Value = 4
-                          Find(Of Button)(form, "ButtonSave").PerformClick()
+                          Dialogs.Find(Of TextBox)(form, "TextBoxClose").Text = "Last"
+                          Dialogs.Find(Of NumericUpDown)(form, "NumericUpDownPredictionDecimalPlaces").Value = 4
+                          Dialogs.Find(Of Button)(form, "ButtonSave").PerformClick()
                       End Sub)
         Assert.Equal("Last", Settings.HeadersClose)
         Assert.Equal(4, Settings.DownloadDecimalPlaces)
@@ -49,7 +41,7 @@ Public Class SettingsTests
     <Fact>
     Public Sub SavedGroupReachesTheCategoryLists()
         ClickSettings(Sub(form)
-                          Dim grid = Find(Of DataGridView)(form, "DataGridUserGroup")
+                          Dim grid = Dialogs.Find(Of DataGridView)(form, "DataGridUserGroup")
                           grid.CurrentCell = grid.Rows(0).Cells(0)
                           grid.BeginEdit(True)
                           grid.EditingControl.Text = "Mine"
@@ -57,10 +49,10 @@ Public Class SettingsTests
                           grid.EndEdit()
                           grid.CurrentCell = grid.Rows(0).Cells(0)
                           For Each key In {1, 4}
-                              Find(Of ListBox)(form, "ListBoxAllFunctions").SelectedIndex = key
-                              Find(Of Button)(form, "ButtonRight").PerformClick()
+                              Dialogs.Find(Of ListBox)(form, "ListBoxAllFunctions").SelectedIndex = key
+                              Dialogs.Find(Of Button)(form, "ButtonRight").PerformClick()
                           Next
-                          Find(Of Button)(form, "ButtonSave").PerformClick()
+                          Dialogs.Find(Of Button)(form, "ButtonSave").PerformClick()
                       End Sub)
         Dim groups As String() = DraviVanManager.ReturnAllGroips()
         Assert.Contains("Mine", groups)
@@ -73,10 +65,10 @@ Public Class SettingsTests
     Public Sub EmptyHeaderIsRefused()
         Dim stillOpen As Boolean, errorText As String = Nothing
         ClickSettings(Sub(form)
-                          Find(Of TextBox)(form, "TextBoxClose").Text = "Last"
-                          Dim high = Find(Of TextBox)(form, "TextBoxHigh")
+                          Dialogs.Find(Of TextBox)(form, "TextBoxClose").Text = "Last"
+                          Dim high = Dialogs.Find(Of TextBox)(form, "TextBoxHigh")
                           high.Text = ""
-                          Find(Of Button)(form, "ButtonSave").PerformClick()
+                          Dialogs.Find(Of Button)(form, "ButtonSave").PerformClick()
                           stillOpen = form.Visible
                           errorText = CType(form, SettingsForm).ErrorProvider.GetError(high)
                       End Sub)

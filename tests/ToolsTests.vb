@@ -1,4 +1,3 @@
-Imports Microsoft.Office.Tools.Ribbon
 Imports Microsoft.Win32
 
 ''' <summary>
@@ -16,21 +15,13 @@ Public Class ToolsTests
         Registry.CurrentUser.DeleteSubKeyTree("Software\DraviVanPro", False)
     End Sub
 
-    Private Shared Function Click(ByVal name As String, Optional ByVal onShown As Action(Of Form) = Nothing) As List(Of String)
-        Using shown As New Dialogs
-            shown.OnShown = onShown
-            CType(Host.Program.FindControl(Host.Program.Ribbon, name), RibbonButton).PerformClick()
-            Return shown.Seen
-        End Using
-    End Function
-
     Private Shared Sub Fill(ByVal form As Form, ByVal name As String, ByVal text As String)
         form.Controls.Find(name, True)(0).Text = text
     End Sub
 
     <Fact>
     Public Sub RegistrationRefusesEmptyFieldsAndEveryKey()
-        Dim seen As List(Of String) = Click("Registration",
+        Dim seen As List(Of String) = Dialogs.Click("Registration",
             Sub(form)
                 If Not TypeOf form Is RegistrationForm.RegistrationForm Then Return
                 Dim register As Button = form.Controls.Find("buttonRegister", True)(0)
@@ -48,14 +39,14 @@ Public Class ToolsTests
     Public Sub RegisteredShowsTheInformationForm()
         EncryptData.cReg.RegisterForTest("A User", "user@example.org")
         Dim registeredTo As String = Nothing
-        Click("Registration", Sub(form) registeredTo = form.Controls.Find("labelRegisteredTo", True)(0).Text)
+        Dialogs.Click("Registration", Sub(form) registeredTo = form.Controls.Find("labelRegisteredTo", True)(0).Text)
         Assert.Equal(BelriRa.DraviVanManager.TextRegisteredTo & " A User", registeredTo)
     End Sub
 
     <Fact>
     Public Sub NewVersionCheckSavesTheAutomaticChoice()
         BelriRa.My.MySettings.Default.CheckBoxAutomatically = False
-        Dim seen As List(Of String) = Click("btnNewVersion",
+        Dim seen As List(Of String) = Dialogs.Click("btnNewVersion",
             Sub(form) If form.Text = "DraviVanPro" Then form.DialogResult = DialogResult.Yes)
         Assert.Contains("could not be read", seen(0))
         Assert.True(BelriRa.My.MySettings.Default.CheckBoxAutomatically)
@@ -66,8 +57,8 @@ Public Class ToolsTests
     <Fact>
     Public Sub HelpReportsTheMissingFileInTheProductFolder()
         Dim documents As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-        Assert.Equal("DraviVan|File not found :  " & documents & "\DraviVanPro.chm", Click("ButtonHelp").Single())
+        Assert.Equal("DraviVan|File not found :  " & documents & "\DraviVanPro.chm", Dialogs.Click("ButtonHelp").Single())
         Registry.CurrentUser.CreateSubKey("Software\DraviVanPro\DraviVan\AllPrograms").SetValue("MainDir", "/opt/DraviVanPro")
-        Assert.Equal("DraviVan|File not found :  /opt/DraviVanPro\DraviVanPro.chm", Click("ButtonHelp").Single())
+        Assert.Equal("DraviVan|File not found :  /opt/DraviVanPro\DraviVanPro.chm", Dialogs.Click("ButtonHelp").Single())
     End Sub
 End Class
