@@ -89,6 +89,22 @@ Public Class GroupRunTests
         Assert.Equal("=donChange(E2:E81," & Settings.Change_L & ",0)", App.Range("H2:H81").FormulaArray)
     End Sub
 
+    ''' <summary>The leading-zeros box unticked before Run writes 0 in the warm-up rows; the next opening shows it unticked.</summary>
+    <Fact>
+    Public Sub UntickedLeadingZerosBoxWritesZerosAndIsKept()
+        Settings.CkeckedAllFunction = StrDup(21, "0") & "1" & StrDup(59, "0")
+        Settings.ComboBoxTypeOutputGroup = 1
+        Dialogs.Click("ButtonRunGroup", Sub(form)
+                                            Dialogs.Find(Of CheckBox)(form, "CheckBoxNull").Checked = False
+                                            Dialogs.Find(Of Button)(form, "ButtonRun").PerformClick()
+                                        End Sub)
+        Assert.Equal(0.0, App.Range("H2").Value)
+        Host.Program.StartAddIn(Host.Program.OpenCsv("sample.csv"))
+        Dim shown As Boolean = True
+        Dialogs.Click("ButtonRunGroup", Sub(form) shown = Dialogs.Find(Of CheckBox)(form, "CheckBoxNull").Checked)
+        Assert.False(shown)
+    End Sub
+
     ''' <summary>A sheet without a Volume column gets the refusal message, and no form opens.</summary>
     <Fact>
     Public Sub MissingVolumeIsRefused()

@@ -130,6 +130,25 @@ Public Class WizardTests
             End If
         Next
         Assert.Equal("MovAvg(" & Settings.MovAvg_L & ")", App.Range("H1").Value)
+        Assert.Equal("0.00", App.Range("H2:H81").NumberFormat)
+    End Sub
+
+    <Fact>
+    Public Sub NumberFormattingOffLeavesTheFormat()
+        Settings.CheckBoxNumberFormating = False
+        ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildValues))
+        Assert.NotNull(App.Range("H1").Value)
+        Assert.Null(App.Range("H2:H81").NumberFormat)
+    End Sub
+
+    ''' <summary>A saved function index past the end of a shorter list opens the wizard on the first item.</summary>
+    <Fact>
+    Public Sub SavedIndexPastTheListSelectsTheFirstItem()
+        Settings.ListBoxCategory = axlEnums.TypeFunctions.TrendIndicators
+        Settings.SelectedIndexFunction = 40
+        Dim selected As Integer = -1
+        ClickWizard(Nothing, Sub(wizard) selected = wizard.ListBoxFunctions.SelectedIndex)
+        Assert.Equal(0, selected)
     End Sub
 
     <Fact>

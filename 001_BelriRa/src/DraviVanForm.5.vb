@@ -653,7 +653,7 @@ Partial Public Class DraviVanForm
             Ma_ButtonColor.BackColor = ColorDialog1.Color
         End If
     End Sub
-    Private Sub RestartParameters(ByVal sender As Object, ByVal [e] As System.EventArgs)
+    Private Sub RestartParameters(ByVal sender As Object, ByVal [e] As System.EventArgs) Handles btnRestoreDefaultSettings.Click
         SetDefaultParameters()
     End Sub
     ''' <summary>

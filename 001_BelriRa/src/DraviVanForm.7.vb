@@ -33,7 +33,7 @@ Partial Public Class DraviVanForm
         ''' it. Any exception is reported as a missing file, including one raised for a different
         ''' reason.
         ''' </summary>
-        Private Sub OpenDocument_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub OpenDocument_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
             Dim filePath As String = DraviVanManager.PathToFolderAllFiles() & ""
             Try
                 System.Diagnostics.Process.Start(filePath)

@@ -323,8 +323,8 @@ Partial Public Class DraviVanManager
             ' One assignment of the whole array writes every cell in a single call.
             .Value = Output2
 
-            ' The decimal format is applied only to plain values.
-            If TypeFunctionsTA = axlEnums.EnumTypeFunctionsTA.Values Then
+            ' The decimal format is applied only to plain values, when Number formatting is on.
+            If TypeFunctionsTA = axlEnums.EnumTypeFunctionsTA.Values And My.Settings.CheckBoxNumberFormating Then
                 .NumberFormat = FormatNumberCell
             End If
 
@@ -407,7 +407,7 @@ Partial Public Class DraviVanManager
 
             .FormulaArray = FormulaArray
 
-            If TypeFunctionsTA = axlEnums.EnumTypeFunctionsTA.Values Then
+            If TypeFunctionsTA = axlEnums.EnumTypeFunctionsTA.Values And My.Settings.CheckBoxNumberFormating Then
                 .NumberFormat = FormatNumberCell
             End If
 

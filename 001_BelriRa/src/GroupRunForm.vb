@@ -230,6 +230,7 @@ Public Class GroupRunForm
             .ComboBoxOrderGroup = ComboBoxOrder.SelectedIndex
             .ComboBoxTypeMethodGroup = ComboBoxMethod.SelectedIndex
             .CheckBoxFormatConditions = CheckBoxFormatConditions.Checked
+            .CheckBoxNull = CheckBoxNull.Checked
             ' The container string is saved as is. InitialFormManagerForm replaces it with zeros
             ' if its length no longer matches the function list.
             .CkeckedAllFunction = strCkeckedAllFunction
@@ -305,6 +306,7 @@ Public Class GroupRunForm
 
 
             CheckBoxFormatConditions.Checked = .CheckBoxFormatConditions
+            CheckBoxNull.Checked = .CheckBoxNull
             ' The address fields are copied into the read-only text boxes only here. The caller
             ' must set AddressOpen through AddressVolume, and AddressEmptyRange, before the form
             ' is shown.
@@ -631,6 +633,8 @@ Public Class GroupRunForm
 
         ' Определяем порядок сортировки
         _Order = ComboBoxOrder.SelectedIndex
+        ' PrintOutput reads the leading-zeros choice from the settings.
+        My.Settings.CheckBoxNull = CheckBoxNull.Checked
 
         '  назначаем тип расчета метода усреднения 
         If ComboBoxMethod.Enabled = True Then

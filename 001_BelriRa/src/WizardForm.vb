@@ -96,10 +96,11 @@ Public Class WizardForm
     Private Sub InitializeControls()
         Dim q = My.Settings
         ' The functions list is filled only by a category selection, so it may still be empty
-        ' here. Setting SelectedIndex on an empty list would throw.
+        ' here, or shorter than when the index was saved: a saved index past the end selects the
+        ' first item, as LoadListBox does.
         DraviVanManager.LoadListBox(ListBoxCategory, DraviVanManager.ReturnAllGroips(), q.ListBoxCategory)
         If (ListBoxFunctions.Items.Count > 0) Then
-            ListBoxFunctions.SelectedIndex = q.SelectedIndexFunction
+            ListBoxFunctions.SelectedIndex = If(q.SelectedIndexFunction < ListBoxFunctions.Items.Count, q.SelectedIndexFunction, 0)
         End If
         RichTextBoxDescription.Update()
         CheckbuttonOK()
