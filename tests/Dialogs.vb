@@ -41,7 +41,7 @@ Public Class Dialogs
         End Using
     End Function
 
-    Public Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
+    Public Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
         Return CType(form.Controls.Find(name, True)(0), T)
     End Function
 

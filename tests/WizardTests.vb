@@ -27,16 +27,19 @@ Public Class WizardTests
 
     ''' <summary>
     ''' Clicks the wizard's button; step 1 goes to onWizard (by default: MovAvg, Next), step 2 to
-    ''' onStep2; every window is then closed. Asserts belong after the click: an exception in a
-    ''' window's handler would leave it open.
+    ''' onStep2, a range picker's short form to onShortForm; every window is then closed. Asserts
+    ''' belong after the click: an exception in a window's handler would leave it open.
     ''' </summary>
-    Private Shared Function ClickWizard(ByVal onStep2 As Action(Of DraviVanForm), Optional ByVal onWizard As Action(Of WizardForm) = Nothing) As List(Of String)
+    Private Shared Function ClickWizard(ByVal onStep2 As Action(Of DraviVanForm), Optional ByVal onWizard As Action(Of WizardForm) = Nothing,
+                                        Optional ByVal onShortForm As Action(Of Form) = Nothing) As List(Of String)
         Using shown As New Dialogs
             shown.OnShown = Sub(form)
                                 If TypeOf form Is WizardForm Then
                                     If onWizard Is Nothing Then PickMovAvg(form) Else onWizard(form)
                                 ElseIf TypeOf form Is DraviVanForm AndAlso onStep2 IsNot Nothing Then
                                     onStep2(form)
+                                ElseIf TypeOf form Is RefEditControl.ShortForm AndAlso onShortForm IsNot Nothing Then
+                                    onShortForm(form)
                                 End If
                             End Sub
             CType(Host.Program.FindControl(Host.Program.Ribbon, "btnDraviVan"), RibbonButton).PerformClick()
@@ -114,12 +117,10 @@ Public Class WizardTests
         Assert.Equal({"D4:D83", "F4:F83", "E4:E83", "B4:B83", "C4:C83", "G4:G83", "H4:H83"}, found)
     End Sub
 
-    ''' <summary>Values: the library's MovAvg of the Close column (41 values, restricted) under its title.</summary>
-    <Fact>
-    Public Sub FinishWritesTheValuesOfTheLibrary()
-        ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildValues))
-        Dim close As Object(,) = App.Range("E2:E81").Value
-        Dim expected As Double() = New CTAFunctions().MovAvg(Enumerable.Range(1, 80).Select(Function(i) CDbl(close(i, 1))).ToArray(), Settings.MovAvg_L)
+    ''' <summary>Column H holds the library's MovAvg of the input (41 values, restricted).</summary>
+    Private Sub AssertMovAvgOf(ByVal input As String)
+        Dim prices As Object(,) = App.Range(input).Value
+        Dim expected As Double() = New CTAFunctions().MovAvg(Enumerable.Range(1, 80).Select(Function(i) CDbl(prices(i, 1))).ToArray(), Settings.MovAvg_L)
         Dim written As Object(,) = App.Range("H2:H81").Value
         Assert.Equal(41, expected.Length)
         For i As Integer = 0 To 40
@@ -129,8 +130,42 @@ Public Class WizardTests
                 Assert.Equal(expected(i), CDbl(written(i + 1, 1)), 9)
             End If
         Next
+    End Sub
+
+    ''' <summary>Values: the library's MovAvg of the Close column under its title.</summary>
+    <Fact>
+    Public Sub FinishWritesTheValuesOfTheLibrary()
+        ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildValues))
+        AssertMovAvgOf("E2:E81")
         Assert.Equal("MovAvg(" & Settings.MovAvg_L & ")", App.Range("H1").Value)
         Assert.Equal("0.00", App.Range("H2:H81").NumberFormat)
+    End Sub
+
+    ''' <summary>
+    ''' The Close row's picker hides step 2 behind its short form; the range then selected on the
+    ''' sheet comes back to the row on expanding, and Finish computes from it.
+    ''' </summary>
+    <Fact>
+    Public Sub PickerHandsANewRangeBackToStep2()
+        Dim step2 As DraviVanForm = Nothing
+        Dim whilePicking As Object() = Nothing
+        Dim picked As String = Nothing
+        ClickWizard(Sub(form)
+                        step2 = form
+                        Dim picker As RefEditControl.Excel2010RefEdit = form.PanelInputs.Controls.OfType(Of RefEditControl.Excel2010RefEdit)().Single(Function(c) c.Name = "Close")
+                        Dialogs.Find(Of Button)(picker, "btnState").PerformClick()
+                        picked = CloseInput(form).Text & " " & picker.RefEditValue
+                        Finish(form, axlEnums.typeBuild.BuildValues)
+                    End Sub,
+                    onShortForm:=Sub(shortForm)
+                                     Dim address As TextBox = Dialogs.Find(Of TextBox)(shortForm, "txtAddress")
+                                     whilePicking = {step2.Visible, step2.IsDisposed, address.Text}
+                                     App.Range("C2:C81").Select()
+                                     Dialogs.Find(Of Button)(shortForm, "btnState").PerformClick()
+                                 End Sub)
+        Assert.Equal({False, False, "E2:E81"}, whilePicking)
+        Assert.Equal("C2:C81 C2:C81", picked)
+        AssertMovAvgOf("C2:C81")
     End Sub
 
     <Fact>

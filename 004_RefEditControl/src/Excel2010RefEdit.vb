@@ -214,6 +214,9 @@ Public Class Excel2010RefEdit
             frmDyn = ParentForm
         End If
         If frmDyn.Visible Then
+            ' Hiding a modal parent ends its ShowDialog, unless the short form runs modally in
+            ' its place and the parent is shown again before the short form closes.
+            Dim parentModal As Boolean = frmDyn.Modal
             frmDyn.Visible = False
             ' A new short form is created on every toggle into compact mode, and it is linked back
             ' to this control before StartRefEdit runs.
@@ -221,7 +224,14 @@ Public Class Excel2010RefEdit
             ShortFormRefEdit = frmShortForm
             frmShortForm.CurrentRefEditControl = Me
             frmShortForm.StartRefEdit()
-            frmShortForm.Show()
+            ' The short form's box follows the sheet's selection once it has the focus, which a
+            ' modal short form can only take when it is shown.
+            If parentModal Then
+                AddHandler frmShortForm.Shown, Sub() frmShortForm.Excel2010RefEdit1.AddressTextBox.Focus()
+                frmShortForm.ShowDialog()
+            Else
+                frmShortForm.Show()
+            End If
             frmShortForm.Excel2010RefEdit1.AddressTextBox.Focus()
         Else
             frmDyn.Visible = True
