@@ -26,9 +26,13 @@ Public Class Dialogs
             Dim text As FieldInfo = shown.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Seen.Add(shown.Text & "|" & If(text Is Nothing, shown.GetType().Name, text.GetValue(shown)))
             ' Run from the window's own message loop, so that the windows it opens are answered too.
+            ' A failing OnShown still closes the window, so that the test fails instead of waiting.
             shown.BeginInvoke(Sub()
-                                  If OnShown IsNot Nothing Then OnShown(shown)
-                                  shown.Close()
+                                  Try
+                                      If OnShown IsNot Nothing Then OnShown(shown)
+                                  Finally
+                                      shown.Close()
+                                  End Try
                               End Sub)
         Next
     End Sub

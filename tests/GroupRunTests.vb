@@ -105,6 +105,31 @@ Public Class GroupRunTests
         Assert.False(shown)
     End Sub
 
+    ''' <summary>
+    ''' A second run on the same sheet finds the headers past the first run's output, where the
+    ''' sheet's last cell is blank, and writes the same values into the next free columns.
+    ''' </summary>
+    <Fact>
+    Public Sub SecondRunWritesTheSameValuesRightOfTheFirst()
+        Dim seen As New List(Of String)
+        For Each run In {1, 2}
+            Dialogs.Click("ButtonRunGroup",
+                Sub(form)
+                    Dim list As CheckedListBox = Dialogs.Find(Of CheckedListBox)(form, "CheckedListBoxFunctions")
+                    For Each key In {axlEnums.keyFunctions.keyMomentum, axlEnums.keyFunctions.keyMovAvg, axlEnums.keyFunctions.keyRSI}
+                        list.SetItemChecked(key, True)
+                    Next
+                    Dialogs.Find(Of ComboBox)(form, "ComboBoxTypeOutput").SelectedIndex = 1
+                    For Each box In {"TextBoxOpen", "TextBoxVolume", "TextBoxClose", "TextBoxOutput"}
+                        seen.Add(Dialogs.Find(Of TextBox)(form, box).Text)
+                    Next
+                    Dialogs.Find(Of Button)(form, "ButtonRun").PerformClick()
+                End Sub)
+        Next
+        Assert.Equal({"B2:B81", "F2:F81", "E2:E81", "H2:J81", "B2:B81", "F2:F81", "E2:E81", "K2:M81"}, seen)
+        Assert.Equal(App.Range("H1:J81").Value, App.Range("K1:M81").Value)
+    End Sub
+
     ''' <summary>A sheet without a Volume column gets the refusal message, and no form opens.</summary>
     <Fact>
     Public Sub MissingVolumeIsRefused()

@@ -7,10 +7,11 @@ Partial Public Class DraviVanManager
 
     ''' <summary>
     ''' OrtogonallyData scans the sheet from this cell; ShortModuleName finds the last used cell
-    ''' from it, or by the last HeaderDate cell when the last cell is blank or holds MsgNoRange.
+    ''' from it, or by the last cells that HeaderDate (any text) finds when the last cell is blank
+    ''' or holds MsgNoRange.
     ''' </summary>
     Private Const AddrTicker As String = "A1"
-    Private Const HeaderDate As String = "Date"
+    Private Const HeaderDate As String = "*"
     Private Const MsgNoRange As String = "#N/A"
 
     ''' <summary>
@@ -127,8 +128,7 @@ Partial Public Class DraviVanManager
             Else
                 ' When the last cell is blank or holds MsgNoRange, the corner is rebuilt
                 ' instead. Searching backwards from the sheet's last cell, it takes the row of
-                ' the last HeaderDate match by rows and the column of the last match by
-                ' columns.
+                ' the last used cell by rows and the column of the last used cell by columns.
                 If LastCell = String.Empty Or LastCell = MsgNoRange Then
                     Dim indexRow As Integer = .Cells.Find(What:=HeaderDate, After:=.Cells.SpecialCells(NumRow),
                                                           SearchOrder:=EndRowRange, SearchDirection:=EndColRange).Row

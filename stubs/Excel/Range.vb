@@ -113,20 +113,22 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         ' Searches the block's used cells for What (part of the text unless LookAt is xlWhole = 1,
-        ' any case unless MatchCase), starting after After (default: the first cell) by rows
-        ' (SearchOrder 1) or columns (2), forwards (SearchDirection 1) or backwards (2),
-        ' wrapping around. Nothing when no cell matches.
+        ' any case unless MatchCase, * for any text and ? for any one character), starting after
+        ' After (default: the first cell) by rows (SearchOrder 1) or columns (2), forwards
+        ' (SearchDirection 1) or backwards (2), wrapping around. Nothing when no cell matches.
         Public Function Find(What As Object, Optional After As Object = Nothing, Optional LookIn As Object = Nothing, Optional LookAt As Object = Nothing,
                              Optional SearchOrder As Object = Nothing, Optional SearchDirection As Object = Nothing, Optional MatchCase As Object = Nothing) As Range
             Dim byCols = Given(SearchOrder) AndAlso CInt(SearchOrder) = 2, back = Given(SearchDirection) AndAlso CInt(SearchDirection) = 2
-            Dim cmp = If(Given(MatchCase) AndAlso CBool(MatchCase), StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase)
+            Dim options = Text.RegularExpressions.RegexOptions.Singleline Or If(Given(MatchCase) AndAlso CBool(MatchCase), 0, Text.RegularExpressions.RegexOptions.IgnoreCase)
+            Dim pattern = Text.RegularExpressions.Regex.Escape(CStr(What)).Replace("\*", ".*").Replace("\?", ".")
+            If Given(LookAt) AndAlso CInt(LookAt) = 1 Then pattern = "^" & pattern & "$"
             Dim order = Function(r As Long, c As Long) If(byCols, c * 10000000 + r, r * 100000 + c)
             Dim a As Range = If(Given(After), CType(After, Range), Me)
             Dim start = order(a.R1, a.C1), hits As New SortedList(Of Long, Long)
             For Each kv In Sheet.Data
                 Dim r = kv.Key \ 100000, c = kv.Key Mod 100000, t = CStr(kv.Value)
                 If r < R1 Or r > R2 Or c < C1 Or c > C2 Then Continue For
-                If If(Given(LookAt) AndAlso CInt(LookAt) = 1, String.Equals(t, CStr(What), cmp), t.IndexOf(CStr(What), cmp) >= 0) Then hits.Add(order(r, c), kv.Key)
+                If Text.RegularExpressions.Regex.IsMatch(t, pattern, options) Then hits.Add(order(r, c), kv.Key)
             Next
             If hits.Count = 0 Then Return Nothing
             Dim keys = hits.Keys, pick = If(back, keys.LastOrDefault(Function(k) k < start), keys.FirstOrDefault(Function(k) k > start))
