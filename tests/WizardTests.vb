@@ -28,7 +28,7 @@ Public Class WizardTests
     ''' <summary>
     ''' Clicks the wizard's button; step 1 goes to onWizard (by default: MovAvg, Next), step 2 to
     ''' onStep2, a range picker's short form to onShortForm; every window is then closed. Asserts
-    ''' belong after the click: an exception in a window's handler would leave it open.
+    ''' belong after the click: an exception in a window's handler closes it but never reaches the test.
     ''' </summary>
     Private Shared Function ClickWizard(ByVal onStep2 As Action(Of DraviVanForm), Optional ByVal onWizard As Action(Of WizardForm) = Nothing,
                                         Optional ByVal onShortForm As Action(Of Form) = Nothing) As List(Of String)
