@@ -80,13 +80,26 @@ Public Class GroupRunTests
         Assert.Equal(1, Settings.ComboBoxTypeOutputGroup)
     End Sub
 
-    ''' <summary>The saved choices (formulas, Change ticked) come back on opening; Run writes its array formula.</summary>
+    ''' <summary>
+    ''' The saved choices (formulas, Change and ExpMovAvgFactor ticked) come back on opening; Run
+    ''' writes their array formulas, the factor with a decimal point in any culture.
+    ''' </summary>
     <Fact>
     Public Sub SavedChoicesWriteTheFormula()
-        Settings.CkeckedAllFunction = StrDup(21, "0") & "1" & StrDup(59, "0")
+        Dim ticked As Char() = StrDup(81, "0").ToCharArray()
+        ticked(axlEnums.keyFunctions.keyChange) = "1"c
+        ticked(axlEnums.keyFunctions.keyExpMovAvgFactor) = "1"c
+        Settings.CkeckedAllFunction = ticked
         Settings.ComboBoxTypeOutputGroup = 0
-        Dialogs.Click("ButtonRunGroup", Sub(form) Dialogs.Find(Of Button)(form, "ButtonRun").PerformClick())
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dialogs.Click("ButtonRunGroup", Sub(form) Dialogs.Find(Of Button)(form, "ButtonRun").PerformClick())
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Assert.Equal("=donChange(E2:E81," & Settings.Change_L & ",0)", App.Range("H2:H81").FormulaArray)
+        Assert.Equal("=donExpMovAvgFactor(E2:E81,0.15,0)", App.Range("I2:I81").FormulaArray)
     End Sub
 
     ''' <summary>The leading-zeros box unticked before Run writes 0 in the warm-up rows; the next opening shows it unticked.</summary>

@@ -47,5 +47,23 @@ Public Class LanguageTests
         Pick("ru")
         Host.Program.StartAddIn(Host.Program.OpenCsv("sample.csv"))
         Assert.Equal("ru", CultureInfo.CurrentUICulture.Name)
+        ' The saved culture wins over a saved index that points at another item.
+        Dim english As Integer = languages.Items.FindIndex(Function(item) item.Tag.Name = "en")
+        CType(Type.GetType("DraviVanPackage2010.My.MySettings, DraviVanPackage2010").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)("LanguageIndex") = english
+        Host.Program.StartAddIn(Host.Program.OpenCsv("sample.csv"))
+        Assert.Equal("ru", CultureInfo.CurrentUICulture.Name)
+    End Sub
+
+    ''' <summary>A pick puts the prompt in that language into the wizard's and Group Run's description box, also an empty one.</summary>
+    <Fact>
+    Public Sub DescriptionBoxesTakeThePickedLanguage()
+        Using wizard As New BelriRa.WizardForm, group As New BelriRa.GroupRunForm
+            wizard.Show()
+            group.Show()
+            wizard.RichTextBoxDescription.Text = ""
+            Pick("ru")
+            Assert.Equal(BelriRa.ProcessUICult.GetString(38, ""), wizard.RichTextBoxDescription.Text)
+            Assert.Equal(BelriRa.ProcessUICult.GetString(38, ""), group.RichTextBoxDescription.Text)
+        End Using
     End Sub
 End Class

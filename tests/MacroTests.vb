@@ -52,6 +52,7 @@ Public Class MacroTests
     Public Sub SeriesMacrosMatchTheLibrary()
         Dim close As Double() = Series("E2:E81")
         AssertColumn(Ta.RSI(close, 14), Macros.RSI(App.Range("E2:E81"), 14))
+        AssertColumn(Ta.RSI(close, 14), Macros.RSI("Sheet1!E2:E81", 14))
         AssertColumn(Ta.ExpMovAvgDiff(close, 5, 10), Macros.ExpMovAvgDiff(App.Range("E2:E81"), 5, 10))
         AssertColumn(Ta.BollingerBand(close, 10, 2, CTAFunctions.axltaMovingAverageType.axltaMovExponential),
                      Macros.BollingerBand(App.Range("E2:E81"), 10, 2, 2))
@@ -71,6 +72,8 @@ Public Class MacroTests
         Dim expected As Double() = Ta.TypicalPrice(prices)
         Assert.Equal(expected.Length, column.GetLength(0))
         Assert.Equal(expected(40), CDbl(column(40, 0)), 9)
+        ' CCI's default method is the simple average.
+        AssertColumn(Ta.CCI(prices, CTAFunctions.axltaMovingAverageType.axltaMovSimple, 14), Macros.CCI(App.Range("C2:C81"), App.Range("D2:D81"), App.Range("E2:E81")))
     End Sub
 
     <Fact>

@@ -42,16 +42,17 @@ Public Class TA4NetTests
 
     <Fact>
     Public Sub AccumulationDistributionReadsHighLowOpenCloseVolumeRows()
-        ' Rows: 0 high, 1 low, 2 open, 3 close, 4 volume; one column per bar.
-        Dim hlocv(4, 1) As Double
+        ' Rows: 0 high, 1 low, 2 open, 3 close, 4 volume; one column per bar. Bar 1 is flat.
+        Dim hlocv(4, 2) As Double
         hlocv(0, 0) = 10 : hlocv(1, 0) = 6 : hlocv(2, 0) = 999 : hlocv(3, 0) = 9 : hlocv(4, 0) = 100
-        hlocv(0, 1) = 12 : hlocv(1, 1) = 8 : hlocv(2, 1) = 999 : hlocv(3, 1) = 8 : hlocv(4, 1) = 10
+        hlocv(0, 1) = 7 : hlocv(1, 1) = 7 : hlocv(2, 1) = 999 : hlocv(3, 1) = 7 : hlocv(4, 1) = 50
+        hlocv(0, 2) = 12 : hlocv(1, 2) = 8 : hlocv(2, 2) = 999 : hlocv(3, 2) = 8 : hlocv(4, 2) = 10
         Dim ta As New CTAFunctions()
-        ' Close-location value ((C-L)-(H-C))/(H-L) times volume, accumulated.
+        ' Close-location value ((C-L)-(H-C))/(H-L) times volume, accumulated; a flat bar adds nothing.
         Dim first = ((9 - 6) - (10 - 9)) / (10 - 6) * 100
-        Dim second = first + ((8 - 8) - (12 - 8)) / (12 - 8) * 10
-        Assert.Equal(New Double() {first, second}, ta.AccumulationDistribution(hlocv))
-        Assert.Equal(New Double() {(10 + 6 + 9) / 3, (12 + 8 + 8) / 3}, ta.TypicalPrice(hlocv))
+        Dim third = first + ((8 - 8) - (12 - 8)) / (12 - 8) * 10
+        Assert.Equal(New Double() {first, first, third}, ta.AccumulationDistribution(hlocv))
+        Assert.Equal(New Double() {(10 + 6 + 9) / 3, 7, (12 + 8 + 8) / 3}, ta.TypicalPrice(hlocv))
     End Sub
 
     <Fact>

@@ -35,7 +35,7 @@ Public Class WizardTests
         Using shown As New Dialogs
             shown.OnShown = Sub(form)
                                 If TypeOf form Is WizardForm Then
-                                    If onWizard Is Nothing Then PickMovAvg(form) Else onWizard(form)
+                                    If onWizard Is Nothing Then PickTrend(form) Else onWizard(form)
                                 ElseIf TypeOf form Is DraviVanForm AndAlso onStep2 IsNot Nothing Then
                                     onStep2(form)
                                 ElseIf TypeOf form Is RefEditControl.ShortForm AndAlso onShortForm IsNot Nothing Then
@@ -47,9 +47,9 @@ Public Class WizardTests
         End Using
     End Function
 
-    Private Shared Sub PickMovAvg(ByVal wizard As WizardForm)
+    Private Shared Sub PickTrend(ByVal wizard As WizardForm, Optional ByVal name As String = "MovAvg")
         wizard.ListBoxCategory.SelectedIndex = axlEnums.TypeFunctions.TrendIndicators
-        wizard.ListBoxFunctions.SelectedItem = "MovAvg"
+        wizard.ListBoxFunctions.SelectedItem = name
         wizard.ButtonNext.PerformClick()
     End Sub
 
@@ -92,7 +92,7 @@ Public Class WizardTests
                     Sub(wizard)
                         wizard.ListBoxCategory.SelectedIndex = axlEnums.TypeFunctions.TrendIndicators
                         items = wizard.ListBoxFunctions.Items.Cast(Of String)().ToArray()
-                        PickMovAvg(wizard)
+                        PickTrend(wizard)
                     End Sub)
         Assert.Equal(Split("AdvanceDeclineLine AroonDown AroonOscillator AroonUp BillWilliamsProfitunity DEMA ExpMovAvg ExpMovAvgDiff " &
                            "ExpMovAvgFactor ExpMovAvgFactorDiff LinearWeightedMovAvg LinearWeightedMovAvgDiff MACD MovAvg MovAvgDiff " &
@@ -132,13 +132,34 @@ Public Class WizardTests
         Next
     End Sub
 
-    ''' <summary>Values: the library's MovAvg of the Close column under its title.</summary>
+    ''' <summary>
+    ''' Values: the library's MovAvg of the Close column under its title, with a data bar put
+    ''' before the rule already on the output range.
+    ''' </summary>
     <Fact>
     Public Sub FinishWritesTheValuesOfTheLibrary()
-        ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildValues))
+        App.Range("H2:H81").FormatConditions.Add(Excel.XlFormatConditionType.xlCellValue, Excel.XlFormatConditionOperator.xlEqual, "0")
+        Dim seen As List(Of String) = ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildValues))
         AssertMovAvgOf("E2:E81")
         Assert.Equal("MovAvg(" & Settings.MovAvg_L & ")", App.Range("H1").Value)
         Assert.Equal("0.00", App.Range("H2:H81").NumberFormat)
+        Assert.Equal(2, seen.Count)
+        Dim rules As Excel.FormatConditions = App.Range("H2:H81").FormatConditions
+        Assert.True(CType(rules(1), Excel.Databar).ShowValue)
+        Assert.IsType(Of Excel.FormatCondition)(rules(2))
+    End Sub
+
+    ''' <summary>Bill Williams Profitunity: the bars' labels, with a text rule for each label.</summary>
+    <Fact>
+    Public Sub ProfitunityWritesLabelsWithTextRules()
+        Dim seen As List(Of String) = ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildValues),
+                                                  Sub(wizard) PickTrend(wizard, "BillWilliamsProfitunity"))
+        Assert.Equal(2, seen.Count)
+        Dim labels As String() = {DraviVanManager.textBillWilliamsProfitunity_Squat, DraviVanManager.textBillWilliamsProfitunity_Green,
+                                  DraviVanManager.textBillWilliamsProfitunity_Fake, DraviVanManager.textBillWilliamsProfitunity_Fade}
+        Dim rules As Excel.FormatConditions = App.Range("H2:H81").FormatConditions
+        Assert.Equal(labels, Enumerable.Range(1, rules.Count).Select(Function(i) CType(rules(i), Excel.FormatCondition).Text))
+        Assert.Contains(App.Range("H3").Value, labels)
     End Sub
 
     ''' <summary>
@@ -186,15 +207,26 @@ Public Class WizardTests
         Assert.Equal(0, selected)
     End Sub
 
+    ''' <summary>The array formula under its title; a fractional factor is written with a decimal point in any culture.</summary>
     <Fact>
     Public Sub FinishWritesTheArrayFormula()
         ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildFormulaArray))
         Assert.Equal("=donMovAvg(E2:E81," & Settings.MovAvg_L & ",0)", App.Range("H2:H81").FormulaArray)
+        Assert.Equal("MovAvg(" & Settings.MovAvg_L & ")", App.Range("H1").Value)
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildFormulaArray), Sub(wizard) PickTrend(wizard, "ExpMovAvgFactor"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal("=donExpMovAvgFactor(E2:E81,0.15,0)", App.Range("I2:I81").FormulaArray)
     End Sub
 
     ''' <summary>
-    ''' An empty input is marked on its box, a column of dates is reported with its first cell; the
-    ''' form stays open and nothing is written.
+    ''' An empty input is marked on its box, a column of dates is reported with its first cell, a
+    ''' column with an error value (#DIV/0!, an Integer code) with that cell; the form stays open
+    ''' and nothing is written.
     ''' </summary>
     <Fact>
     Public Sub EmptyOrTextInputIsRefused()
@@ -209,10 +241,15 @@ Public Class WizardTests
                 CloseInput(form).Text = "A2:A81"
                 Finish(form, axlEnums.typeBuild.BuildValues)
                 openAfter.Add(form.Visible)
+                App.Range("E10").Value = -2146826281
+                CloseInput(form).Text = "E2:E81"
+                Finish(form, axlEnums.typeBuild.BuildValues)
+                openAfter.Add(form.Visible)
             End Sub)
         Assert.Equal(DraviVanManager.TextEmptyAddres, errorText)
-        Assert.Equal({True, True}, openAfter.ToArray())
+        Assert.Equal({True, True, True}, openAfter.ToArray())
         Assert.Contains(seen, Function(s) s.StartsWith(DraviVanManager.TitleProject & "|" & DraviVanManager.TextErrorDataValue) AndAlso s.EndsWith("A2"))
+        Assert.Contains(seen, Function(s) s.StartsWith(DraviVanManager.TitleProject & "|" & DraviVanManager.TextErrorDataValue) AndAlso s.EndsWith("E10"))
         Assert.Null(App.Range("H1").Value)
         Assert.Null(App.Range("H2").Value)
     End Sub

@@ -16,6 +16,7 @@ Partial Public Class DraviVanForm
     Private eb() As ComboBox  'Массив комбобоксов
     Private eh(3) As selBorders 'Массив обрамлений выделяемой области
     Private ei As String 'Последний обрамленный диапазон
+    Private eiSheet As Object 'Лист, на котором он обрамлен
     Private et As String 'Адрес выходного диапазона в форме
 #End Region
 
@@ -485,9 +486,10 @@ Partial Public Class DraviVanForm
                     .ColorIndex = 3
                 End With
             End With
-            ' The range is recorded only after every edge has been set. An exception skips this
-            ' line and is swallowed without a message.
+            ' The range and its sheet are recorded only after every edge has been set. An
+            ' exception skips these lines and is swallowed without a message.
             ei = rangeStr
+            eiSheet = MyExcelProperties.MyExcel.ActiveSheet
         Catch exc As Exception
         End Try
     End Sub
@@ -497,7 +499,7 @@ Partial Public Class DraviVanForm
         Try
             ' Nothing to restore when no range is currently outlined.
             If ei IsNot Nothing Then
-                iRange = MyExcelProperties.MyExcel.ActiveSheet.Range(ei)
+                iRange = eiSheet.Range(ei)
                 With iRange
                     With CType(.Borders(Excel.XlBordersIndex.xlEdgeLeft), Excel.Border)
                         .LineStyle = eh(0).LineStyle

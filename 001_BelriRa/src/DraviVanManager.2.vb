@@ -177,8 +177,8 @@ ExitError:
                             ' Blank cells inside a multi-cell range are allowed.
                             Continue For
                         Else
-                            'check value of cell
-                            If Not IsNumeric(CheckData(rij, kol)) Then
+                            'check value of cell; an error value (#N/A, #DIV/0!) comes as an Integer code
+                            If Not IsNumeric(CheckData(rij, kol)) OrElse TypeOf CheckData(rij, kol) Is Integer Then
                                 ' Only the first non-numeric cell is recorded, and checking
                                 ' stops there.
                                 ErrorNotNumerickAddress = xlRange.Cells(rij, kol).Address(False, False)
@@ -188,7 +188,7 @@ ExitError:
                     Next
                 Next
                 CheckNumericData = True
-            ElseIf Not IsNumeric(CheckData) Then
+            ElseIf Not IsNumeric(CheckData) OrElse TypeOf CheckData Is Integer Then
                 ' For a single cell, the whole input address is reported.
                 ErrorNotNumerickAddress = InputRange
                 Exit Function
@@ -245,11 +245,8 @@ ExitError:
         On Error GoTo ConvertIaddressExit
         ' -4150 is xlR1C1. In A1 style the input is returned untouched.
         If app.ReferenceStyle = -4150 Then
+            ' A sheet prefix is kept, so SplitRangeReference reports and resolves the sheet named.
             ConvertR1C1toA1 = app.ConvertFormula(Formula:=iAddress, FromReferenceStyle:=XlReferenceStyle.xlR1C1, ToReferenceStyle:=XlReferenceStyle.xlA1)
-            Dim AddrPos As Integer = InStr(1, ConvertR1C1toA1, "!", vbTextCompare)
-            ' The sheet prefix is removed after conversion. As a result, SplitRangeReference
-            ' finds no "!" for R1C1 input and reports the active sheet.
-            If AddrPos > 0 Then ConvertR1C1toA1 = Mid(ConvertR1C1toA1, AddrPos + 1)
         End If
 ' The error path also lands here, returning the unconverted input set at the start.
 ConvertIaddressExit:

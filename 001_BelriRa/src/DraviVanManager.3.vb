@@ -417,15 +417,7 @@ Partial Public Class DraviVanManager
         If FreeVersionExpired() Then Return Nothing
 
         Try
-            ' A simple moving average type is never handed to the library. Exit Try jumps past the
-            ' call, so Val stays Nothing and no message box appears. The default is EMA, so only
-            ' an explicit SMA argument takes this path, and the caller sees the same Nothing as
-            ' for an unregistered product.
-            If MovingAvaregeType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple Then
-                Exit Try
-            End If
-            ' Reached for every type except SMA. The type goes before Lag here, the same order as
-            ' the wrapper's own parameters.
+            ' The type goes before Lag here, the same order as the wrapper's own parameters.
             Val = mTA4Net.CCI(HLOCV, MovingAvaregeType, CLng(Lag))
 
         Catch ex As Exception

@@ -305,14 +305,14 @@ Partial Public Class DraviVanManager
                 .Value = Title
                 Select Case TabStyle
                     Case DraviVanManager.IndexTableStil.IndexTableStillBlue
-                        .Interior.Color = 23
-                        .Font.Color = 2
+                        .Interior.ColorIndex = 23
+                        .Font.ColorIndex = 2
                     Case DraviVanManager.IndexTableStil.IndexTableStillGreen
-                        .Interior.Color = 50
-                        .Font.Color = 2
+                        .Interior.ColorIndex = 50
+                        .Font.ColorIndex = 2
                     Case DraviVanManager.IndexTableStil.IndexTableStillYellow
-                        .Interior.Color = 16
-                        .Font.Color = 2
+                        .Interior.ColorIndex = 16
+                        .Font.ColorIndex = 2
                 End Select
             End With
 
@@ -381,18 +381,18 @@ Partial Public Class DraviVanManager
 
                     Case DraviVanManager.IndexTableStil.IndexTableStillBlue
 
-                        .Interior.Color = 23
-                        .Font.Color = 2
+                        .Interior.ColorIndex = 23
+                        .Font.ColorIndex = 2
 
                     Case DraviVanManager.IndexTableStil.IndexTableStillGreen
 
-                        .Interior.Color = 50
-                        .Font.Color = 2
+                        .Interior.ColorIndex = 50
+                        .Font.ColorIndex = 2
 
                     Case DraviVanManager.IndexTableStil.IndexTableStillYellow
 
-                        .Interior.Color = 16
-                        .Font.Color = 2
+                        .Interior.ColorIndex = 16
+                        .Font.ColorIndex = 2
 
                 End Select
 
@@ -450,7 +450,7 @@ Partial Public Class DraviVanManager
                 ' Otherwise older rules would keep the low indexes and receive these colours.
                 .FormatConditions.Delete()
 
-                .FormatConditions.Add(Excel.XlFormatConditionType.xlExpression, , , , DraviVanManager.textBillWilliamsProfitunity_Squat, Excel.XlContainsOperator.xlContains)
+                .FormatConditions.Add(Excel.XlFormatConditionType.xlTextString, , , , DraviVanManager.textBillWilliamsProfitunity_Squat, Excel.XlContainsOperator.xlContains)
 
                 With .FormatConditions(1).Interior
                     .ColorIndex = Excel.Constants.xlAutomatic
@@ -458,7 +458,7 @@ Partial Public Class DraviVanManager
                     .TintAndShade = 0
                 End With
 
-                .FormatConditions.Add(Excel.XlFormatConditionType.xlExpression, , , , DraviVanManager.textBillWilliamsProfitunity_Green, Excel.XlContainsOperator.xlContains)
+                .FormatConditions.Add(Excel.XlFormatConditionType.xlTextString, , , , DraviVanManager.textBillWilliamsProfitunity_Green, Excel.XlContainsOperator.xlContains)
 
                 With .FormatConditions(2).Interior
                     .ColorIndex = Excel.Constants.xlAutomatic
@@ -467,7 +467,7 @@ Partial Public Class DraviVanManager
                 End With
 
 
-                .FormatConditions.Add(Excel.XlFormatConditionType.xlExpression, , , , DraviVanManager.textBillWilliamsProfitunity_Fake, Excel.XlContainsOperator.xlContains)
+                .FormatConditions.Add(Excel.XlFormatConditionType.xlTextString, , , , DraviVanManager.textBillWilliamsProfitunity_Fake, Excel.XlContainsOperator.xlContains)
 
                 With .FormatConditions(3).Interior
                     .ColorIndex = Excel.Constants.xlAutomatic
@@ -476,7 +476,7 @@ Partial Public Class DraviVanManager
                 End With
 
 
-                .FormatConditions.Add(Excel.XlFormatConditionType.xlExpression, , , , DraviVanManager.textBillWilliamsProfitunity_Fade, Excel.XlContainsOperator.xlContains)
+                .FormatConditions.Add(Excel.XlFormatConditionType.xlTextString, , , , DraviVanManager.textBillWilliamsProfitunity_Fade, Excel.XlContainsOperator.xlContains)
 
                 With .FormatConditions(4).Interior
                     .ColorIndex = Excel.Constants.xlAutomatic

@@ -29,11 +29,12 @@ Partial Public Class DraviVanManager
             With Rng
 
                 i = 1
-                ' Add a rule.
+                ' Add a rule. It comes last, after any rule already on the range.
                 .FormatConditions.AddDatabar()
-                .FormatConditions(i).ShowValue = True
-                ' First priority makes this rule evaluated before any rule already on the range.
-                .FormatConditions(i).SetFirstPriority()
+                .FormatConditions(.FormatConditions.Count).ShowValue = True
+                ' First priority makes this rule evaluated before any rule already on the range,
+                ' and puts it at index i = 1 for the settings below.
+                .FormatConditions(.FormatConditions.Count).SetFirstPriority()
                 ' Set the minimum and maximum points.
                 With .FormatConditions(i)
                     ' Scaling to the lowest and highest values makes bar lengths relative to the
@@ -207,6 +208,7 @@ Partial Public Class DraviVanManager
         If (regKey IsNot Nothing) Then
 
             Dim Path As String = CStr(regKey.GetValue("MainDir"))
+            regKey.Close()
             ' IsNullOrEmpty covers both an absent value and an empty string.
             If (Not String.IsNullOrEmpty(Path)) Then
                 strPathToFolderAllFiles = Path
@@ -235,7 +237,7 @@ Partial Public Class DraviVanManager
             ' and cannot write back.
             indx = LBound(Mas)
             For Each objValue In Mas
-                If objValue.ToString = "NaN" Then
+                If Double.IsNaN(objValue) Then
                     Mas(indx) = 0
                 End If
                 indx = indx + 1

@@ -29,7 +29,7 @@ Partial Public Class DraviVanManager
         ' full array.
         Dim ListCount As Integer = 0 'temporary variable
 
-        ' ListObject is late bound, so AddItem, SetItemChecked and SelectedIndex are resolved at
+        ' ListObject is late bound, so Items.Add, SetItemChecked and SelectedIndex are resolved at
         ' run time on whatever control is passed.
         With ListObject.Items
             .Clear()

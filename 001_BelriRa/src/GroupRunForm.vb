@@ -259,7 +259,7 @@ Public Class GroupRunForm
         LabelMethod.Text = GetTextMultilanguage(48, "")
         LabelOrder.Text = GetTextMultilanguage(58, "")
         LabelTypeOutput.Text = GetTextMultilanguage(59, "")
-        RichTextBoxDescription.Lines(0) = GetTextMultilanguage(38, "")
+        RichTextBoxDescription.Text = GetTextMultilanguage(38, "")
         TabPage1.Text = GetTextMultilanguage(45, "")
         TabPage2.Text = GetTextMultilanguage(61, "")
     End Sub
@@ -1132,12 +1132,12 @@ Public Class GroupRunForm
                                    L3.ToString & "')"
 
                     Case axlEnums.keyFunctions.keyExpMovAvgFactor
-                        ' The factor settings are converted with CDbl. CStr then writes them in
-                        ' the current culture's number format.
+                        ' The factor settings are converted with CDbl, and written with a decimal
+                        ' point whatever the culture, as the formula needs.
                         KF1 = CDbl(.ExpMovAvgFactor_F)
                         Formula = "" & _
                                   _AddressClose & AdressSeparator & _
-                                  CStr(KF1) & AdressSeparator & _
+                                  KF1.ToString(Globalization.CultureInfo.InvariantCulture) & AdressSeparator & _
                                   CStr(Order) & "')"
                         _Comment = _Function & Prequel & KF1.ToString & "')"
 
@@ -1146,8 +1146,8 @@ Public Class GroupRunForm
                         KF2 = CDbl(.ExpMovAvgFactorDiff_F2)
                         Formula = "" & _
                                   _AddressClose & AdressSeparator & _
-                                  CStr(KF1) & AdressSeparator & _
-                                  CStr(KF2) & AdressSeparator & _
+                                  KF1.ToString(Globalization.CultureInfo.InvariantCulture) & AdressSeparator & _
+                                  KF2.ToString(Globalization.CultureInfo.InvariantCulture) & AdressSeparator & _
                                   CStr(Order) & "')"
                         _Comment = _Function & Prequel & KF1.ToString & AdressSeparator & _
                                    KF2.ToString & "')"
@@ -1612,7 +1612,7 @@ Public Class GroupRunForm
 
                         iKeyCategories = axlEnums.EnumTypeFunctionsTA.Alert
 
-                        _Comment = _Function & Prequel & L1.ToString & "" & _
+                        _Comment = _Function & Prequel & L1.ToString & AdressSeparator & _
                                    L_Bound_Min.ToString & AdressSeparator & _
                                    L_Bound_Max.ToString & "')"
 
@@ -1642,7 +1642,7 @@ Public Class GroupRunForm
                                   CStr(L_Bound_Max) & "')"
                         iKeyCategories = axlEnums.EnumTypeFunctionsTA.Alert
 
-                        _Comment = _Function & Prequel & L1.ToString & "" & _
+                        _Comment = _Function & Prequel & L1.ToString & AdressSeparator & _
                                    L_Bound_Min.ToString & AdressSeparator & _
                                    L_Bound_Max.ToString & "')"
 
@@ -2697,6 +2697,8 @@ Public Class GroupRunForm
 
                 Case axlEnums.keyFunctions.keyWilderRSIAlert
                     FunctionMethodTA = ServiceFunctions.CountMinLagNull(Method, .WilderRSI_L, 0)
+                    UB2 = .WilderRSI_Max_Alert
+                    LB2 = .WilderRSI_Min_Alert
 
                 Case axlEnums.keyFunctions.keyWilliamsRAlert
                     FunctionMethodTA = ServiceFunctions.CountMinLagNull(Method, .WilliamsR_L, 0)

@@ -170,13 +170,13 @@ Public Class SettingsForm
         TabPage1.Text = ml(17, "Groups")
         TabPage2.Text = ml(20, "Headers")
         TabPage3.Text = ml(35, "Predictions")
-        TextBoxAdjClose.Lines(0) = ml(28, "Adj-Close")
-        TextBoxClose.Lines(0) = ml(31, "Close")
-        TextBoxHigh.Lines(0) = ml(33, "High")
-        TextBoxLow.Lines(0) = ml(32, "Low")
-        TextBoxOpen.Lines(0) = ml(34, "Open")
-        TextBoxOpenInt.Lines(0) = ml(30, "Open-Int")
-        TextBoxVolume.Lines(0) = ml(29, "Volume")
+        TextBoxAdjClose.Text = ml(28, "Adj-Close")
+        TextBoxClose.Text = ml(31, "Close")
+        TextBoxHigh.Text = ml(33, "High")
+        TextBoxLow.Text = ml(32, "Low")
+        TextBoxOpen.Text = ml(34, "Open")
+        TextBoxOpenInt.Text = ml(30, "Open-Int")
+        TextBoxVolume.Text = ml(29, "Volume")
     End Sub 'ml_UpdateControls
 
 #End Region
@@ -479,7 +479,8 @@ Public Class SettingsForm
 
                 ' Add Array Function to VariableStructureGroup
                 S = DataGridUserGroup.CurrentCell.RowIndex
-                VariableStructureGroup(S).DataGridCurrentFunctionList.Remove(CurrentFunction)
+                ' As in AddFunctionsToGroup, only a row with a slot holds its names there.
+                If VariableStructureGroup IsNot Nothing AndAlso S <= UBound(VariableStructureGroup) Then VariableStructureGroup(S).DataGridCurrentFunctionList?.Remove(CurrentFunction)
 
                 ' Verify Records
                 If .Items.Count = 0 Then
@@ -646,8 +647,8 @@ Public Class SettingsForm
 
     ''' <summary>
     ''' Drops slots whose name is Nothing and packs the rest, so slots match grid rows again after a
-    ''' deletion. For example {A, Nothing, B} becomes {A, B}. If every name is Nothing the array is
-    ''' left as it is.
+    ''' deletion. For example {A, Nothing, B} becomes {A, B}. If every name is Nothing no group is
+    ''' left, and the array becomes Nothing.
     ''' </summary>
     Private Sub SettingsForm_CleanArray()
         If VariableStructureGroup IsNot Nothing Then
@@ -668,6 +669,8 @@ Public Class SettingsForm
                     End If
                 Next
                 VariableStructureGroup = NewStructureGroup
+            Else
+                VariableStructureGroup = Nothing
             End If
         End If
         SwitchControlFunctionGroup()
@@ -689,7 +692,7 @@ Public Class SettingsForm
         SwitchControlFunctionGroup()
     End Sub
 
-    Private Sub DataGridUserGroup_UserDeletedRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles DataGridUserGroup.UserDeletedRow
+    Private Sub DataGridUserGroup_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DataGridUserGroup.UserDeletingRow
         ' Definition Variables
         Dim CurrentInteger As Integer
         Dim CurrentArrayList As List(Of Integer)
@@ -700,7 +703,8 @@ Public Class SettingsForm
         With CurrentDataGridView
             ' Select Caso Verify Object
             If .SelectedRows.Count > 0 Then
-                For Each CurrentDataGridViewRow In CurrentDataGridView.SelectedRows
+                ' Runs once for each row the Delete key removes, while the row is still in the grid.
+                For Each CurrentDataGridViewRow In {e.Row}
                     ' Initialize Variables
                     CurrentInteger = .Item(0, CurrentDataGridViewRow.Index).RowIndex
 

@@ -66,7 +66,7 @@ Public Class WizardForm
         LabelDescription.Text = GetTextItem(40, "Function :")
         LabelFunction.Text = GetTextItem(39, "This wizard can help you to find excel formulas")
 
-        RichTextBoxDescription.Lines(0) = GetTextItem(38, "Please choose which category of function you are searching :")
+        RichTextBoxDescription.Text = GetTextItem(38, "Please choose which category of function you are searching :")
     End Sub
 
     Private Sub WizardForm_Dispose(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed

@@ -89,7 +89,6 @@ Public Class DraviVanPackageRibbon
         directories.AddRange(IO.Directory.GetDirectories(startpath, "??"))
         directories.AddRange(IO.Directory.GetDirectories(startpath, "??-??*"))
 
-        Dim langindex As Integer = 0
         Dim iter As Integer = 0
         For Each directory As String In directories
             Try
@@ -112,14 +111,12 @@ Public Class DraviVanPackageRibbon
                     Else
                         currentmatch = EnumCultureMatch.Language
                     End If
+                End If
 
-                    'aktuelle culture ist spezifischer als die, die davor gefunden wurde 
-                    If (currentmatch > culturematch) Then
-                        culturematch = currentmatch
-                        _selectedLanguageIndex = langindex
-                    End If
-                    langindex = langindex + 1
-
+                'aktuelle culture ist spezifischer als die, die davor gefunden wurde
+                If (currentmatch > culturematch) Then
+                    culturematch = currentmatch
+                    _selectedLanguageIndex = iter
                 End If
 
                 iter = iter + 1
@@ -128,9 +125,9 @@ Public Class DraviVanPackageRibbon
             End Try
         Next
 
-        ' The selection is restored from the saved index, so that index and the saved culture must
-        ' always be written together.
-        cboxLanguage.SelectedItemIndex = My.Settings.LanguageIndex
+        ' The selection is the item that best matches the saved culture (the first item if none
+        ' does).
+        cboxLanguage.SelectedItemIndex = _selectedLanguageIndex
         LanguageManager.ChangeInterfaceLangugae(cboxLanguage.SelectedItem.Tag)
         ' The drop-down stays hidden until the Language button shows it.
         cboxLanguage.Visible = False

@@ -895,7 +895,7 @@ Public Class CTAFunctions
             Result(Lag - 1) = 0
         End If
 
-        If Lag < RSIInBound Then
+        If Lag <= RSIInBound Then
 
             If RSIIn(Lag) > RSIIn(Lag - 1) Then
                 Buff1 = Buff1 + RSIIn(Lag) - RSIIn(Lag - 1)
@@ -1054,12 +1054,12 @@ Public Class CTAFunctions
             If HLOCV(intHigh, ItemIndex) <> HLOCV(intLow, ItemIndex) Then
                 ' Close-location value is ((C−L) − (H−C)) / (H−L), from −1 at the low to +1 at the
                 ' high. Example: H 10, L 6, C 9 gives (3 − 1)/4 = 0.5, then times volume. Bars
-                ' with H = L do not reach this division.
+                ' with H = L do not reach this division; they carry the running total.
                 dblAccum = dblPrevAccum + ((HLOCV(intClose, ItemIndex) - HLOCV(intLow, ItemIndex) - (HLOCV(intHigh, ItemIndex) - HLOCV(intClose, ItemIndex))) / (HLOCV(intHigh, ItemIndex) - HLOCV(intLow, ItemIndex))) * HLOCV(intVolume, ItemIndex)
                 dblPrevAccum = dblAccum
             Else
                 dblPrevAccum = dblAccum
-                dblAccum = 0
+                dblAccum = dblPrevAccum
             End If
             Result(ItemIndex) = dblAccum
         Next

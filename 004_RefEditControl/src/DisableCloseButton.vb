@@ -37,8 +37,9 @@ Public Class DisableCloseButton
         ' function. The message is written into the 999-character buffer.
         Call FormatMessage(FORMAT_MESSAGE_FROM_SYSTEM, 0, [error], 0, FromattedMessage, 999, 0)
         FromattedMessage = Replace(Replace(FromattedMessage, Chr(13), String.Empty), Chr(10), String.Empty)
-        ' Line breaks are removed, and the text is cut at the first NUL written by the API.
-        Return FromattedMessage.Substring(0, FromattedMessage.IndexOf(Chr(0)))
+        ' Line breaks are removed, and the text is cut at the first NUL written by the API. When
+        ' the call writes nothing, only the padding is left, and it is trimmed away.
+        Return Split(FromattedMessage, Chr(0))(0).TrimEnd()
     End Function
     Private Declare Function FormatMessage Lib "kernel32" Alias "FormatMessageA" (ByVal dwFlags As Integer, ByRef lpSource As Object, ByVal dwMessageId As Integer, ByVal dwLanguageId As Integer, ByVal lpBuffer As String, ByVal nSize As Integer, ByRef Arguments As Integer) As Integer
 End Class

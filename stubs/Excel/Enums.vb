@@ -37,6 +37,7 @@ Namespace Microsoft.Office.Interop.Excel
     Public Enum XlFormatConditionType
         xlCellValue = 1
         xlExpression = 2
+        xlTextString = 9
     End Enum
 
     Public Enum XlFormatConditionOperator

@@ -71,6 +71,8 @@ Namespace Microsoft.Office.Interop.Excel
         ' Parameters in Excel's order, since callers pass them by position.
         Public Function Add([Type] As XlFormatConditionType, Optional [Operator] As Object = Nothing, Optional Formula1 As Object = Nothing,
                             Optional Formula2 As Object = Nothing, Optional [String] As Object = Nothing, Optional TextOperator As Object = Nothing) As Object
+            ' As Excel, an expression rule needs its formula.
+            If [Type] = XlFormatConditionType.xlExpression AndAlso Not Given(Formula1) Then Throw New ArgumentException("Formula1 is required")
             Dim f As New FormatCondition With {.Type = [Type], .Operator = [Operator], .Formula1 = Formula1, .Formula2 = Formula2, .Text = [String], .TextOperator = TextOperator}
             Items.Add(f)
             Return f
