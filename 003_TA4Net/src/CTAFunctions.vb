@@ -1059,7 +1059,6 @@ Public Class CTAFunctions
                 dblPrevAccum = dblAccum
             Else
                 dblPrevAccum = dblAccum
-                dblAccum = dblPrevAccum
             End If
             Result(ItemIndex) = dblAccum
         Next
