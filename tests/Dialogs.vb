@@ -45,6 +45,17 @@ Public Class Dialogs
         End Using
     End Function
 
+    ''' <summary>Runs action with the thread's culture (number formats) set to culture, then sets it back.</summary>
+    Public Shared Sub InCulture(ByVal culture As String, ByVal action As Action)
+        Dim saved As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(culture)
+        Try
+            action()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+    End Sub
+
     Public Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
         Return CType(form.Controls.Find(name, True)(0), T)
     End Function

@@ -91,13 +91,7 @@ Public Class GroupRunTests
         ticked(axlEnums.keyFunctions.keyExpMovAvgFactor) = "1"c
         Settings.CkeckedAllFunction = ticked
         Settings.ComboBoxTypeOutputGroup = 0
-        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        Try
-            Dialogs.Click("ButtonRunGroup", Sub(form) Dialogs.Find(Of Button)(form, "ButtonRun").PerformClick())
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = culture
-        End Try
+        Dialogs.InCulture("de-DE", Sub() Dialogs.Click("ButtonRunGroup", Sub(form) Dialogs.Find(Of Button)(form, "ButtonRun").PerformClick()))
         Assert.Equal("=donChange(E2:E81," & Settings.Change_L & ",0)", App.Range("H2:H81").FormulaArray)
         Assert.Equal("=donExpMovAvgFactor(E2:E81,0.15,0)", App.Range("I2:I81").FormulaArray)
     End Sub

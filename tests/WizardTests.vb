@@ -213,13 +213,7 @@ Public Class WizardTests
         ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildFormulaArray))
         Assert.Equal("=donMovAvg(E2:E81," & Settings.MovAvg_L & ",0)", App.Range("H2:H81").FormulaArray)
         Assert.Equal("MovAvg(" & Settings.MovAvg_L & ")", App.Range("H1").Value)
-        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        Try
-            ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildFormulaArray), Sub(wizard) PickTrend(wizard, "ExpMovAvgFactor"))
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = culture
-        End Try
+        Dialogs.InCulture("de-DE", Sub() ClickWizard(Sub(form) Finish(form, axlEnums.typeBuild.BuildFormulaArray), Sub(wizard) PickTrend(wizard, "ExpMovAvgFactor")))
         Assert.Equal("=donExpMovAvgFactor(E2:E81,0.15,0)", App.Range("I2:I81").FormulaArray)
     End Sub
 
