@@ -2300,7 +2300,7 @@ Public Class CTAFunctions
         Dim SDIndex1 As Long
         Dim SDIndex2 As Long
         Dim Result() As Double
-        Dim a1 As Double
+        Dim BuffVariance As Double
         Dim SDInBound As Long
 
         SDInBound = UBound(SDIn)
@@ -2326,13 +2326,13 @@ Public Class CTAFunctions
         For SDIndex1 = Lag - 1 To SDInBound
             SumBuff = SumBuff + SDIn(SDIndex1)
             Mean = SumBuff / Lag
-            a1 = 0
+            BuffVariance = 0
             For SDIndex2 = SDIndex1 - Lag + 1 To SDIndex1
                 ' Example with 2, 4, 6: the mean is 4, the variance (4+0+4)/3 ≈ 2.667, and the
                 ' result ≈ 1.633.
-                a1 = a1 + ((SDIn(SDIndex2) - Mean) ^ 2) / Lag
+                BuffVariance = BuffVariance + ((SDIn(SDIndex2) - Mean) ^ 2) / Lag
             Next SDIndex2
-            Result(SDIndex1) = Math.Sqrt(a1)
+            Result(SDIndex1) = Math.Sqrt(BuffVariance)
             SumBuff = SumBuff - SDIn(SDIndex1 - Lag + 1)
         Next SDIndex1
 
