@@ -3129,9 +3129,9 @@ Public Class CTAFunctions
         '--------------------
 
         Dim Index As Long
-        Dim iMax As Long
-        Dim iMaxAgo As Long
-        Dim MaxCompound As Double
+        Dim BarsSinceMax As Long
+        Dim WindowIndex As Long
+        Dim MaxValue As Double
         Dim Result() As Double
         Dim AUInBounds As Long
 
@@ -3154,19 +3154,19 @@ Public Class CTAFunctions
         Next Index
 
         For Index = Lag To AUInBounds
-            MaxCompound = AUIn(Index - Lag)
-            iMax = Lag
-            For iMaxAgo = Index - Lag + 1 To Index
+            MaxValue = AUIn(Index - Lag)
+            BarsSinceMax = Lag
+            For WindowIndex = Index - Lag + 1 To Index
                 ' With >=, the most recent of several equal highs wins, so a high repeated on the
                 ' current bar gives 100.
-                If AUIn(iMaxAgo) >= MaxCompound Then
-                    MaxCompound = AUIn(iMaxAgo)
-                    iMax = Index - iMaxAgo
+                If AUIn(WindowIndex) >= MaxValue Then
+                    MaxValue = AUIn(WindowIndex)
+                    BarsSinceMax = Index - WindowIndex
                 End If
-            Next iMaxAgo
+            Next WindowIndex
             ' Example with Lag 14: a high 7 bars ago gives 100·7/14 = 50. A high at the oldest
             ' value in the window gives 0.
-            Result(Index) = CLng(100 * (Lag - iMax)) / Lag
+            Result(Index) = 100 * (Lag - BarsSinceMax) / Lag
         Next Index
 
         AroonUp = Result
@@ -3192,9 +3192,9 @@ Public Class CTAFunctions
         '--------------------
 
         Dim Index As Long
-        Dim iMin As Long
-        Dim iMinAgo As Long
-        Dim MinCompound As Double
+        Dim BarsSinceMin As Long
+        Dim WindowIndex As Long
+        Dim MinValue As Double
         Dim Result() As Double
         Dim ADInBounds As Long
 
@@ -3216,16 +3216,16 @@ Public Class CTAFunctions
         Next Index
 
         For Index = Lag To ADInBounds
-            MinCompound = ADIn(Index - Lag)
-            iMin = Lag
-            For iMinAgo = Index - Lag + 1 To Index
+            MinValue = ADIn(Index - Lag)
+            BarsSinceMin = Lag
+            For WindowIndex = Index - Lag + 1 To Index
                 ' With <=, the most recent of several equal lows wins.
-                If ADIn(iMinAgo) <= MinCompound Then
-                    MinCompound = ADIn(iMinAgo)
-                    iMin = Index - iMinAgo
+                If ADIn(WindowIndex) <= MinValue Then
+                    MinValue = ADIn(WindowIndex)
+                    BarsSinceMin = Index - WindowIndex
                 End If
-            Next iMinAgo
-            Result(Index) = CLng(100 * (Lag - iMin)) / Lag
+            Next WindowIndex
+            Result(Index) = 100 * (Lag - BarsSinceMin) / Lag
         Next Index
 
         AroonDown = Result
