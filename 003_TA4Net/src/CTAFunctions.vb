@@ -1852,8 +1852,8 @@ Public Class CTAFunctions
     End Function
 
     ''' <summary>
-    ''' Number of rises minus number of falls over the Lag−1 changes ending at each index. NCD2
-    ''' counts rises and NCD1 counts falls.
+    ''' Number of rises minus number of falls over the Lag−1 changes ending at each index. IncCount
+    ''' counts rises and DecCount counts falls.
     ''' </summary>
     Public Function PositiveNegativeChangesDiff( _
                                                  ByVal PNCDIn() As Double, _
@@ -1872,8 +1872,8 @@ Public Class CTAFunctions
         '--------------------
 
         Dim PNCDIndex As Long
-        Dim NCD1 As Double
-        Dim NCD2 As Double
+        Dim DecCount As Double
+        Dim IncCount As Double
         Dim Result() As Double
         Dim PNCDInBound As Long
 
@@ -1894,19 +1894,19 @@ Public Class CTAFunctions
         Result(0) = m_dblUndefinedValue
 
         For PNCDIndex = 1 To Lag - 1
-            If PNCDIn(PNCDIndex) > PNCDIn(PNCDIndex - 1) Then NCD2 = NCD2 + 1.0#
-            If PNCDIn(PNCDIndex) < PNCDIn(PNCDIndex - 1) Then NCD1 = NCD1 + 1.0#
+            If PNCDIn(PNCDIndex) > PNCDIn(PNCDIndex - 1) Then IncCount = IncCount + 1.0#
+            If PNCDIn(PNCDIndex) < PNCDIn(PNCDIndex - 1) Then DecCount = DecCount + 1.0#
             Result(PNCDIndex) = m_dblUndefinedValue
         Next PNCDIndex
 
-        Result(Lag - 1) = NCD2 - NCD1
+        Result(Lag - 1) = IncCount - DecCount
 
         For PNCDIndex = Lag To PNCDInBound
-            If PNCDIn(PNCDIndex - Lag + 1) > PNCDIn(PNCDIndex - Lag) Then NCD2 = NCD2 - 1.0#
-            If PNCDIn(PNCDIndex) > PNCDIn(PNCDIndex - 1) Then NCD2 = NCD2 + 1.0#
-            If PNCDIn(PNCDIndex - Lag + 1) < PNCDIn(PNCDIndex - Lag) Then NCD1 = NCD1 - 1.0#
-            If PNCDIn(PNCDIndex) < PNCDIn(PNCDIndex - 1) Then NCD1 = NCD1 + 1.0#
-            Result(PNCDIndex) = NCD2 - NCD1
+            If PNCDIn(PNCDIndex - Lag + 1) > PNCDIn(PNCDIndex - Lag) Then IncCount = IncCount - 1.0#
+            If PNCDIn(PNCDIndex) > PNCDIn(PNCDIndex - 1) Then IncCount = IncCount + 1.0#
+            If PNCDIn(PNCDIndex - Lag + 1) < PNCDIn(PNCDIndex - Lag) Then DecCount = DecCount - 1.0#
+            If PNCDIn(PNCDIndex) < PNCDIn(PNCDIndex - 1) Then DecCount = DecCount + 1.0#
+            Result(PNCDIndex) = IncCount - DecCount
         Next PNCDIndex
 
         PositiveNegativeChangesDiff = Result
