@@ -3488,8 +3488,8 @@ Public Class CTAFunctions
         '--------------------
 
         Dim BWPIndex As Long
-        Dim WBPBuff1 As Double
-        Dim WBPBuff2 As Double
+        Dim RangePerVolume As Double
+        Dim PrevRangePerVolume As Double
 
         Dim intHigh As Long
         Dim intLow As Long
@@ -3526,17 +3526,17 @@ Public Class CTAFunctions
 
         For BWPIndex = 1 To BWPBoundary
             ' Range divided by volume. Zero volume gives NaN or infinity for a Double.
-            WBPBuff1 = (HLOCV(intHigh, BWPIndex) - HLOCV(intLow, BWPIndex)) / HLOCV(intVolume, BWPIndex)
-            WBPBuff2 = (HLOCV(intHigh, BWPIndex - 1) - HLOCV(intLow, BWPIndex - 1)) / HLOCV(intVolume, BWPIndex - 1)
+            RangePerVolume = (HLOCV(intHigh, BWPIndex) - HLOCV(intLow, BWPIndex)) / HLOCV(intVolume, BWPIndex)
+            PrevRangePerVolume = (HLOCV(intHigh, BWPIndex - 1) - HLOCV(intLow, BWPIndex - 1)) / HLOCV(intVolume, BWPIndex - 1)
             ' Green: both rise. Squat: range per volume falls while volume rises. Fade: both fall.
             ' Fake: range per volume rises while volume falls.
-            If WBPBuff1 > WBPBuff2 And HLOCV(intVolume, BWPIndex) > HLOCV(intVolume, BWPIndex - 1) Then
+            If RangePerVolume > PrevRangePerVolume And HLOCV(intVolume, BWPIndex) > HLOCV(intVolume, BWPIndex - 1) Then
                 Result(BWPIndex) = axltaBillWilliamsProfitunityFlag.axltaGreenBar
-            ElseIf WBPBuff1 < WBPBuff2 And HLOCV(intVolume, BWPIndex) > HLOCV(intVolume, BWPIndex - 1) Then
+            ElseIf RangePerVolume < PrevRangePerVolume And HLOCV(intVolume, BWPIndex) > HLOCV(intVolume, BWPIndex - 1) Then
                 Result(BWPIndex) = axltaBillWilliamsProfitunityFlag.axltaSquatBar
-            ElseIf WBPBuff1 < WBPBuff2 And HLOCV(intVolume, BWPIndex) < HLOCV(intVolume, BWPIndex - 1) Then
+            ElseIf RangePerVolume < PrevRangePerVolume And HLOCV(intVolume, BWPIndex) < HLOCV(intVolume, BWPIndex - 1) Then
                 Result(BWPIndex) = axltaBillWilliamsProfitunityFlag.axltaFadeBar
-            ElseIf WBPBuff1 > WBPBuff2 And HLOCV(intVolume, BWPIndex) < HLOCV(intVolume, BWPIndex - 1) Then
+            ElseIf RangePerVolume > PrevRangePerVolume And HLOCV(intVolume, BWPIndex) < HLOCV(intVolume, BWPIndex - 1) Then
                 Result(BWPIndex) = axltaBillWilliamsProfitunityFlag.axltaFakeBar
             End If
         Next BWPIndex
