@@ -3569,7 +3569,7 @@ Public Class CTAFunctions
         'Add-in function body
         '--------------------
         Dim BoxRatio As Double
-        Dim EoM As Double
+        Dim MidpointMove As Double
         Dim EoMIndex As Long
 
         Dim Buff1() As Double
@@ -3609,7 +3609,7 @@ Public Class CTAFunctions
 
         For EoMIndex = 1 To EoMBoundary
             ' Change of (H+L)/2 from the previous bar.
-            EoM = (HLOCV(intHigh, EoMIndex) + HLOCV(intLow, EoMIndex)) / 2 - (HLOCV(intHigh, EoMIndex - 1) + HLOCV(intLow, EoMIndex - 1)) / 2
+            MidpointMove = (HLOCV(intHigh, EoMIndex) + HLOCV(intLow, EoMIndex)) / 2 - (HLOCV(intHigh, EoMIndex - 1) + HLOCV(intLow, EoMIndex - 1)) / 2
             If (HLOCV(intHigh, EoMIndex) - HLOCV(intLow, EoMIndex)) <> 0 Then
                 ' Example: midpoint move 1, volume 200000, range 2. Box ratio is (200000/10000)/2
                 ' = 10, so the value is 0.1. A zero range or zero box ratio gives 0.
@@ -3618,7 +3618,7 @@ Public Class CTAFunctions
                 BoxRatio = 0
             End If
             If BoxRatio <> 0 Then
-                Buff2(EoMIndex - 1) = EoM / BoxRatio
+                Buff2(EoMIndex - 1) = MidpointMove / BoxRatio
             Else
                 Buff2(EoMIndex - 1) = 0
             End If
