@@ -4517,15 +4517,15 @@ Public Class CTAFunctions
         Dim intOpen As Long
         Dim intClose As Long
         Dim intVolume As Long
-        Dim HighArrBoundary As Long
-        Dim HighBoundary As Long
+        Dim WRArrBoundary As Long
+        Dim WRBoundary As Long
 
-        HighArrBoundary = UBound(HLOCV)
-        HighBoundary = UBound(HLOCV, 2)
+        WRArrBoundary = UBound(HLOCV)
+        WRBoundary = UBound(HLOCV, 2)
 
         If m_bRestricted Then
-            If HighBoundary > axlTAMaxRestrictedArraySize Then
-                HighBoundary = axlTAMaxRestrictedArraySize
+            If WRBoundary > axlTAMaxRestrictedArraySize Then
+                WRBoundary = axlTAMaxRestrictedArraySize
             End If
         End If
 
@@ -4535,11 +4535,11 @@ Public Class CTAFunctions
         intClose = 3
         intVolume = 4
 
-        If HighArrBoundary <> 4 Then
+        If WRArrBoundary <> 4 Then
             Throw New AXLTAParametersNotValidException
         End If
 
-        ReDim Result(HighBoundary)
+        ReDim Result(WRBoundary)
 
         ' Tracks the highest high and lowest low over the Lag bars ending at each index. Results
         ' run from −100 (close at the low) to 0 (close at the high).
@@ -4555,7 +4555,7 @@ Public Class CTAFunctions
         ' Example: close 95, high 100, low 90 gives 100·(95−100)/10 = −50.
         Result(Lag - 1) = 100.0# * (HLOCV(intClose, Lag - 1) - PMax) / (PMax - PMin)
 
-        For WilliamsRIndex1 = Lag To HighBoundary
+        For WilliamsRIndex1 = Lag To WRBoundary
             ' The rest of the window is rescanned only if the bar leaving it held the extreme.
             ' Otherwise the extreme is kept and only the new bar is compared below.
             If PMax = HLOCV(intHigh, WilliamsRIndex1 - Lag) Then
