@@ -2554,7 +2554,6 @@ Public Class CTAFunctions
 
 
         Dim BAIndex As Long
-        Dim IBuff() As Double
         Dim Result() As Double
         Dim intHigh As Long
         Dim intLow As Long
@@ -2593,9 +2592,7 @@ Public Class CTAFunctions
             End If
         Next BAIndex
 
-        IBuff = MovAvg(Result, Lag)
-
-        BreadthAdvanceDecline = IBuff
+        BreadthAdvanceDecline = MovAvg(Result, Lag)
 
     End Function
 
@@ -2967,10 +2964,7 @@ Public Class CTAFunctions
         'Add-in function body
         '--------------------
 
-        Dim Buff() As Double
-
-        Buff = ExpMovAvgDiff(MCOIn, 19, 39)
-        McClellanOscillator = Buff
+        McClellanOscillator = ExpMovAvgDiff(MCOIn, 19, 39)
 
     End Function
 
@@ -4950,7 +4944,6 @@ Public Class CTAFunctions
 
         Dim MDPIndex As Long
         Dim Result() As Double
-        Dim Buff() As Double
         Dim intHigh As Long
         Dim intLow As Long
         Dim intOpen As Long
@@ -4991,9 +4984,7 @@ Public Class CTAFunctions
         Next MDPIndex
 
         ' The EMA's warm-up replaces the first Lag−1 raw values with UndefinedValue.
-        Buff = ExpMovAvg(Result, Lag)
-
-        MorrisDailyPressure = Buff
+        MorrisDailyPressure = ExpMovAvg(Result, Lag)
 
     End Function
 
