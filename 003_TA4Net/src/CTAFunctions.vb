@@ -5390,8 +5390,8 @@ Public Class CTAFunctions
 
         Dim CCIIndex1 As Long
         Dim CCIIndex2 As Long
-        Dim Buff2() As Double
-        Dim BuffDiv As Double
+        Dim TPAverage() As Double
+        Dim MeanDeviation As Double
         Dim Result() As Double
         Dim TypicalPrice() As Double
         Dim intHigh As Long
@@ -5430,11 +5430,11 @@ Public Class CTAFunctions
 
         Select Case Method
             Case axltaMovingAverageType.axltaMovExponential
-                Buff2 = ExpMovAvg(TypicalPrice, Lag)
+                TPAverage = ExpMovAvg(TypicalPrice, Lag)
             Case axltaMovingAverageType.axltaMovSimple
-                Buff2 = MovAvg(TypicalPrice, Lag)
+                TPAverage = MovAvg(TypicalPrice, Lag)
             Case axltaMovingAverageType.axltaMovLinearWeighted
-                Buff2 = LineWeightedMovAvg(TypicalPrice, Lag)
+                TPAverage = LineWeightedMovAvg(TypicalPrice, Lag)
             Case Else
                 Throw New AXLTAUnknownMovingAverageTypeException
         End Select
@@ -5446,16 +5446,16 @@ Public Class CTAFunctions
         Next CCIIndex1
 
         For CCIIndex1 = Lag - 1 To CCIBoundary
-            BuffDiv = 0
+            MeanDeviation = 0
             For CCIIndex2 = CCIIndex1 - Lag + 1 To CCIIndex1
                 ' Mean absolute deviation of the window's typical prices from the current average.
-                BuffDiv = BuffDiv + Math.Abs(TypicalPrice(CCIIndex2) - Buff2(CCIIndex1))
+                MeanDeviation = MeanDeviation + Math.Abs(TypicalPrice(CCIIndex2) - TPAverage(CCIIndex1))
             Next CCIIndex2
-            BuffDiv = BuffDiv / Lag
-            If BuffDiv <> 0 Then
+            MeanDeviation = MeanDeviation / Lag
+            If MeanDeviation <> 0 Then
                 ' Example: typical price 105, average 100 and mean deviation 2 give 5/(2·0.015) ≈
                 ' 166.7.
-                Result(CCIIndex1) = (TypicalPrice(CCIIndex1) - Buff2(CCIIndex1)) / (BuffDiv * 0.015)
+                Result(CCIIndex1) = (TypicalPrice(CCIIndex1) - TPAverage(CCIIndex1)) / (MeanDeviation * 0.015)
             End If
         Next CCIIndex1
 
