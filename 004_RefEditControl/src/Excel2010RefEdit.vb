@@ -21,11 +21,11 @@ Public Class Excel2010RefEdit
     ''' that was added.
     ''' </summary>
     Private ChangeRangeEventHandler As Excel.DocEvents_SelectionChangeEventHandler
-    Private ParentForm As System.Windows.Forms.Form                ' Objeft eür das Formular, auf welchem die TextBox des RefEditControl abgelegt wird
+    Private frmParent As System.Windows.Forms.Form                 ' Objeft eür das Formular, auf welchem die TextBox des RefEditControl abgelegt wird
     Private ShortFormRef As System.Windows.Forms.Form              ' Objeft eür das kurze Formular
-    Private bCopySelectedParameters As Boolean                     '  Flag zur Steuerung der auszuwertenden Informationen
-    Private bLoadParameter As Boolean
-    Private bApplyNow As Boolean
+    Private bSheetAddRange As Boolean                              '  Flag zur Steuerung der auszuwertenden Informationen
+    Private bViewRangeAll As Boolean
+    Private bAddressRangeAbsolute As Boolean
     Private TargetRange As Excel.Range = Nothing
     Private frmDyn As System.Windows.Forms.Form
     ''' <summary>
@@ -43,7 +43,7 @@ Public Class Excel2010RefEdit
         SheetAddRange = False
         ' The defaults leave out the sheet name, write the full range and use relative addresses.
         ViewRangeAll = True
-        bApplyNow = False
+        bAddressRangeAbsolute = False
 
     End Sub
 
@@ -63,10 +63,10 @@ Public Class Excel2010RefEdit
 
     Public Property ParentFormRefEdit() As System.Windows.Forms.Form       'Eigenschaft welches Forlmular aktuell ist udn gesteuert werden soll
         Get
-            Return ParentForm
+            Return frmParent
         End Get
         Set(ByVal value As System.Windows.Forms.Form)
-            ParentForm = value
+            frmParent = value
         End Set
     End Property
 
@@ -83,10 +83,10 @@ Public Class Excel2010RefEdit
 
     Public Property SheetAddRange() As Boolean                      ' Eigenshchaft oo Name des Blattes beim Bereich dabei ist
         Get
-            Return bCopySelectedParameters
+            Return bSheetAddRange
         End Get
         Set(ByVal value As Boolean)
-            bCopySelectedParameters = value
+            bSheetAddRange = value
         End Set
     End Property
 
@@ -97,10 +97,10 @@ Public Class Excel2010RefEdit
     ''' </summary>
     Public Property ViewRangeAll() As Boolean                       'Ausgabe as R1C1 oder als A1 Format
         Get
-            ViewRangeAll = bLoadParameter
+            ViewRangeAll = bViewRangeAll
         End Get
         Set(ByVal value As Boolean)
-            bLoadParameter = value
+            bViewRangeAll = value
         End Set
     End Property
 
@@ -110,10 +110,10 @@ Public Class Excel2010RefEdit
     ''' </summary>
     Public Property AddressRangeAbsolute() As Boolean                       'Adresse des Bereichs als absoluter oder relativer Bereich
         Get
-            Return bApplyNow
+            Return bAddressRangeAbsolute
         End Get
         Set(ByVal value As Boolean)
-            bApplyNow = value
+            bAddressRangeAbsolute = value
         End Set
     End Property
 
@@ -209,9 +209,9 @@ Public Class Excel2010RefEdit
         AddressTextBox.Focus()
         If frmDyn Is Nothing Then
             ' The parent form is captured on the first toggle only, so later changes to
-            ' ParentFormRefEdit are not seen here. ParentForm must be set before the first toggle,
+            ' ParentFormRefEdit are not seen here. The property must be set before the first toggle,
             ' or reading Visible throws.
-            frmDyn = ParentForm
+            frmDyn = frmParent
         End If
         If frmDyn.Visible Then
             ' Hiding a modal parent ends its ShowDialog, unless the short form runs modally in
@@ -275,7 +275,7 @@ Public Class Excel2010RefEdit
 
         AddressTextBox.Focus()
         If frmDyn Is Nothing Then
-            frmDyn = ParentForm
+            frmDyn = frmParent
         End If
         If frmDyn.Visible Then
             frmDyn.Visible = False
@@ -363,11 +363,11 @@ Public Class Excel2010RefEdit
 
                 ' With ViewRangeAll False only the top-left cell of the selection is written, not
                 ' the whole range. Example: selecting B2:D5 with relative addresses gives "B2".
-                zeigeBereich = zeigeBereich & Bereich.Cells(1, 1).Address(bApplyNow, bApplyNow)
+                zeigeBereich = zeigeBereich & Bereich.Cells(1, 1).Address(bAddressRangeAbsolute, bAddressRangeAbsolute)
             Else
                 '----------------------------------------------------------------------------------------------------------------
                 '           Adresse als adbdoluter wert ausgeben
-                zeigeBereich = zeigeBereich & Bereich.Address(bApplyNow, bApplyNow, Excel.XlReferenceStyle.xlA1, Missing.Value, Missing.Value)
+                zeigeBereich = zeigeBereich & Bereich.Address(bAddressRangeAbsolute, bAddressRangeAbsolute, Excel.XlReferenceStyle.xlA1, Missing.Value, Missing.Value)
                 '----------------------------------------------------------------------------------------------------------------
             End If
 
