@@ -10,9 +10,9 @@ Public Class Excel2010RefEdit
     ''' This is raised from the text box Click handler. Tabbing into the box does not raise it.
     ''' </summary>
     Public Delegate Sub OnRefEditGotFocus(ByVal RefEditTextBox As TextBox)
-    Public Delegate Sub OnRefEditTextTextChanged(ByVal RefEditTextBox As TextBox)
+    Public Delegate Sub OnRefEditTextChanged(ByVal RefEditTextBox As TextBox)
     Public Event RefEditGotFocus As OnRefEditGotFocus
-    Public Event RefEditTextChanged As OnRefEditTextTextChanged
+    Public Event RefEditTextChanged As OnRefEditTextChanged
 
     Private xlAppSheet As Excel.Application                        '  Anwendungsvariable doe Intanz von EXCEL wird hier abgelegt
     Private xlWorkSheet As Excel.Worksheet                         '  Vaviabke lür Blatt welche beobachtet wird
@@ -167,7 +167,7 @@ Public Class Excel2010RefEdit
 
 
     '=======================================================================================================================
-    '   Funktion   :    Sub Excel2010RefEdit_Resize
+    '   Funktion   :    Sub btnState_Click
     '       Beschreibung : Aktion beim Klick auf den Button des Controls
     '       Parameter
     '           sneder  : Objektverweis auf das Objeft
@@ -178,7 +178,7 @@ Public Class Excel2010RefEdit
     '       Hinzugedchte Klassen bzw Variablen  : -
     '       Ändeurngshistoire :  20.10.2010
     '=======================================================================================================================
-    Private Sub Excel2010RefEdit_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles StateButton.Click
+    Private Sub btnState_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles StateButton.Click
         '-----------------------------------------------------------------------------------
         'Field With the Button and the TextBox establishing
         '-----------------------------------------------------------------------------------
@@ -406,7 +406,7 @@ Public Class Excel2010RefEdit
     End Sub
 
     '=======================================================================================================================
-    '   Funktion   :    void MainFormActivate
+    '   Funktion   :    void txtAddress_Click
     '       Beschreibung : Aktivieren des Hauptformulscr
     '
     '       Parameter
@@ -435,7 +435,7 @@ Public Class Excel2010RefEdit
     End Sub
 
     '=======================================================================================================================
-    '   Funktion   :    void KeyPress
+    '   Funktion   :    void txtAddress_KeyDown
     '       Beschreibung : Setzten des View State des Short Form beim drükcer er Funktionstatste F4
     '
     '       Parameter
@@ -456,7 +456,7 @@ Public Class Excel2010RefEdit
     End Sub
 
     '=======================================================================================================================
-    '   Funktion   :    void MainFormLeave
+    '   Funktion   :    void txtAddress_Leave
     '       Beschreibung : Beim verlassen es Hauptformulars
     '
     '       Parameter
@@ -476,7 +476,7 @@ Public Class Excel2010RefEdit
 
 
     '=======================================================================================================================
-    '   Funktion   :    void MainFormClosing
+    '   Funktion   :    void Excel2010RefEdit_Disposed
     '       Beschreibung : Beim leeren der Apliofation / WorkBook
     '
     '       Parameter
@@ -488,14 +488,13 @@ Public Class Excel2010RefEdit
     '       Hinzugedchte Klassen bzw Variablen  :  
     '       Ändeurngshistoire :  20.10.2010
     '=======================================================================================================================
-    Private Sub MainFormClosing(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub Excel2010RefEdit_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         '-------------------------------------------------------------------------------------------------
         ' Release or Destroy all Marshal Application Connection
         ' Aufheben, alle Excel Verbindungen löschen.
         '--------------------------------------------------------------------------------------------------
         Try
-            ' This runs on Disposed, not on form closing. All failures are swallowed so disposal
-            ' always completes.
+            ' All failures are swallowed so disposal always completes.
             If Not (xlWorkSheet Is Nothing) Then
                 ' The handler is detached before the worksheet reference is released, so no
                 ' selection event reaches a disposing control.
@@ -589,7 +588,7 @@ Public Class Excel2010RefEdit
     End Sub
 
     '=======================================================================================================================
-    '   Funktion   :    void SetText
+    '   Funktion   :    void txtAddress_TextChanged
     '       Beschreibung : Setzen des Text wenn der Abflug in der Textbox ist
     '
     '       Parameter
@@ -601,7 +600,7 @@ Public Class Excel2010RefEdit
     '       Hinzugedchte Klassen bzw Variablen  :  
     '       Ändeurngshistoire :  19.11.2010
     '=======================================================================================================================
-    Private Sub SetText(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddressTextBox.TextChanged
+    Private Sub txtAddress_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddressTextBox.TextChanged
         ' This is raised for every text change, including text written by SetAddressText and by
         ' the view toggles, not only user typing.
         RaiseEvent RefEditTextChanged(CType(sender, TextBox))
@@ -645,7 +644,7 @@ Public Class Excel2010RefEdit
 
 #End Region
 
-    Private Sub RefEdit_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
+    Private Sub Excel2010RefEdit_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
 
     End Sub
 
