@@ -49,13 +49,13 @@ Public Class ShortForm
         EndRefEdit()
     End Sub
     Private Sub ShortForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        setPosi()
+        SetPosition()
     End Sub
     ''' <summary>
     ''' CurrentRefEditControl must be set before Show, because Load reads its ParentForm. The form
     ''' opens at the caller form's top-left corner.
     ''' </summary>
-    Private Sub setPosi()
+    Private Sub SetPosition()
         Me.Left = _currentRefEditControl.ParentForm.Left
         Me.Top = _currentRefEditControl.ParentForm.Top
     End Sub
