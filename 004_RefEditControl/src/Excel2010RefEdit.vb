@@ -14,15 +14,15 @@ Public Class Excel2010RefEdit
     Public Event RefEditGotFocus As OnRefEditGotFocus
     Public Event RefEditTextChanged As OnRefEditTextChanged
 
-    Private xlAppSheet As Excel.Application                        '  Anwendungsvariable doe Intanz von EXCEL wird hier abgelegt
-    Private xlWorkSheet As Excel.Worksheet                         '  Vaviabke lür Blatt welche beobachtet wird
+    Private xlAppSheet As Excel.Application                        '  Anwendungsvariable, die Instanz von EXCEL wird hier abgelegt
+    Private xlWorkSheet As Excel.Worksheet                         '  Variable für das Blatt, welches beobachtet wird
     ''' <summary>
     ''' The same delegate instance is kept here, because RemoveHandler detaches only the instance
     ''' that was added.
     ''' </summary>
     Private ChangeRangeEventHandler As Excel.DocEvents_SelectionChangeEventHandler
-    Private frmParent As System.Windows.Forms.Form                 ' Objeft eür das Formular, auf welchem die TextBox des RefEditControl abgelegt wird
-    Private ShortFormRef As System.Windows.Forms.Form              ' Objeft eür das kurze Formular
+    Private frmParent As System.Windows.Forms.Form                 ' Objekt für das Formular, auf welchem die TextBox des RefEditControl abgelegt wird
+    Private ShortFormRef As System.Windows.Forms.Form              ' Objekt für das kurze Formular
     Private bSheetAddRange As Boolean                              '  Flag zur Steuerung der auszuwertenden Informationen
     Private bViewRangeAll As Boolean
     Private bAddressRangeAbsolute As Boolean
@@ -61,7 +61,7 @@ Public Class Excel2010RefEdit
     End Property
 
 
-    Public Property ParentFormRefEdit() As System.Windows.Forms.Form       'Eigenschaft welches Forlmular aktuell ist udn gesteuert werden soll
+    Public Property ParentFormRefEdit() As System.Windows.Forms.Form       'Eigenschaft, welches Formular aktuell ist und gesteuert werden soll
         Get
             Return frmParent
         End Get
@@ -81,7 +81,7 @@ Public Class Excel2010RefEdit
     End Property
 
 
-    Public Property SheetAddRange() As Boolean                      ' Eigenshchaft oo Name des Blattes beim Bereich dabei ist
+    Public Property SheetAddRange() As Boolean                      ' Eigenschaft, ob Name des Blattes beim Bereich dabei ist
         Get
             Return bSheetAddRange
         End Get
@@ -127,7 +127,7 @@ Public Class Excel2010RefEdit
             Return xlAppSheet
         End Get
         Set(ByVal value As Excel.Application)
-            xlAppSheet = value          ' Instanze der Aplivation
+            xlAppSheet = value          ' Instanz der Applikation
         End Set
     End Property
 
@@ -500,15 +500,15 @@ Public Class Excel2010RefEdit
                 ' selection event reaches a disposing control.
                 RemoveHandler xlWorkSheet.SelectionChange, ChangeRangeEventHandler
                 ChangeRangeEventHandler = Nothing
-                Release(xlWorkSheet)                                'Release des Objetes xlWorkSheet
+                Release(xlWorkSheet)                                'Release des Objektes xlWorkSheet
                 xlWorkSheet = Nothing
             End If
             If Not (xlAppSheet Is Nothing) Then
-                Release(xlAppSheet)                                 'Relaese des Objetes xlAppSheet
+                Release(xlAppSheet)                                 'Release des Objektes xlAppSheet
                 xlAppSheet = Nothing
             End If
             If Not (Me.Connection Is Nothing) Then
-                Release(Me.Connection)                                 'Relaese des Objetes xlAppSheet
+                Release(Me.Connection)                                 'Release des Objektes xlAppSheet
                 Me.Connection = Nothing
             End If
 
