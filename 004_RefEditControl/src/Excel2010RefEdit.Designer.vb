@@ -41,7 +41,7 @@ Partial Class Excel2010RefEdit
         '
         Me.StateButton.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.StateButton.Image = CType(ResourceStrings.cw(), System.Drawing.Image)
+        Me.StateButton.Image = ResourceStrings.cw()
         Me.StateButton.Location = New System.Drawing.Point(169, 2)
         Me.StateButton.Name = "btnState"
         Me.StateButton.Size = New System.Drawing.Size(21, 23)

@@ -47,7 +47,7 @@ Public Class Excel2010RefEdit
 
     End Sub
 
-#Region "  Propeties"
+#Region "  Properties"
 
     Public Property RefEditValue() As String                        'Wert, welcher in die TextBox geschrieben wird
         Get
