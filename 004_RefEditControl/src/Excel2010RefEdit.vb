@@ -92,10 +92,9 @@ Public Class Excel2010RefEdit
 
 
     ''' <summary>
-    ''' Despite the trailing note, this flag chooses between the full range in A1 style and only its
-    ''' top-left cell.
+    ''' This flag chooses between the full range in A1 style and only its top-left cell.
     ''' </summary>
-    Public Property ViewRangeAll() As Boolean                       'Ausgabe as R1C1 oder als A1 Format
+    Public Property ViewRangeAll() As Boolean                       'Ausgabe des ganzen Bereichs oder nur der ersten Zelle
         Get
             ViewRangeAll = bViewRangeAll
         End Get
