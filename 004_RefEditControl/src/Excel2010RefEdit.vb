@@ -10,22 +10,22 @@ Public Class Excel2010RefEdit
     ''' This is raised from the text box Click handler. Tabbing into the box does not raise it.
     ''' </summary>
     Public Delegate Sub OnRefEditGotFocus(ByVal RefEditTextBox As TextBox)
-    Public Delegate Sub OnRefEditTextTextChanged(ByVal RefEditTextBox As TextBox)
+    Public Delegate Sub OnRefEditTextChanged(ByVal RefEditTextBox As TextBox)
     Public Event RefEditGotFocus As OnRefEditGotFocus
-    Public Event RefEditTextChanged As OnRefEditTextTextChanged
+    Public Event RefEditTextChanged As OnRefEditTextChanged
 
-    Private xlAppSheet As Excel.Application                        '  Anwendungsvariable doe Intanz von EXCEL wird hier abgelegt
-    Private xlWorkSheet As Excel.Worksheet                         '  Vaviabke lür Blatt welche beobachtet wird
+    Private xlAppSheet As Excel.Application                        '  Anwendungsvariable, die Instanz von EXCEL wird hier abgelegt
+    Private xlWorkSheet As Excel.Worksheet                         '  Variable für das Blatt, welches beobachtet wird
     ''' <summary>
     ''' The same delegate instance is kept here, because RemoveHandler detaches only the instance
     ''' that was added.
     ''' </summary>
     Private ChangeRangeEventHandler As Excel.DocEvents_SelectionChangeEventHandler
-    Private ParentForm As System.Windows.Forms.Form                ' Objeft eür das Formular, auf welchem die TextBox des RefEditControl abgelegt wird
-    Private ShortFormRef As System.Windows.Forms.Form              ' Objeft eür das kurze Formular
-    Private bCopySelectedParameters As Boolean                     '  Flag zur Steuerung der auszuwertenden Informationen
-    Private bLoadParameter As Boolean
-    Private bApplyNow As Boolean
+    Private frmParent As System.Windows.Forms.Form                 ' Objekt für das Formular, auf welchem die TextBox des RefEditControl abgelegt wird
+    Private ShortFormRef As System.Windows.Forms.Form              ' Objekt für das kurze Formular
+    Private bSheetAddRange As Boolean                              '  Flag zur Steuerung der auszuwertenden Informationen
+    Private bViewRangeAll As Boolean
+    Private bAddressRangeAbsolute As Boolean
     Private TargetRange As Excel.Range = Nothing
     Private frmDyn As System.Windows.Forms.Form
     ''' <summary>
@@ -43,11 +43,11 @@ Public Class Excel2010RefEdit
         SheetAddRange = False
         ' The defaults leave out the sheet name, write the full range and use relative addresses.
         ViewRangeAll = True
-        bApplyNow = False
+        bAddressRangeAbsolute = False
 
     End Sub
 
-#Region "  Propeties"
+#Region "  Properties"
 
     Public Property RefEditValue() As String                        'Wert, welcher in die TextBox geschrieben wird
         Get
@@ -61,12 +61,12 @@ Public Class Excel2010RefEdit
     End Property
 
 
-    Public Property ParentFormRefEdit() As System.Windows.Forms.Form       'Eigenschaft welches Forlmular aktuell ist udn gesteuert werden soll
+    Public Property ParentFormRefEdit() As System.Windows.Forms.Form       'Eigenschaft, welches Formular aktuell ist und gesteuert werden soll
         Get
-            Return ParentForm
+            Return frmParent
         End Get
         Set(ByVal value As System.Windows.Forms.Form)
-            ParentForm = value
+            frmParent = value
         End Set
     End Property
 
@@ -81,26 +81,25 @@ Public Class Excel2010RefEdit
     End Property
 
 
-    Public Property SheetAddRange() As Boolean                      ' Eigenshchaft oo Name des Blattes beim Bereich dabei ist
+    Public Property SheetAddRange() As Boolean                      ' Eigenschaft, ob Name des Blattes beim Bereich dabei ist
         Get
-            Return bCopySelectedParameters
+            Return bSheetAddRange
         End Get
         Set(ByVal value As Boolean)
-            bCopySelectedParameters = value
+            bSheetAddRange = value
         End Set
     End Property
 
 
     ''' <summary>
-    ''' Despite the trailing note, this flag chooses between the full range in A1 style and only its
-    ''' top-left cell.
+    ''' This flag chooses between the full range in A1 style and only its top-left cell.
     ''' </summary>
-    Public Property ViewRangeAll() As Boolean                       'Ausgabe as R1C1 oder als A1 Format
+    Public Property ViewRangeAll() As Boolean                       'Ausgabe des ganzen Bereichs oder nur der ersten Zelle
         Get
-            ViewRangeAll = bLoadParameter
+            ViewRangeAll = bViewRangeAll
         End Get
         Set(ByVal value As Boolean)
-            bLoadParameter = value
+            bViewRangeAll = value
         End Set
     End Property
 
@@ -110,10 +109,10 @@ Public Class Excel2010RefEdit
     ''' </summary>
     Public Property AddressRangeAbsolute() As Boolean                       'Adresse des Bereichs als absoluter oder relativer Bereich
         Get
-            Return bApplyNow
+            Return bAddressRangeAbsolute
         End Get
         Set(ByVal value As Boolean)
-            bApplyNow = value
+            bAddressRangeAbsolute = value
         End Set
     End Property
 
@@ -127,7 +126,7 @@ Public Class Excel2010RefEdit
             Return xlAppSheet
         End Get
         Set(ByVal value As Excel.Application)
-            xlAppSheet = value          ' Instanze der Aplivation
+            xlAppSheet = value          ' Instanz der Applikation
         End Set
     End Property
 
@@ -167,7 +166,7 @@ Public Class Excel2010RefEdit
 
 
     '=======================================================================================================================
-    '   Funktion   :    Sub Excel2010RefEdit_Resize
+    '   Funktion   :    Sub btnState_Click
     '       Beschreibung : Aktion beim Klick auf den Button des Controls
     '       Parameter
     '           sneder  : Objektverweis auf das Objeft
@@ -178,7 +177,7 @@ Public Class Excel2010RefEdit
     '       Hinzugedchte Klassen bzw Variablen  : -
     '       Ändeurngshistoire :  20.10.2010
     '=======================================================================================================================
-    Private Sub Excel2010RefEdit_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles StateButton.Click
+    Private Sub btnState_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles StateButton.Click
         '-----------------------------------------------------------------------------------
         'Field With the Button and the TextBox establishing
         '-----------------------------------------------------------------------------------
@@ -209,9 +208,9 @@ Public Class Excel2010RefEdit
         AddressTextBox.Focus()
         If frmDyn Is Nothing Then
             ' The parent form is captured on the first toggle only, so later changes to
-            ' ParentFormRefEdit are not seen here. ParentForm must be set before the first toggle,
+            ' ParentFormRefEdit are not seen here. The property must be set before the first toggle,
             ' or reading Visible throws.
-            frmDyn = ParentForm
+            frmDyn = frmParent
         End If
         If frmDyn.Visible Then
             ' Hiding a modal parent ends its ShowDialog, unless the short form runs modally in
@@ -275,7 +274,7 @@ Public Class Excel2010RefEdit
 
         AddressTextBox.Focus()
         If frmDyn Is Nothing Then
-            frmDyn = ParentForm
+            frmDyn = frmParent
         End If
         If frmDyn.Visible Then
             frmDyn.Visible = False
@@ -363,11 +362,11 @@ Public Class Excel2010RefEdit
 
                 ' With ViewRangeAll False only the top-left cell of the selection is written, not
                 ' the whole range. Example: selecting B2:D5 with relative addresses gives "B2".
-                zeigeBereich = zeigeBereich & Bereich.Cells(1, 1).Address(bApplyNow, bApplyNow)
+                zeigeBereich = zeigeBereich & Bereich.Cells(1, 1).Address(bAddressRangeAbsolute, bAddressRangeAbsolute)
             Else
                 '----------------------------------------------------------------------------------------------------------------
                 '           Adresse als adbdoluter wert ausgeben
-                zeigeBereich = zeigeBereich & Bereich.Address(bApplyNow, bApplyNow, Excel.XlReferenceStyle.xlA1, Missing.Value, Missing.Value)
+                zeigeBereich = zeigeBereich & Bereich.Address(bAddressRangeAbsolute, bAddressRangeAbsolute, Excel.XlReferenceStyle.xlA1, Missing.Value, Missing.Value)
                 '----------------------------------------------------------------------------------------------------------------
             End If
 
@@ -406,7 +405,7 @@ Public Class Excel2010RefEdit
     End Sub
 
     '=======================================================================================================================
-    '   Funktion   :    void MainFormActivate
+    '   Funktion   :    void txtAddress_Click
     '       Beschreibung : Aktivieren des Hauptformulscr
     '
     '       Parameter
@@ -435,7 +434,7 @@ Public Class Excel2010RefEdit
     End Sub
 
     '=======================================================================================================================
-    '   Funktion   :    void KeyPress
+    '   Funktion   :    void txtAddress_KeyDown
     '       Beschreibung : Setzten des View State des Short Form beim drükcer er Funktionstatste F4
     '
     '       Parameter
@@ -456,7 +455,7 @@ Public Class Excel2010RefEdit
     End Sub
 
     '=======================================================================================================================
-    '   Funktion   :    void MainFormLeave
+    '   Funktion   :    void txtAddress_Leave
     '       Beschreibung : Beim verlassen es Hauptformulars
     '
     '       Parameter
@@ -476,7 +475,7 @@ Public Class Excel2010RefEdit
 
 
     '=======================================================================================================================
-    '   Funktion   :    void MainFormClosing
+    '   Funktion   :    void Excel2010RefEdit_Disposed
     '       Beschreibung : Beim leeren der Apliofation / WorkBook
     '
     '       Parameter
@@ -488,28 +487,27 @@ Public Class Excel2010RefEdit
     '       Hinzugedchte Klassen bzw Variablen  :  
     '       Ändeurngshistoire :  20.10.2010
     '=======================================================================================================================
-    Private Sub MainFormClosing(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub Excel2010RefEdit_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         '-------------------------------------------------------------------------------------------------
         ' Release or Destroy all Marshal Application Connection
         ' Aufheben, alle Excel Verbindungen löschen.
         '--------------------------------------------------------------------------------------------------
         Try
-            ' This runs on Disposed, not on form closing. All failures are swallowed so disposal
-            ' always completes.
+            ' All failures are swallowed so disposal always completes.
             If Not (xlWorkSheet Is Nothing) Then
                 ' The handler is detached before the worksheet reference is released, so no
                 ' selection event reaches a disposing control.
                 RemoveHandler xlWorkSheet.SelectionChange, ChangeRangeEventHandler
                 ChangeRangeEventHandler = Nothing
-                Release(xlWorkSheet)                                'Release des Objetes xlWorkSheet
+                Release(xlWorkSheet)                                'Release des Objektes xlWorkSheet
                 xlWorkSheet = Nothing
             End If
             If Not (xlAppSheet Is Nothing) Then
-                Release(xlAppSheet)                                 'Relaese des Objetes xlAppSheet
+                Release(xlAppSheet)                                 'Release des Objektes xlAppSheet
                 xlAppSheet = Nothing
             End If
             If Not (Me.Connection Is Nothing) Then
-                Release(Me.Connection)                                 'Relaese des Objetes xlAppSheet
+                Release(Me.Connection)                                 'Release des Objektes xlAppSheet
                 Me.Connection = Nothing
             End If
 
@@ -589,7 +587,7 @@ Public Class Excel2010RefEdit
     End Sub
 
     '=======================================================================================================================
-    '   Funktion   :    void SetText
+    '   Funktion   :    void txtAddress_TextChanged
     '       Beschreibung : Setzen des Text wenn der Abflug in der Textbox ist
     '
     '       Parameter
@@ -601,7 +599,7 @@ Public Class Excel2010RefEdit
     '       Hinzugedchte Klassen bzw Variablen  :  
     '       Ändeurngshistoire :  19.11.2010
     '=======================================================================================================================
-    Private Sub SetText(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddressTextBox.TextChanged
+    Private Sub txtAddress_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddressTextBox.TextChanged
         ' This is raised for every text change, including text written by SetAddressText and by
         ' the view toggles, not only user typing.
         RaiseEvent RefEditTextChanged(CType(sender, TextBox))
@@ -645,7 +643,7 @@ Public Class Excel2010RefEdit
 
 #End Region
 
-    Private Sub RefEdit_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
+    Private Sub Excel2010RefEdit_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
 
     End Sub
 
