@@ -235,7 +235,7 @@ Public Class AXLPackageMacrosManager
         ' line keeps unsupported values away from the library.
         Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         ' Only exponential, simple and linear weighted averages are accepted. Any other Method
-        ' value, NotValid included, raises the parameter error before the library is called. This
+        ' value, axltaMovNone included, raises the parameter error before the library is called. This
         ' same three-way test is copied into every macro that takes Method, so a newly supported
         ' average type has to be added to each copy.
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
@@ -249,7 +249,7 @@ Public Class AXLPackageMacrosManager
     End Function
 
     ''' <summary>
-    ''' This reads high, low and volume with no Lag. It is the one macro using the NoFunctionsTA
+    ''' This reads high, low and volume with no Lag. It is the one macro using the BillWilliamsProfitunity
     ''' output type.
     ''' </summary>
     Public Function BillWilliamsProfitunity(HG As Object, LW As Object, VL As Object, Optional Order As Integer = 0) As Object Implements IMacrosManager.BillWilliamsProfitunity
@@ -260,7 +260,7 @@ Public Class AXLPackageMacrosManager
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
-        ' This is the only macro that writes with NoFunctionsTA instead of TimeAverage. It also
+        ' This is the only macro that writes with BillWilliamsProfitunity instead of Values. It also
         ' passes no warm-up count.
         BillWilliamsProfitunity = ServiceFunctions.ArrayToRange(dblResult, , Order, axlEnums.EnumTypeFunctionsTA.BillWilliamsProfitunity)
     End Function
