@@ -231,15 +231,15 @@ Public Class AXLPackageMacrosManager
         If dblOPHGLWCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
         ' Converting an Integer to the enum with CType does not reject numbers the enum leaves
-        ' undefined, so BBMethod can hold any integer at this point. Only the test on the next
+        ' undefined, so AverageType can hold any integer at this point. Only the test on the next
         ' line keeps unsupported values away from the library.
-        Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
+        Dim AverageType As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         ' Only exponential, simple and linear weighted averages are accepted. Any other Method
         ' value, axltaMovNone included, raises the parameter error before the library is called. This
         ' same three-way test is copied into every macro that takes Method, so a newly supported
         ' average type has to be added to each copy.
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
-        Dim dblResult() As Double = DraviVanManager.BalanceOfPower(dblOPHGLWCL, BBMethod, Lag)
+        Dim dblResult() As Double = DraviVanManager.BalanceOfPower(dblOPHGLWCL, AverageType, Lag)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
@@ -273,9 +273,9 @@ Public Class AXLPackageMacrosManager
         Dim dblCL() As Double = ServiceFunctions.ArgumentToArray(CL, , Order)
         If dblCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
-        Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
+        Dim AverageType As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
-        Dim dblResult() As Double = DraviVanManager.BollingerBand(dblCL, BBMethod, Lag, Deviation)
+        Dim dblResult() As Double = DraviVanManager.BollingerBand(dblCL, AverageType, Lag, Deviation)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
@@ -342,11 +342,11 @@ Public Class AXLPackageMacrosManager
         Dim dblHGLWCL(,) As Double = ServiceFunctions.ArgumentToArrayHLOCV(Nothing, HG, LW, CL, Nothing, Order)
         If dblHGLWCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
-        Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
+        Dim AverageType As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         ' The library call order is (data, method, Lag); EaseOfMovement and Envelope put the
         ' method last.
-        Dim dblResult() As Double = DraviVanManager.CCI(dblHGLWCL, BBMethod, Lag)
+        Dim dblResult() As Double = DraviVanManager.CCI(dblHGLWCL, AverageType, Lag)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
@@ -363,9 +363,9 @@ Public Class AXLPackageMacrosManager
         Dim dblHGLWCL(,) As Double = ServiceFunctions.ArgumentToArrayHLOCV(Nothing, HG, LW, CL, Nothing, Order)
         If dblHGLWCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
-        Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
+        Dim AverageType As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
-        Dim dblResult() As Double = DraviVanManager.CCI(dblHGLWCL, BBMethod, Lag)
+        Dim dblResult() As Double = DraviVanManager.CCI(dblHGLWCL, AverageType, Lag)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
@@ -505,13 +505,13 @@ Public Class AXLPackageMacrosManager
         Dim dblHGLWCL(,) As Double = ServiceFunctions.ArgumentToArrayHLOCV(Nothing, HG, LW, Nothing, VL, Order)
         If dblHGLWCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
-        Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
+        Dim AverageType As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         ' The library call here takes (data, Lag, method), while CCI and BalanceOfPower take
         ' (data, method, Lag). This file runs with Option Strict off, as the untyped parameter of
         ' ArgumentToValue shows. An Integer and the enum convert implicitly in either direction,
         ' so a swapped order would still compile.
-        Dim dblResult() As Double = DraviVanManager.EaseOfMovement(dblHGLWCL, Lag, BBMethod)
+        Dim dblResult() As Double = DraviVanManager.EaseOfMovement(dblHGLWCL, Lag, AverageType)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
@@ -527,11 +527,11 @@ Public Class AXLPackageMacrosManager
         Dim dblCL() As Double = ServiceFunctions.ArgumentToArray(CL, , Order)
         If dblCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
-        Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
+        Dim AverageType As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         ' The argument order is (data, Lag, Percent, method). Percent is an Integer and plays no
         ' part in the warm-up count.
-        Dim dblResult() As Double = DraviVanManager.Envelope(dblCL, Lag, Percent, BBMethod)
+        Dim dblResult() As Double = DraviVanManager.Envelope(dblCL, Lag, Percent, AverageType)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
@@ -1041,10 +1041,10 @@ Public Class AXLPackageMacrosManager
         Dim dblCL() As Double = ServiceFunctions.ArgumentToArray(CL, , Order)
         If dblCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
-        Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
+        Dim AverageType As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
         ' The oscillator calls take the method last, after both lags.
-        Dim dblResult() As Double = DraviVanManager.PriceOscillatorPercentDiff(dblCL, Lag, Lag2, BBMethod)
+        Dim dblResult() As Double = DraviVanManager.PriceOscillatorPercentDiff(dblCL, Lag, Lag2, AverageType)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
@@ -1060,9 +1060,9 @@ Public Class AXLPackageMacrosManager
         Dim dblCL() As Double = ServiceFunctions.ArgumentToArray(CL, , Order)
         If dblCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
-        Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
+        Dim AverageType As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
-        Dim dblResult() As Double = DraviVanManager.PriceOscillatorPointsDiff(dblCL, Lag, Lag2, BBMethod)
+        Dim dblResult() As Double = DraviVanManager.PriceOscillatorPointsDiff(dblCL, Lag, Lag2, AverageType)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
@@ -1079,9 +1079,9 @@ Public Class AXLPackageMacrosManager
         Dim dblOPCL(,) As Double = ServiceFunctions.ArgumentToArrayHLOCV(OP, Nothing, Nothing, CL, Nothing, Order)
         If dblOPCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
-        Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
+        Dim AverageType As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
-        Dim dblResult() As Double = DraviVanManager.QstickIndicator(dblOPCL, Lag, BBMethod)
+        Dim dblResult() As Double = DraviVanManager.QstickIndicator(dblOPCL, Lag, AverageType)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
@@ -1299,9 +1299,9 @@ Public Class AXLPackageMacrosManager
         Dim dblVL() As Double = ServiceFunctions.ArgumentToArray(VL, , Order)
         If dblVL Is Nothing Then Throw New AXLFunParametersNotValidException
 
-        Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
+        Dim AverageType As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
-        Dim dblResult() As Double = DraviVanManager.VolumeOscillatorPercentDiff(dblVL, Lag, Lag2, BBMethod)
+        Dim dblResult() As Double = DraviVanManager.VolumeOscillatorPercentDiff(dblVL, Lag, Lag2, AverageType)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
@@ -1317,9 +1317,9 @@ Public Class AXLPackageMacrosManager
         Dim dblVL() As Double = ServiceFunctions.ArgumentToArray(VL, , Order)
         If dblVL Is Nothing Then Throw New AXLFunParametersNotValidException
 
-        Dim BBMethod As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
+        Dim AverageType As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
-        Dim dblResult() As Double = DraviVanManager.VolumeOscillatorPointsDiff(dblVL, Lag, Lag2, BBMethod)
+        Dim dblResult() As Double = DraviVanManager.VolumeOscillatorPointsDiff(dblVL, Lag, Lag2, AverageType)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
