@@ -209,10 +209,10 @@ Public Class AXLPackageMacrosManager
     ''' This reads high, low and close; the volume slot is left empty.
     ''' </summary>
     Public Function AverageTrueRange(HG As Object, LW As Object, CL As Object, Optional Lag As Integer = 14, Optional Order As Integer = 0) As Object Implements IMacrosManager.AverageTrueRange
-        Dim dblCLHLV(,) As Double = ServiceFunctions.ArgumentToArrayHLOCV(Nothing, HG, LW, CL, Nothing, Order)
-        If dblCLHLV Is Nothing Then Throw New AXLFunParametersNotValidException
+        Dim dblHGLWCL(,) As Double = ServiceFunctions.ArgumentToArrayHLOCV(Nothing, HG, LW, CL, Nothing, Order)
+        If dblHGLWCL Is Nothing Then Throw New AXLFunParametersNotValidException
 
-        Dim dblResult() As Double = DraviVanManager.AverageTrueRange(dblCLHLV, Lag)
+        Dim dblResult() As Double = DraviVanManager.AverageTrueRange(dblHGLWCL, Lag)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
@@ -502,8 +502,8 @@ Public Class AXLPackageMacrosManager
     ''' different argument order at the library call.
     ''' </summary>
     Public Function EaseOfMovement(HG As Object, LW As Object, VL As Object, Optional Lag As Integer = 14, Optional Method As Integer = 1, Optional Order As Integer = 0) As Object Implements IMacrosManager.EaseOfMovement
-        Dim dblHGLWCL(,) As Double = ServiceFunctions.ArgumentToArrayHLOCV(Nothing, HG, LW, Nothing, VL, Order)
-        If dblHGLWCL Is Nothing Then Throw New AXLFunParametersNotValidException
+        Dim dblHGLWVL(,) As Double = ServiceFunctions.ArgumentToArrayHLOCV(Nothing, HG, LW, Nothing, VL, Order)
+        If dblHGLWVL Is Nothing Then Throw New AXLFunParametersNotValidException
 
         Dim AverageType As CTAFunctions.axltaMovingAverageType = CType(Method, CTAFunctions.axltaMovingAverageType)
         If Method = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovNone Or (Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple And Method <> TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovLinearWeighted) Then Throw New AXLFunParametersNotValidException
@@ -511,7 +511,7 @@ Public Class AXLPackageMacrosManager
         ' (data, method, Lag). This file runs with Option Strict off, as the untyped parameter of
         ' ArgumentToValue shows. An Integer and the enum convert implicitly in either direction,
         ' so a swapped order would still compile.
-        Dim dblResult() As Double = DraviVanManager.EaseOfMovement(dblHGLWCL, Lag, AverageType)
+        Dim dblResult() As Double = DraviVanManager.EaseOfMovement(dblHGLWVL, Lag, AverageType)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
@@ -726,10 +726,10 @@ Public Class AXLPackageMacrosManager
     ''' This reads high, low and volume with no Lag, and passes no warm-up count.
     ''' </summary>
     Public Function MarketFacilitationIndex(HG As Object, LW As Object, VL As Object, Optional Order As Integer = 0) As Object Implements IMacrosManager.MarketFacilitationIndex
-        Dim dblCLHLV(,) As Double = ServiceFunctions.ArgumentToArrayHLOCV(Nothing, HG, LW, Nothing, VL, Order)
-        If dblCLHLV Is Nothing Then Throw New AXLFunParametersNotValidException
+        Dim dblHGLWVL(,) As Double = ServiceFunctions.ArgumentToArrayHLOCV(Nothing, HG, LW, Nothing, VL, Order)
+        If dblHGLWVL Is Nothing Then Throw New AXLFunParametersNotValidException
 
-        Dim dblResult() As Double = DraviVanManager.MarketFacilitationIndex(dblCLHLV)
+        Dim dblResult() As Double = DraviVanManager.MarketFacilitationIndex(dblHGLWVL)
         If dblResult Is Nothing Then Throw New AXLFunParametersNotValidException
         DraviVanManager.ReplaceValueNanToNull(dblResult)
 
