@@ -55,24 +55,21 @@ Public Class DraviVanPackageRibbon
     End Sub
 
     Private Sub btnDraviVan_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnDraviVan.Click
-        Dim _dManager = DraviVanManager
         BelriRa.DraviVanManager.GroupNameProduct = GroupNameProduct
         BelriRa.DraviVanManager.GroupProduct = GroupProduct
-        _dManager.RunManager()
+        DraviVanManager.RunManager()
     End Sub
 
     Private Sub btnSettings_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnSettings.Click
-        Dim _dManager = DraviVanManager
         BelriRa.DraviVanManager.GroupNameProduct = GroupNameProduct
         BelriRa.DraviVanManager.GroupProduct = GroupProduct
-        _dManager.RunSettings()
+        DraviVanManager.RunSettings()
     End Sub
 
     Private Sub ButtonRunGroup_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles ButtonRunGroup.Click
-        Dim _dManager = DraviVanManager
         BelriRa.DraviVanManager.GroupNameProduct = GroupNameProduct
         BelriRa.DraviVanManager.GroupProduct = GroupProduct
-        _dManager.RunGroupFunctions()
+        DraviVanManager.RunGroupFunctions()
     End Sub
 
     Private Sub LoadLanguages()
@@ -180,10 +177,9 @@ Public Class DraviVanPackageRibbon
     End Sub
 
     Private Sub btnNewVersion_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnNewVersion.Click
-        Dim _dManager = DraviVanManager
         BelriRa.DraviVanManager.GroupNameProduct = GroupNameProduct
         BelriRa.DraviVanManager.GroupProduct = GroupProduct
-        _dManager.RunAutoupdate(True)
+        DraviVanManager.RunAutoupdate(True)
     End Sub
 
 End Class
