@@ -1,7 +1,6 @@
 Option Strict On
 Option Explicit On
 
-Imports Microsoft.Office.Core
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel
 

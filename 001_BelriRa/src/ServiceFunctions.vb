@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports Microsoft.Office.Core
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel
 
@@ -13,7 +12,6 @@ Imports System.Xml.Serialization
 Imports Microsoft.VisualBasic.CallType
 
 
-Imports BelriRa.FunctionsBase
 Imports BelriRa.axlEnums
 Imports BelriRa.DraviVanManager
 Imports BelriRa.MyExcelProperties

@@ -1,4 +1,3 @@
-Imports MlRuntime.MlFunctions
 Imports BelriRa.axlEnums
 
 Public Class SettingsForm
