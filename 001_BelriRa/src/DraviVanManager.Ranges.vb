@@ -14,20 +14,6 @@ Partial Public Class DraviVanManager
     Private Const HeaderDate As String = "*"
     Private Const MsgNoRange As String = "#N/A"
 
-    ''' <summary>
-    ''' The header names and user groups live in the add-in's settings.
-    ''' </summary>
-    Private Shared ReadOnly Property Setting As My.MySettings
-        Get
-            Return My.Settings
-        End Get
-    End Property
-    Friend Shared ReadOnly Property GetInstance As My.MySettings
-        Get
-            Return My.Settings
-        End Get
-    End Property
-
     Private Function OrtogonallyData(ByRef FieldHeaderOpen As String, ByRef FieldHeaderHigh As String, ByRef FieldHeaderLow As String, _
                                      ByRef FieldHeaderClose As String, ByRef FieldHeaderVolume As String, _
                                      ByRef FieldHeaderAdjClose As String, ByRef FieldHeaderOpenInterest As String, _
@@ -54,7 +40,7 @@ Partial Public Class DraviVanManager
                             TextValue = UCase(.Range(AddrTicker).Cells(indexRow, indexReg).Value)
                             Select Case TextValue
 
-                                Case UCase(Setting.HeadersOpen)
+                                Case UCase(My.Settings.HeadersOpen)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
                                     ' Each price range runs from the row below its header down
                                     ' to the last used row, for example "B2:B250" for a header
@@ -62,27 +48,27 @@ Partial Public Class DraviVanManager
                                     ' met again later overwrites the earlier range.
                                     FieldHeaderOpen = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
 
-                                Case UCase(Setting.HeadersHigh)
+                                Case UCase(My.Settings.HeadersHigh)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
                                     FieldHeaderHigh = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
 
-                                Case UCase(Setting.HeadersLow)
+                                Case UCase(My.Settings.HeadersLow)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
                                     FieldHeaderLow = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
 
-                                Case UCase(Setting.HeadersClose)
+                                Case UCase(My.Settings.HeadersClose)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
                                     FieldHeaderClose = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
 
-                                Case UCase(Setting.HeadersVolume)
+                                Case UCase(My.Settings.HeadersVolume)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
                                     FieldHeaderVolume = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
 
-                                Case UCase(Setting.HeadersAdjClose)
+                                Case UCase(My.Settings.HeadersAdjClose)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
                                     FieldHeaderAdjClose = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
 
-                                Case UCase(Setting.HeadersOpenInterest)
+                                Case UCase(My.Settings.HeadersOpenInterest)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
                                     FieldHeaderOpenInterest = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
                             End Select

@@ -185,7 +185,7 @@ Partial Public Class DraviVanManager
 
                         'Adding user group here
 
-                        Dim DataGridetail As ArrayList = DraviVanManager.GetInstance.ArrayDataGridUserGroup
+                        Dim DataGridetail As ArrayList = My.Settings.ArrayDataGridUserGroup
 
                         Dim GroupDetailItem As String
 
@@ -266,11 +266,11 @@ Partial Public Class DraviVanManager
     Public Shared Function ReturnAllGroips() As String()
 
         ' Without user groups the shared ArrayGroupFunctions array itself is returned, not a copy.
-        If Not DraviVanManager.GetInstance.ArrayDataGridUserGroup Is Nothing Then
+        If Not My.Settings.ArrayDataGridUserGroup Is Nothing Then
             Dim ilBound As Integer = UBound(ArrayGroupFunctions)
 
             Dim strGroup As String = Nothing
-            Dim DataGridetail As ArrayList = DraviVanManager.GetInstance.ArrayDataGridUserGroup
+            Dim DataGridetail As ArrayList = My.Settings.ArrayDataGridUserGroup
             Dim NumGroup As Integer = DataGridetail.Count
             ' The array gets one slot per built-in group plus one per user row. For example,
             ' UBound 7 (8 built-ins) and 3 user rows give UBound 10, so indexes 0 to 10.
