@@ -6,7 +6,7 @@ Imports EncryptData
 Partial Public Class DraviVanManager
 
     ''' <summary>
-    ''' OrtogonallyData scans the sheet from this cell; ShortModuleName finds the last used cell
+    ''' FindPriceRanges scans the sheet from this cell; LastUsedCellAddress finds the last used cell
     ''' from it, or by the last cells that HeaderDate (any text) finds when the last cell is blank
     ''' or holds MsgNoRange.
     ''' </summary>
@@ -14,30 +14,30 @@ Partial Public Class DraviVanManager
     Private Const HeaderDate As String = "*"
     Private Const MsgNoRange As String = "#N/A"
 
-    Private Function OrtogonallyData(ByRef FieldHeaderOpen As String, ByRef FieldHeaderHigh As String, ByRef FieldHeaderLow As String, _
+    Private Function FindPriceRanges(ByRef FieldHeaderOpen As String, ByRef FieldHeaderHigh As String, ByRef FieldHeaderLow As String, _
                                      ByRef FieldHeaderClose As String, ByRef FieldHeaderVolume As String, _
                                      ByRef FieldHeaderAdjClose As String, ByRef FieldHeaderOpenInterest As String, _
                                      ByRef FieldTicker As String) As Boolean
-        OrtogonallyData = False
+        FindPriceRanges = False
         Dim xlsPrice As Worksheet
         Try
-            Dim nameOndarah As String = Nothing
-            Dim indexTicker As Integer = -1
-            Dim indexCodeReg As Integer = 4
+            Dim lastCellAddress As String = Nothing
+            Dim lastRow As Integer = -1
+            Dim headerRowLimit As Integer = 4
             Dim indexBeginPrice As Integer = -1
             Dim TextValue As String = Nothing
             xlsPrice = MyExcelProperties.MyExcel.ActiveWorkbook.ActiveSheet
             If xlsPrice IsNot Nothing Then
                 With xlsPrice
-                    nameOndarah = ShortModuleName(.Name, AddrTicker)
-                    indexTicker = .Range(nameOndarah).Row
-                    Dim indexCol As Integer = .Range(nameOndarah).Column
+                    lastCellAddress = LastUsedCellAddress(.Name, AddrTicker)
+                    lastRow = .Range(lastCellAddress).Row
+                    Dim lastColumn As Integer = .Range(lastCellAddress).Column
                     ' Only rows 1 to 5 of the ticker range are scanned for headers, because
-                    ' the loop exits once indexRow passes indexCodeReg (4). Columns run from 1
+                    ' the loop exits once indexRow passes headerRowLimit (4). Columns run from 1
                     ' to the last used column.
-                    For indexRow As Integer = 1 To indexTicker
-                        For indexReg As Integer = 1 To indexCol
-                            TextValue = UCase(.Range(AddrTicker).Cells(indexRow, indexReg).Value)
+                    For indexRow As Integer = 1 To lastRow
+                        For indexColumn As Integer = 1 To lastColumn
+                            TextValue = UCase(.Range(AddrTicker).Cells(indexRow, indexColumn).Value)
                             Select Case TextValue
 
                                 Case UCase(My.Settings.HeadersOpen)
@@ -46,43 +46,43 @@ Partial Public Class DraviVanManager
                                     ' to the last used row, for example "B2:B250" for a header
                                     ' in row 1 with the last cell in row 250. A header text
                                     ' met again later overwrites the earlier range.
-                                    FieldHeaderOpen = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
+                                    FieldHeaderOpen = .Range(AddrTicker).Cells(indexRow + 1, indexColumn).Address(False, False) & ":" & .Range(AddrTicker).Cells(lastRow, indexColumn).Address(False, False)
 
                                 Case UCase(My.Settings.HeadersHigh)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
-                                    FieldHeaderHigh = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
+                                    FieldHeaderHigh = .Range(AddrTicker).Cells(indexRow + 1, indexColumn).Address(False, False) & ":" & .Range(AddrTicker).Cells(lastRow, indexColumn).Address(False, False)
 
                                 Case UCase(My.Settings.HeadersLow)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
-                                    FieldHeaderLow = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
+                                    FieldHeaderLow = .Range(AddrTicker).Cells(indexRow + 1, indexColumn).Address(False, False) & ":" & .Range(AddrTicker).Cells(lastRow, indexColumn).Address(False, False)
 
                                 Case UCase(My.Settings.HeadersClose)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
-                                    FieldHeaderClose = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
+                                    FieldHeaderClose = .Range(AddrTicker).Cells(indexRow + 1, indexColumn).Address(False, False) & ":" & .Range(AddrTicker).Cells(lastRow, indexColumn).Address(False, False)
 
                                 Case UCase(My.Settings.HeadersVolume)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
-                                    FieldHeaderVolume = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
+                                    FieldHeaderVolume = .Range(AddrTicker).Cells(indexRow + 1, indexColumn).Address(False, False) & ":" & .Range(AddrTicker).Cells(lastRow, indexColumn).Address(False, False)
 
                                 Case UCase(My.Settings.HeadersAdjClose)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
-                                    FieldHeaderAdjClose = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
+                                    FieldHeaderAdjClose = .Range(AddrTicker).Cells(indexRow + 1, indexColumn).Address(False, False) & ":" & .Range(AddrTicker).Cells(lastRow, indexColumn).Address(False, False)
 
                                 Case UCase(My.Settings.HeadersOpenInterest)
                                     If indexBeginPrice = -1 Then indexBeginPrice = indexRow
-                                    FieldHeaderOpenInterest = .Range(AddrTicker).Cells(indexRow + 1, indexReg).Address(False, False) & ":" & .Range(AddrTicker).Cells(indexTicker, indexReg).Address(False, False)
+                                    FieldHeaderOpenInterest = .Range(AddrTicker).Cells(indexRow + 1, indexColumn).Address(False, False) & ":" & .Range(AddrTicker).Cells(lastRow, indexColumn).Address(False, False)
                             End Select
-                        Next indexReg
-                        If indexRow > indexCodeReg Then Exit For
+                        Next indexColumn
+                        If indexRow > headerRowLimit Then Exit For
                     Next indexRow
                     ' The result is True only if at least one header matched. Any exception is
                     ' swallowed and leaves it False.
                     If indexBeginPrice > 0 Then
                         ' The ticker range is the column just right of the last used column,
                         ' starting below the first header row found.
-                        FieldTicker = .Range(AddrTicker).Cells(indexBeginPrice + 1, indexCol + 1).Address(False, False) _
-                                    & ":" & .Range(AddrTicker).Cells(indexTicker, indexCol + 1).Address(False, False)
-                        OrtogonallyData = True
+                        FieldTicker = .Range(AddrTicker).Cells(indexBeginPrice + 1, lastColumn + 1).Address(False, False) _
+                                    & ":" & .Range(AddrTicker).Cells(lastRow, lastColumn + 1).Address(False, False)
+                        FindPriceRanges = True
                     End If
                 End With
                 xlsPrice = Nothing
@@ -92,37 +92,37 @@ Partial Public Class DraviVanManager
         End Try
     End Function
 
-    Private Function ShortModuleName(mName As String, AddrTicker As String) As String
-        Dim NumRow As Integer = 11 'Constant "xlCellTypeLastCell"
-        Dim EndRowRange As Integer = 1 'Constant "xlByRows"
-        Dim EndColRange As Integer = 2 'Constant "xlPrevious"
-        Dim SearchBy As Integer = 2 'Constant "xlByColumns"
+    Private Function LastUsedCellAddress(mName As String, AddrTicker As String) As String
+        Dim xlCellTypeLastCell As Integer = 11
+        Dim xlByRows As Integer = 1
+        Dim xlPrevious As Integer = 2
+        Dim xlByColumns As Integer = 2
         Dim LastCell As String = Nothing
         Dim StrOut As String = AddrTicker
         On Error GoTo ExitError
-        ShortModuleName = AddrTicker
+        LastUsedCellAddress = AddrTicker
 
         Dim xls As Microsoft.Office.Interop.Excel.Worksheet = MyExcelProperties.MyExcel.Worksheets.Item(mName)
         Dim XRange As String
         With xls
-            ' SpecialCells(11) gives the last used cell of the range, which serves as the
+            ' SpecialCells(xlCellTypeLastCell) gives the last used cell of the range, which serves as the
             ' bottom-right corner of the data.
-            XRange = .Range(AddrTicker).SpecialCells(NumRow).Address(RowAbsolute:=False, ColumnAbsolute:=False)
+            XRange = .Range(AddrTicker).SpecialCells(xlCellTypeLastCell).Address(RowAbsolute:=False, ColumnAbsolute:=False)
             LastCell = CStr(.Range(XRange).Value)
             If XRange = AddrTicker Then
-                ShortModuleName = XRange
+                LastUsedCellAddress = XRange
             Else
                 ' When the last cell is blank or holds MsgNoRange, the corner is rebuilt
                 ' instead. Searching backwards from the sheet's last cell, it takes the row of
                 ' the last used cell by rows and the column of the last used cell by columns.
                 If LastCell = String.Empty Or LastCell = MsgNoRange Then
-                    Dim indexRow As Integer = .Cells.Find(What:=HeaderDate, After:=.Cells.SpecialCells(NumRow),
-                                                          SearchOrder:=EndRowRange, SearchDirection:=EndColRange).Row
-                    Dim indexCol As Integer = .Cells.Find(What:=HeaderDate, After:=.Cells.SpecialCells(NumRow),
-                                                          SearchOrder:=SearchBy, SearchDirection:=EndColRange).Column
-                    ShortModuleName = CStr(.Cells(indexRow, indexCol).Address(False, False))
+                    Dim indexRow As Integer = .Cells.Find(What:=HeaderDate, After:=.Cells.SpecialCells(xlCellTypeLastCell),
+                                                          SearchOrder:=xlByRows, SearchDirection:=xlPrevious).Row
+                    Dim lastColumn As Integer = .Cells.Find(What:=HeaderDate, After:=.Cells.SpecialCells(xlCellTypeLastCell),
+                                                          SearchOrder:=xlByColumns, SearchDirection:=xlPrevious).Column
+                    LastUsedCellAddress = .Cells(indexRow, lastColumn).Address(False, False)
                 Else
-                    ShortModuleName = .Range(AddrTicker).SpecialCells(NumRow).Address(RowAbsolute:=False, ColumnAbsolute:=False)
+                    LastUsedCellAddress = .Range(AddrTicker).SpecialCells(xlCellTypeLastCell).Address(RowAbsolute:=False, ColumnAbsolute:=False)
                 End If
             End If
         End With
@@ -131,7 +131,7 @@ Partial Public Class DraviVanManager
 ' On any error the caller gets its own AddrTicker back unchanged.
 ExitError:
         Err.Clear()
-        ShortModuleName = StrOut
+        LastUsedCellAddress = StrOut
     End Function
 
     Public Shared Function CheckRangeAddress(ByRef FieldRange As String) As Boolean
@@ -229,8 +229,8 @@ ExitError:
     Public Shared Function ConvertR1C1toA1(app As Microsoft.Office.Interop.Excel.Application, iAddress As String) As String
         ConvertR1C1toA1 = iAddress
         On Error GoTo ConvertIaddressExit
-        ' -4150 is xlR1C1. In A1 style the input is returned untouched.
-        If app.ReferenceStyle = -4150 Then
+        ' In A1 style the input is returned untouched.
+        If app.ReferenceStyle = XlReferenceStyle.xlR1C1 Then
             ' A sheet prefix is kept, so SplitRangeReference reports and resolves the sheet named.
             ConvertR1C1toA1 = app.ConvertFormula(Formula:=iAddress, FromReferenceStyle:=XlReferenceStyle.xlR1C1, ToReferenceStyle:=XlReferenceStyle.xlA1)
         End If

@@ -754,7 +754,7 @@ Partial Public Class DraviVanManager
             End If
         End If
         ' Declared outside the view loop so each pass through ShowStep2 refills the same variables
-        ' through LoadAddress.
+        ' through FindPriceRanges.
         Dim AddressOpen As String = Nothing
         Dim AddressHigh As String = Nothing
         Dim AddressLow As String = Nothing
@@ -777,7 +777,7 @@ SelectView:
         ' wizard, and any other value ends the loop.
         Select Case NumberShowView
             Case axlEnums.EnumFormMatch.ShowStep2
-                OrtogonallyData(AddressOpen, AddressHigh, AddressLow, AddressClose, AddressVolume, AddressAdjClose, AddressOpenInt, AddressEmptyRange)
+                FindPriceRanges(AddressOpen, AddressHigh, AddressLow, AddressClose, AddressVolume, AddressAdjClose, AddressOpenInt, AddressEmptyRange)
                 ' Reset before the analysis form opens; without it a leftover ShowStep2 would
                 ' reopen the form after every close.
                 NumberShowView = axlEnums.EnumFormMatch.None
@@ -883,7 +883,7 @@ SelectView:
         Dim AddressAdjClose As String = Nothing
         Dim AddressOpenInt As String = Nothing
         Dim AddressEmptyRange As String = Nothing
-        OrtogonallyData(AddressOpen, AddressHigh, AddressLow, AddressClose, AddressVolume, AddressAdjClose, AddressOpenInt, AddressEmptyRange)
+        FindPriceRanges(AddressOpen, AddressHigh, AddressLow, AddressClose, AddressVolume, AddressAdjClose, AddressOpenInt, AddressEmptyRange)
 
 
         ' Open, High, Low, Close and Volume must all be non-Nothing. AdjClose, OpenInt and
