@@ -181,7 +181,7 @@ Partial Public Class DraviVanManager
 #End Region
 
 
-#Region "TA: Functions. AveragePositivwChanges"
+#Region "TA: Functions. AveragePositiveChanges"
     ''' <summary>
     '''  Average Positive Changes
     ''' </summary>
@@ -238,11 +238,11 @@ Partial Public Class DraviVanManager
     '''  Balance Of Power
     ''' </summary>
     ''' <param name="HLOCV">High, Low, Open, Close, and Volume [][] Time series</param>
-    ''' <param name="MovingAvaregeType">Moving Average Types. Default = SimpleMovingAverage</param>
+    ''' <param name="MovingAverageType">Moving Average Types. Default = SimpleMovingAverage</param>
     ''' <param name="Lag">Lag Time period range (number of periods)</param>
     ''' <returns>Double[], height=size of input array</returns>
     ''' <remarks>New function from version 6.5.5.TA4Net library. Returns Double[], Lag will set the array leading NO DATA (double.Nan) values.</remarks>
-    Public Shared Function BalanceOfPower(ByVal HLOCV As [Double](,), Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple, Optional ByVal Lag As Integer = 14) As [Double]()
+    Public Shared Function BalanceOfPower(ByVal HLOCV As [Double](,), Optional ByVal MovingAverageType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple, Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
         If FreeVersionExpired() Then Return Nothing
@@ -251,7 +251,7 @@ Partial Public Class DraviVanManager
             ' The average type comes before Lag both here and in the wrapper's signature.
             ' EaseOfMovement and Envelope put Lag first, so named arguments avoid mixing the two
             ' up.
-            Val = mTA4Net.BalanceOfPower(HLOCV, MovingAvaregeType, CLng(Lag))
+            Val = mTA4Net.BalanceOfPower(HLOCV, MovingAverageType, CLng(Lag))
 
         Catch ex As Exception
             MsgBox(Errors_Messages.errMessage(112) & ex.Message, MsgBoxStyle.Critical, Errors_Messages.errTitle(102))
@@ -293,12 +293,12 @@ Partial Public Class DraviVanManager
     '''  Bollinger Band
     ''' </summary>
     ''' <param name="CL">Close [] Time series</param>
-    ''' <param name="MovingAvaregeType">Moving Average Types. Default = SimpleMovingAverage</param>
+    ''' <param name="MovingAverageType">Moving Average Types. Default = SimpleMovingAverage</param>
     ''' <param name="Lag">Lag Time period range (number of periods). Default=14</param>
     ''' <param name="Deviation"> Default=7</param>
     ''' <returns>Double[] Upper,Middle,Lower . Height=3*size of input array</returns>
     ''' <remarks>New function from version 6.5.5.TA4Net library. Returns Double[], Lag will set the array leading NO DATA (double.Nan) values.</remarks>
-    Public Shared Function BollingerBand(ByVal CL As [Double](), Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple, Optional ByVal Lag As Integer = 14, Optional ByVal Deviation As Integer = 7) As [Double]()
+    Public Shared Function BollingerBand(ByVal CL As [Double](), Optional ByVal MovingAverageType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple, Optional ByVal Lag As Integer = 14, Optional ByVal Deviation As Integer = 7) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
         If FreeVersionExpired() Then Return Nothing
@@ -309,7 +309,7 @@ Partial Public Class DraviVanManager
             ' Deviation and the type values all convert to numbers and a swap could go unnoticed.
             ' Deviation is declared Integer, so only whole deviations can be requested here, and
             ' CLng only widens it.
-            Val = mTA4Net.BollingerBand(CL, CLng(Lag), CLng(Deviation), MovingAvaregeType)
+            Val = mTA4Net.BollingerBand(CL, CLng(Lag), CLng(Deviation), MovingAverageType)
 
         Catch ex As Exception
             MsgBox(Errors_Messages.errMessage(113) & ex.Message, MsgBoxStyle.Critical, Errors_Messages.errTitle(102))
@@ -407,18 +407,18 @@ Partial Public Class DraviVanManager
     '''  Commodity Channel Indexy
     ''' </summary>
     ''' <param name="HLOCV">High, Low, Open, Close, and Volume [][] Time series</param>
-    ''' <param name="MovingAvaregeType">Moving Average Types. Default = EMA</param>
+    ''' <param name="MovingAverageType">Moving Average Types. Default = EMA</param>
     ''' <param name="Lag">Lag Time period range (number of periods)</param>
     ''' <returns>Double[], height=size of input array</returns>
     ''' <remarks>New function from version 6.5.5.TA4Net library. Returns Double[], Lag will set the array leading NO DATA (double.Nan) values.</remarks>
-    Public Shared Function CCI(ByVal HLOCV As [Double](,), Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential, Optional ByVal Lag As Integer = 14) As [Double]()
+    Public Shared Function CCI(ByVal HLOCV As [Double](,), Optional ByVal MovingAverageType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovExponential, Optional ByVal Lag As Integer = 14) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
         If FreeVersionExpired() Then Return Nothing
 
         Try
             ' The type goes before Lag here, the same order as the wrapper's own parameters.
-            Val = mTA4Net.CCI(HLOCV, MovingAvaregeType, CLng(Lag))
+            Val = mTA4Net.CCI(HLOCV, MovingAverageType, CLng(Lag))
 
         Catch ex As Exception
             MsgBox(Errors_Messages.errMessage(118) & ex.Message, MsgBoxStyle.Critical, Errors_Messages.errTitle(102))
@@ -623,10 +623,10 @@ Partial Public Class DraviVanManager
     ''' </summary>
     ''' <param name="HLOCV">High, Low, Open, Close, and Volume [][] Time series</param>
     ''' <param name="Lag">Lag Time period range (number of periods)</param>
-    ''' <param name="MovingAvaregeType">Moving Average Types. Default = SimpleMovingAverage</param>
+    ''' <param name="MovingAverageType">Moving Average Types. Default = SimpleMovingAverage</param>
     ''' <returns>Double[], height=size of input array</returns>
     ''' <remarks>New function from version 6.5.5.TA4Net library. Returns Double[], Lag will set the array leading NO DATA (double.Nan) values.</remarks>
-    Public Shared Function EaseOfMovement(ByVal HLOCV As [Double](,), Optional ByVal Lag As Integer = 14, Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple) As [Double]()
+    Public Shared Function EaseOfMovement(ByVal HLOCV As [Double](,), Optional ByVal Lag As Integer = 14, Optional ByVal MovingAverageType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
         If FreeVersionExpired() Then Return Nothing
@@ -634,7 +634,7 @@ Partial Public Class DraviVanManager
         Try
             ' Lag comes before the type here, matching this wrapper's own parameter order.
             ' BalanceOfPower uses the opposite order.
-            Val = mTA4Net.EaseOfMovement(HLOCV, CLng(Lag), MovingAvaregeType)
+            Val = mTA4Net.EaseOfMovement(HLOCV, CLng(Lag), MovingAverageType)
 
         Catch ex As Exception
             MsgBox(Errors_Messages.errMessage(128) & ex.Message, MsgBoxStyle.Critical, Errors_Messages.errTitle(102))
@@ -652,10 +652,10 @@ Partial Public Class DraviVanManager
     ''' <param name="CL">Close [] Time series</param>
     ''' <param name="Lag">Lag Time period range (number of periods). Default=14</param>
     ''' <param name="Percent">percent. Default=20</param>
-    ''' <param name="MovingAvaregeType">Moving Average Types. Dafault = SimpleMovingAverage</param>
+    ''' <param name="MovingAverageType">Moving Average Types. Dafault = SimpleMovingAverage</param>
     ''' <returns>Double[] Upper,Lower . Height=2*size of input array</returns>
     ''' <remarks>New function from version 6.5.5.TA4Net library. Returns Double[], Lag will set the array leading NO DATA (double.Nan) values.</remarks>
-    Public Shared Function Envelope(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14, Optional ByVal Percent As Integer = 20, Optional ByVal MovingAvaregeType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple) As [Double]()
+    Public Shared Function Envelope(ByVal CL As [Double](), Optional ByVal Lag As Integer = 14, Optional ByVal Percent As Integer = 20, Optional ByVal MovingAverageType As TA4Net.CTAFunctions.axltaMovingAverageType = TA4Net.CTAFunctions.axltaMovingAverageType.axltaMovSimple) As [Double]()
         Dim Val As [Double]() = Nothing
         '--- check for registered object if not registered we are stop.
         If FreeVersionExpired() Then Return Nothing
@@ -664,7 +664,7 @@ Partial Public Class DraviVanManager
             ' Percent is declared Integer and converted with CDbl, so the library always receives
             ' a whole-number Double. For example, the default 20 arrives as 20.0, and fractional
             ' percentages cannot be requested through this wrapper.
-            Val = mTA4Net.Envelope(CL, CLng(Lag), CDbl(Percent), MovingAvaregeType)
+            Val = mTA4Net.Envelope(CL, CLng(Lag), CDbl(Percent), MovingAverageType)
 
         Catch ex As Exception
             MsgBox(Errors_Messages.errMessage(129) & ex.Message, MsgBoxStyle.Critical, Errors_Messages.errTitle(102))

@@ -186,39 +186,39 @@ Partial Public Class DraviVanManager
   ''' oscillators use the same default, so changing it in one place makes the related pairs
   ''' disagree unless the caller passes the type explicitly.
   ''' </summary>
-  Public Shared Function PriceOscillatorPercentDiff(CL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
+  Public Shared Function PriceOscillatorPercentDiff(CL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAverageType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
     If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
     Try
-      X = mTA4Net.PriceOscillatorPercentDiff(CL, Lag1, Lag2, MovingAvaregeType)
+      X = mTA4Net.PriceOscillatorPercentDiff(CL, Lag1, Lag2, MovingAverageType)
     Catch ex As Exception
       MsgBox(EncodedStrings.Decode(477530921) & ex.Message, MsgBoxStyle.Critical, EncodedStrings.Decode(477552066))
     End Try
     Return X
   End Function
 
-  Public Shared Function PriceOscillatorPointsDiff(CL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
+  Public Shared Function PriceOscillatorPointsDiff(CL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAverageType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
     If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
     Try
-      X = mTA4Net.PriceOscillatorPointsDiff(CL, Lag1, Lag2, MovingAvaregeType)
+      X = mTA4Net.PriceOscillatorPointsDiff(CL, Lag1, Lag2, MovingAverageType)
     Catch ex As Exception
       MsgBox(EncodedStrings.Decode(477530949) & ex.Message, MsgBoxStyle.Critical, EncodedStrings.Decode(477552066))
     End Try
     Return X
   End Function
 
-  Public Shared Function QstickIndicator(HLOCV(,) As Double, Optional Lag As Integer = 14, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
+  Public Shared Function QstickIndicator(HLOCV(,) As Double, Optional Lag As Integer = 14, Optional MovingAverageType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
     If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
     Try
-      X = mTA4Net.QstickIndicator(HLOCV, Lag, MovingAvaregeType)
+      X = mTA4Net.QstickIndicator(HLOCV, Lag, MovingAverageType)
     Catch ex As Exception
       MsgBox(EncodedStrings.Decode(477530982) & ex.Message, MsgBoxStyle.Critical, EncodedStrings.Decode(477552066))
     End Try
@@ -363,26 +363,26 @@ Partial Public Class DraviVanManager
   ''' VL is a one-dimensional volume series, not the HLOCV array. The caller must pass the volume
   ''' column alone.
   ''' </summary>
-  Public Shared Function VolumeOscillatorPercentDiff(VL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
+  Public Shared Function VolumeOscillatorPercentDiff(VL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAverageType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
     If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
     Try
-      X = mTA4Net.VolumeOscillatorPercentDiff(VL, Lag1, Lag2, MovingAvaregeType)
+      X = mTA4Net.VolumeOscillatorPercentDiff(VL, Lag1, Lag2, MovingAverageType)
     Catch ex As Exception
       MsgBox(EncodedStrings.Decode(477529183) & ex.Message, MsgBoxStyle.Critical, EncodedStrings.Decode(477552066))
     End Try
     Return X
   End Function
 
-  Public Shared Function VolumeOscillatorPointsDiff(VL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAvaregeType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
+  Public Shared Function VolumeOscillatorPointsDiff(VL() As Double, Optional Lag1 As Integer = 10, Optional Lag2 As Integer = 20, Optional MovingAverageType As CTAFunctions.axltaMovingAverageType = CTAFunctions.axltaMovingAverageType.axltaMovExponential) As Double()
     If FreeVersionExpired() Then
       Return Nothing
     End If
     Dim X() As Double = Nothing
     Try
-      X = mTA4Net.VolumeOscillatorPointsDiff(VL, Lag1, Lag2, MovingAvaregeType)
+      X = mTA4Net.VolumeOscillatorPointsDiff(VL, Lag1, Lag2, MovingAverageType)
     Catch ex As Exception
       MsgBox(EncodedStrings.Decode(477529210) & ex.Message, MsgBoxStyle.Critical, EncodedStrings.Decode(477552066))
     End Try
