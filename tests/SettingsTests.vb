@@ -53,7 +53,7 @@ Public Class SettingsTests
 
     ''' <summary>The saved group's function keys, as the category lists read them; Nothing if it is not saved.</summary>
     Private Shared Function SavedFunctions(ByVal group As String) As List(Of Integer)
-        Dim groups As String() = DraviVanManager.ReturnAllGroips()
+        Dim groups As String() = DraviVanManager.ReturnAllGroups()
         If Array.IndexOf(groups, group) < 0 Then Return Nothing
         Dim comments As New List(Of String), keys As New List(Of Integer)
         DraviVanManager.LoadListFunction(comments, keys, New ListBox, New RichTextBox, Array.IndexOf(groups, group), -1, group)

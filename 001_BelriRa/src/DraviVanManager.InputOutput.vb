@@ -287,9 +287,9 @@ Partial Public Class DraviVanManager
 
         Next X
 
-        '--- ToBayToSell
+        '--- ToBuyToSell
         If TypeFunctionsTA = axlEnums.EnumTypeFunctionsTA.Alert Then
-            ServiceFunctions.ToBayToSell(Output2, minAlertFunctions, maxAlertFunctions, False)
+            ServiceFunctions.ToBuyToSell(Output2, minAlertFunctions, maxAlertFunctions, False)
 
             '--- Bill Williams Profitunity
         ElseIf TypeFunctionsTA = axlEnums.EnumTypeFunctionsTA.BillWilliamsProfitunity Then

@@ -185,11 +185,11 @@ Partial Public Class DraviVanManager
 
                         'Adding user group here
 
-                        Dim DataGridetail As ArrayList = My.Settings.ArrayDataGridUserGroup
+                        Dim UserGroupRows As ArrayList = My.Settings.ArrayDataGridUserGroup
 
                         Dim GroupDetailItem As String
 
-                        For Each GroupDetailItem In DataGridetail
+                        For Each GroupDetailItem In UserGroupRows
                             ' A user-group row is GroupName"i|j|k|. The first field is the name
                             ' and the second is a "|"-separated list of ArrayFunctions indexes.
                             ' Any further fields are ignored.
@@ -263,15 +263,15 @@ Partial Public Class DraviVanManager
     End Sub
 
     'Return all Group Name + Group User 
-    Public Shared Function ReturnAllGroips() As String()
+    Public Shared Function ReturnAllGroups() As String()
 
         ' Without user groups the shared ArrayGroupFunctions array itself is returned, not a copy.
         If Not My.Settings.ArrayDataGridUserGroup Is Nothing Then
             Dim ilBound As Integer = UBound(ArrayGroupFunctions)
 
             Dim strGroup As String = Nothing
-            Dim DataGridetail As ArrayList = My.Settings.ArrayDataGridUserGroup
-            Dim NumGroup As Integer = DataGridetail.Count
+            Dim UserGroupRows As ArrayList = My.Settings.ArrayDataGridUserGroup
+            Dim NumGroup As Integer = UserGroupRows.Count
             ' The array gets one slot per built-in group plus one per user row. For example,
             ' UBound 7 (8 built-ins) and 3 user rows give UBound 10, so indexes 0 to 10.
             Dim ArrayAllGroupFunc(ilBound + NumGroup) As String
@@ -287,7 +287,7 @@ Partial Public Class DraviVanManager
 
             Dim GroupDetailItem As String
 
-            For Each GroupDetailItem In DataGridetail
+            For Each GroupDetailItem In UserGroupRows
                 Dim arrGroupDetailItem() As String = Split(GroupDetailItem, ControlChars.Quote)
                 Dim arrLBound As Integer = LBound(arrGroupDetailItem)
                 Dim arrUBound As Integer = UBound(arrGroupDetailItem)

@@ -290,7 +290,7 @@ Public Class GroupRunForm
                .ComboBoxTypeMethodGroup)
 
             Call DraviVanManager.LoadListBox(ListBoxCategory, _
-                                                DraviVanManager.ReturnAllGroips, _
+                                                DraviVanManager.ReturnAllGroups, _
                                                 .ListBoxCategoryRunGroup)
             RichTextBoxDescription.Update()
 

@@ -5,7 +5,7 @@ Public Class LanguageManager
     ''' <summary>
     '''     Thay đổi ngôn ngữ giao diện
     ''' </summary>
-    Public Shared Sub ChangeInterfaceLangugae(language as CultureInfo)
+    Public Shared Sub ChangeInterfaceLanguage(language as CultureInfo)
 
         ' The culture is applied here before the broadcast, so this copy switches before others
         ' are told.

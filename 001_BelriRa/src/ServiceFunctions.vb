@@ -302,7 +302,7 @@ x:
         ' Labelling runs after blanking. Blanked warm-up cells are not numeric, so they stay empty
         ' instead of getting alert or flag text.
         If TypeFunctionsTA = EnumTypeFunctionsTA.Alert Then
-            Call ToBayToSell(NewArr, minAlertFunctions, maxAlertFunctions, IsHorizontal = True)
+            Call ToBuyToSell(NewArr, minAlertFunctions, maxAlertFunctions, IsHorizontal = True)
             Return NewArr
         ElseIf TypeFunctionsTA = EnumTypeFunctionsTA.BillWilliamsProfitunity Then
             Call GreenSquatFadeFake(NewArr, IsHorizontal = True)
@@ -317,7 +317,7 @@ x:
     ''' <summary>
     ''' Ïåðåâîäèò â ôóíêöèè ALERT
     ''' </summary>
-    Public Shared Sub ToBayToSell(ByRef NewArr As Object(,), ByRef minAlertFunctions As Double, ByRef maxAlertFunctions As Double, Optional ByVal IsHorizontal As Boolean = False)
+    Public Shared Sub ToBuyToSell(ByRef NewArr As Object(,), ByRef minAlertFunctions As Double, ByRef maxAlertFunctions As Double, Optional ByVal IsHorizontal As Boolean = False)
         ' Horizontal data must sit in row 0 and vertical data in column 0, which are the shapes
         ' ArrayToRange builds.
         Dim I As Integer, J As Integer

@@ -98,7 +98,7 @@ Public Class WizardForm
         ' The functions list is filled only by a category selection, so it may still be empty
         ' here, or shorter than when the index was saved: a saved index past the end selects the
         ' first item, as LoadListBox does.
-        DraviVanManager.LoadListBox(ListBoxCategory, DraviVanManager.ReturnAllGroips(), q.ListBoxCategory)
+        DraviVanManager.LoadListBox(ListBoxCategory, DraviVanManager.ReturnAllGroups(), q.ListBoxCategory)
         If (ListBoxFunctions.Items.Count > 0) Then
             ListBoxFunctions.SelectedIndex = If(q.SelectedIndexFunction < ListBoxFunctions.Items.Count, q.SelectedIndexFunction, 0)
         End If

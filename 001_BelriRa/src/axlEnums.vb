@@ -24,7 +24,7 @@ Public Class axlEnums
 	''' Numbered 0 to 3 by position rather than with Excel's XlBordersIndex values, so they cannot
 	''' be passed to Excel's Borders as they stand.
 	''' </summary>
-	Public Enum axlBordets
+	Public Enum axlBorders
 		xlEdgeLeft
 		xlEdgeTop
 		xlEdgeBottom

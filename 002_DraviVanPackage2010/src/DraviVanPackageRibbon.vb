@@ -128,7 +128,7 @@ Public Class DraviVanPackageRibbon
         ' The selection is the item that best matches the saved culture (the first item if none
         ' does).
         cboxLanguage.SelectedItemIndex = _selectedLanguageIndex
-        LanguageManager.ChangeInterfaceLangugae(cboxLanguage.SelectedItem.Tag)
+        LanguageManager.ChangeInterfaceLanguage(cboxLanguage.SelectedItem.Tag)
         ' The drop-down stays hidden until the Language button shows it.
         cboxLanguage.Visible = False
 
@@ -147,7 +147,7 @@ Public Class DraviVanPackageRibbon
 
     Private Sub cboxLanguage_SelectionChanged(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles cboxLanguage.SelectionChanged
 
-        LanguageManager.ChangeInterfaceLangugae(cboxLanguage.SelectedItem.Tag)
+        LanguageManager.ChangeInterfaceLanguage(cboxLanguage.SelectedItem.Tag)
         My.Settings.LanguageIndex = cboxLanguage.SelectedItemIndex
         My.Settings.Language = cboxLanguage.SelectedItem.Tag
 
