@@ -650,10 +650,10 @@ Public Class GroupRunForm
         Select Case ComboBoxTypeOutput.SelectedIndex
             ' Index 0 writes live formulas and index 1 writes computed values. Any other index
             ' writes nothing.
-            Case 0 ' Формулами
-                CalculateAndOutputVerticallyStoredFunctionArray()
-            Case 1 ' Значениями
-                CalculateAndOutputHorizontallyStoredFunctionArray()
+            Case axlEnums.typeBuild.BuildFormulaArray ' Формулами
+                CalculateAndOutputFormulas()
+            Case axlEnums.typeBuild.BuildValues ' Значениями
+                CalculateAndOutputValues()
         End Select
     End Sub
 
@@ -662,7 +662,7 @@ Public Class GroupRunForm
     ''' Формирует формулы расчитываемых методов и передает 
     ''' в Excel посредством PrintOutputFormulaArray()
     ''' </summary>
-    Private Sub CalculateAndOutputVerticallyStoredFunctionArray()
+    Private Sub CalculateAndOutputFormulas()
 
         Dim AddressEmptyRange As String
         Dim iColumnEnd, iColumBeg As Integer
@@ -715,7 +715,7 @@ Public Class GroupRunForm
                 _Function = DraviVanManager.ArrayFunctions(iFunction)
 
                 ' проверяем правильность ввода параметров расчетов методов анализа
-                If ParametrOutputFunction(iFunction, Formula, iKeyCategories, _Formula) Then
+                If BuildFunctionFormula(iFunction, Formula, iKeyCategories, _Formula) Then
 
                     ' адрес для вывода выходного блока c формулой
                     With MyExcelProperties.MyExcel.Range(_AddressEmptyRange)
@@ -772,7 +772,7 @@ Public Class GroupRunForm
     ''' <param name="NameTypeMovAvg">название метода усреднения</param>
     '''
     ''' <returns>Возвращает признак успешного расчета формулы и комментария</returns>
-    Private Function ParametrOutputFunction(ByRef Method As axlEnums.keyFunctions, _
+    Private Function BuildFunctionFormula(ByRef Method As axlEnums.keyFunctions, _
                                             ByRef Formula As String, _
                                             ByRef iKeyCategories As axlEnums.EnumTypeFunctionsTA, _
                                             ByRef NameTypeMovAvg As String) As Boolean
@@ -780,7 +780,7 @@ Public Class GroupRunForm
         ' The result stays False unless the Select finishes without an exception. An exception is
         ' swallowed by the empty Catch, and the function is then skipped with no message and no
         ' column.
-        ParametrOutputFunction = False
+        BuildFunctionFormula = False
 
         ' Values is the default category. Only alert and Bill Williams cases change it.
         iKeyCategories = axlEnums.EnumTypeFunctionsTA.Values
@@ -1653,7 +1653,7 @@ Public Class GroupRunForm
             ' The worksheet function is named as in the wizard's GetBodyBuildingFunction, "don" and
             ' the key's name, and the text closes with ")": e.g. "=donRSI(E2:E81,14,0)".
             Formula = "=don" & Replace(Mid(Method.ToString, 4), "SumIndex", "SummationIndex") & "(" & Mid(Formula, 1, Len(Formula) - 2) & ")"
-            ParametrOutputFunction = True
+            BuildFunctionFormula = True
 
         Catch ex As Exception
         End Try
@@ -1664,7 +1664,7 @@ Public Class GroupRunForm
     ''' Рассчитывает методы анализа и передает значения 
     ''' в Excel посредством PrintOutput()
     ''' </summary>
-    Private Sub CalculateAndOutputHorizontallyStoredFunctionArray()
+    Private Sub CalculateAndOutputValues()
 
         Dim AddressEmptyRange As String
         Dim iColumnEnd, iColumBeg, iField As Integer
@@ -1706,7 +1706,7 @@ Public Class GroupRunForm
 
         z = 0
         iField = 0
-        ' The longest input range is the row count given to ParametrFunctionFunctionManager inside
+        ' The longest input range is the row count given to CheckFunctionParameters inside
         ' the loop. That call returns each function's minimum row count through iField, and
         ' PrintOutput receives it. Its Boolean result is not checked here, because
         ' CheckParamFunctionsManager ran before output started.
@@ -1741,7 +1741,7 @@ Public Class GroupRunForm
                 _Function = DraviVanManager.ArrayFunctions(iFunction)
 
                 ' расчет методов анализа
-                If ParametrOutputFunctionHLOCV(iFunction, KeyMassDouble, iKeyCategories, _
+                If CalculateFunctionValues(iFunction, KeyMassDouble, iKeyCategories, _
                                                Val1, Val2, _Formula) Then
 
                     ' адрес для вывода выходного блока
@@ -1753,7 +1753,7 @@ Public Class GroupRunForm
                     End With
 
                     ' минимальное количество строк для расчета метода
-                    Call ParametrFunctionFunctionManager(iFunction, iCountArrayOutput, iField, Msg)
+                    Call CheckFunctionParameters(iFunction, iCountArrayOutput, iField, Msg)
 
                     ' вывод массива в выделенный диапазон
                     Call DraviVanManager.PrintOutput(KeyMassDouble, _
@@ -1801,7 +1801,7 @@ Public Class GroupRunForm
     ''' <param name="NameTypeMovAvg">название метода усреднения</param>
     '''
     ''' <returns>Возвращает признак успешного расчета</returns>
-    Private Function ParametrOutputFunctionHLOCV(ByRef Method As axlEnums.keyFunctions, _
+    Private Function CalculateFunctionValues(ByRef Method As axlEnums.keyFunctions, _
                                                  ByRef KeyMassDouble(,) As Double, _
                                                  ByRef iKeyCategories As axlEnums.EnumTypeFunctionsTA, _
                                                  ByRef Val1 As Double, _
@@ -1817,7 +1817,7 @@ Public Class GroupRunForm
 
         ' The result is True only when the chosen case produced a result array. A method with no
         ' case here leaves ResultArray as Nothing and gets no column.
-        ParametrOutputFunctionHLOCV = False
+        CalculateFunctionValues = False
 
         ResultArray = Nothing
         L1 = 0
@@ -1958,7 +1958,7 @@ Public Class GroupRunForm
                     _Comment = _Function & Prequel & L1.ToString & AdressSeparator & _
                                NameTypeMovAvg & "')"
                     ' CCI alert bounds are fixed at -100 and 100 rather than read from settings.
-                    ' ParametrFunctionFunctionManager therefore has no bounds to compare for this
+                    ' CheckFunctionParameters therefore has no bounds to compare for this
                     ' function.
                     Val1 = -100.0
                     Val2 = 100.0
@@ -2082,7 +2082,7 @@ Public Class GroupRunForm
 
                 ' MACD
                 Case axlEnums.keyFunctions.keyMACD
-                    ' MACD uses fixed periods 12 and 26. ParametrFunctionFunctionManager requires
+                    ' MACD uses fixed periods 12 and 26. CheckFunctionParameters requires
                     ' 26 rows, which is the longer of the two.
                     ResultArray = DraviVanManager.MACD(_Close, 12, 26)
                     _Comment = _Function & NameTimeCycles
@@ -2221,7 +2221,7 @@ Public Class GroupRunForm
                     ResultArray = DraviVanManager.RSI(_Close, L1)
                     iKeyCategories = axlEnums.EnumTypeFunctionsTA.Alert
                     ' Alert bounds come from settings. Before this point,
-                    ' ParametrFunctionFunctionManager has rejected a run in which the minimum
+                    ' CheckFunctionParameters has rejected a run in which the minimum
                     ' exceeds the maximum.
                     Val1 = .RSI_Min_Alert
                     Val2 = .RSI_Max_Alert
@@ -2351,7 +2351,7 @@ Public Class GroupRunForm
         If ResultArray IsNot Nothing Then
             DraviVanManager.ReplaceValueNanToNull(ResultArray)
             KeyMassDouble = DraviVanManager.ConvertOutputData(ResultArray, Order)
-            ParametrOutputFunctionHLOCV = True
+            CalculateFunctionValues = True
         End If
 
     End Function
@@ -2480,7 +2480,7 @@ Public Class GroupRunForm
                 Function_L = _ListFunctions(I)
 
                 ' проверяем значения введенных параметров для расчета Function
-                If ParametrFunctionFunctionManager(Function_L, iCountArrayOutput, _
+                If CheckFunctionParameters(Function_L, iCountArrayOutput, _
                                                    FunctionMethodTA, Msg) = False Then
 
                     ' отобразим диалог с ошибками
@@ -2516,14 +2516,14 @@ Public Class GroupRunForm
     ''' <param name="iCountArrayOutput">количество строк выходного массива.</param> 
     ''' <param name="FunctionMethodTA">минимальное количество строк для расчета метода.</param>
     ''' <param name="Msg">Сообщение об ошибках входных настраиваемых параметров.</param>
-    Private Function ParametrFunctionFunctionManager(ByRef Method As axlEnums.keyFunctions, _
+    Private Function CheckFunctionParameters(ByRef Method As axlEnums.keyFunctions, _
                                                      ByRef iCountArrayOutput As Integer, _
                                                      ByRef FunctionMethodTA As Integer, _
                                                      ByRef Msg As String) As Boolean
 
         ' Returns False with Msg set when a check fails. FunctionMethodTA is the minimum row
         ' count. It stays -1 for a method with no case, and a -1 minimum passes the row check.
-        ParametrFunctionFunctionManager = False
+        CheckFunctionParameters = False
 
         ' Переменные для параметров с входных данных 
         Dim L1 As Integer = 0, L2 As Integer = 0, L3 As Integer = 0
@@ -2724,7 +2724,7 @@ Public Class GroupRunForm
             Exit Function
         End If
 
-        ParametrFunctionFunctionManager = True
+        CheckFunctionParameters = True
 
     End Function
 
