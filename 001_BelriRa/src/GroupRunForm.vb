@@ -376,7 +376,7 @@ Public Class GroupRunForm
         RemoveHandler CheckedListBoxFunctions.ItemCheck, AddressOf CheckedListBoxFunctions_ItemCheck
         CheckedListBoxFunctions.SetItemCheckState(e.Index, e.NewValue)
         AddHandler CheckedListBoxFunctions.ItemCheck, AddressOf CheckedListBoxFunctions_ItemCheck
-        strCkeckedAllFunction = ChangCkeckedFunction(strCkeckedAllFunction, _ListFunctions(e.Index) + 1, e.NewValue = CheckState.Checked)
+        strCkeckedAllFunction = ChangeCheckedFunction(strCkeckedAllFunction, _ListFunctions(e.Index) + 1, e.NewValue = CheckState.Checked)
         CountCheckedFunctions()
         CheckEnabledChangeMethod()
 
@@ -393,7 +393,7 @@ Public Class GroupRunForm
     Private Sub CheckedListBoxFunctions_SelectedIndexChanged()
 
         ' выбранная функция
-        Dim i As Integer, FunctionRich As Boolean
+        Dim i As Integer, FunctionChecked As Boolean
 
         With CheckedListBoxFunctions
             If .SelectedIndex > -1 Then
@@ -404,9 +404,9 @@ Public Class GroupRunForm
                 ' индекс функции в списке Enum
                 i = (_ListFunctions.Item(.SelectedIndex) + 1)
                 ' проверяем выбрана или нет функция на расчет  
-                FunctionRich = .GetItemChecked(.SelectedIndex)
+                FunctionChecked = .GetItemChecked(.SelectedIndex)
                 ' меняем состояние признака выбора в строке-переключателе
-                strCkeckedAllFunction = ChangCkeckedFunction(strCkeckedAllFunction, i, FunctionRich)
+                strCkeckedAllFunction = ChangeCheckedFunction(strCkeckedAllFunction, i, FunctionChecked)
             End If
 
         End With
@@ -420,33 +420,33 @@ Public Class GroupRunForm
 
     ''' <summary>
     '''  Изменяет признак выбора усреднения в строке-контейнере определяющем выбор
-    ''' усреднения на листе Excel ub-ом SetChekedAllFunctions()
+    ''' усреднения на листе Excel ub-ом SetCheckedAllFunctions()
     ''' при перемещении формы на новый лист.
     ''' </summary>
     ''' <param name="strFunctionCk">Строка контейнер хранения выбора методов усреднения
     ''' </param>
     ''' <param name="j">Позиция в строке-контейнере</param>
-    ''' <param name="FunctionRich">Статус метода</param>
-    Private Function ChangCkeckedFunction(ByVal strFunctionCk As String, _
+    ''' <param name="FunctionChecked">Статус метода</param>
+    Private Function ChangeCheckedFunction(ByVal strFunctionCk As String, _
                                           ByRef j As Integer, _
-                                          ByRef FunctionRich As Boolean) As Object
+                                          ByRef FunctionChecked As Boolean) As Object
         ' Replaces the character at 1-based position j with "1" or "0". For example, "0000" with j
-        ' = 3 and FunctionRich True gives "0010". A j outside 1..length returns the string
+        ' = 3 and FunctionChecked True gives "0010". A j outside 1..length returns the string
         ' unchanged. The result is typed Object, and callers assign it back to a String.
         Dim iLen As Integer = Len(strFunctionCk)
-        Dim Sign As String = IIf(FunctionRich, "1", "0")
+        Dim Sign As String = IIf(FunctionChecked, "1", "0")
 
-        ChangCkeckedFunction = strFunctionCk
+        ChangeCheckedFunction = strFunctionCk
 
         ' The first and last positions are split off because Mid needs a start of at least 1, and
         ' the middle case takes text on both sides of j. A one-character string takes the first
         ' branch, where Mid(strFunctionCk, 2) is empty.
         If j = 1 Then
-            ChangCkeckedFunction = Sign & Mid(strFunctionCk, 2)
+            ChangeCheckedFunction = Sign & Mid(strFunctionCk, 2)
         ElseIf j = iLen Then
-            ChangCkeckedFunction = Mid(strFunctionCk, 1, iLen - 1) & Sign
+            ChangeCheckedFunction = Mid(strFunctionCk, 1, iLen - 1) & Sign
         ElseIf (1 < j And j < iLen) Then
-            ChangCkeckedFunction = Mid(strFunctionCk, 1, (j - 1)) & Sign & Mid(strFunctionCk, j + 1)
+            ChangeCheckedFunction = Mid(strFunctionCk, 1, (j - 1)) & Sign & Mid(strFunctionCk, j + 1)
         End If
     End Function
 
@@ -576,10 +576,10 @@ Public Class GroupRunForm
         ' checks all. Any other caption means the next click clears all, including the caption set
         ' in ml_UpdateControls.
         If ButtonCheckUncheck.Text = GetTextMultilanguage(105, "") Then
-            SetChekedAllFunctions(True)
+            SetCheckedAllFunctions(True)
             ButtonCheckUncheck.Text = GetTextMultilanguage(108, "")  '"Сбросить все функции";
         Else
-            SetChekedAllFunctions(False)
+            SetCheckedAllFunctions(False)
             ButtonCheckUncheck.Text = GetTextMultilanguage(105, "")  '"Проверить все функции";
         End If
     End Sub
@@ -590,18 +590,18 @@ Public Class GroupRunForm
     ''' И перевод проверки из строки-контейнера 
     ''' функций усреднений на листе Excel.
     ''' </summary>
-    ''' <param name="blnCkeckedAll">Статус проверки(снятия))</param>
+    ''' <param name="blnCheckedAll">Статус проверки(снятия))</param>
     ''' <remarks>Необходим чтобы изменения сохранялись при перемешении по листам</remarks>
-    Private Sub SetChekedAllFunctions(ByRef blnCkeckedAll As Boolean)
+    Private Sub SetCheckedAllFunctions(ByRef blnCheckedAll As Boolean)
         Dim j, i As Integer
         With CheckedListBoxFunctions
             ' Each visible item is set, and its container character is updated in the same step,
             ' so checks survive a change of category. Items of other categories keep their stored
             ' state.
             For i = 1 To .Items.Count
-                .SetItemChecked((i - 1), blnCkeckedAll)
+                .SetItemChecked((i - 1), blnCheckedAll)
                 j = _ListFunctions(i - 1) + 1
-                strCkeckedAllFunction = ChangCkeckedFunction(strCkeckedAllFunction, j, blnCkeckedAll)
+                strCkeckedAllFunction = ChangeCheckedFunction(strCkeckedAllFunction, j, blnCheckedAll)
             Next
         End With
 
@@ -626,7 +626,7 @@ Public Class GroupRunForm
 
         ' Addresses are checked first, because the parameter check below reads the row counts of
         ' the same ranges.
-        If NameIsRange() = False Then Exit Sub
+        If CheckInputRanges() = False Then Exit Sub
 
         ' проверка на ошибки в параметрах
         If CheckParamFunctionsManager() = False Then Exit Sub
@@ -2363,28 +2363,28 @@ Public Class GroupRunForm
     ''' <summary>
     ''' Проверка правильности ввода адресов вводных данных
     ''' </summary>
-    Private Function NameIsRange() As Boolean
+    Private Function CheckInputRanges() As Boolean
         ' Only the five series used by the functions are checked, in the order Open, High, Low,
         ' Close, Volume. The first bad address shows a message and stops the run.
-        NameIsRange = False
+        CheckInputRanges = False
 
         ' Проверяем Open
-        If Not (NameIsRangeFunction(_AddressOpen)) Then Exit Function
+        If Not (CheckInputRange(_AddressOpen)) Then Exit Function
 
         ' Проверяем High
-        If Not (NameIsRangeFunction(_AddressHigh)) Then Exit Function
+        If Not (CheckInputRange(_AddressHigh)) Then Exit Function
 
         ' Проверяем Low
-        If Not (NameIsRangeFunction(_AddressLow)) Then Exit Function
+        If Not (CheckInputRange(_AddressLow)) Then Exit Function
 
         ' Проверяем Close
-        If Not (NameIsRangeFunction(_AddressClose)) Then Exit Function
+        If Not (CheckInputRange(_AddressClose)) Then Exit Function
 
         ' Проверяем Volume
-        If Not (NameIsRangeFunction(_AddressVolume)) Then Exit Function
+        If Not (CheckInputRange(_AddressVolume)) Then Exit Function
 
 
-        NameIsRange = True
+        CheckInputRanges = True
 
 
     End Function
@@ -2394,9 +2394,9 @@ Public Class GroupRunForm
     ''' </summary>
     ''' <param name="NameRange">Адрес с вводными данными</param>
     ''' <remarks>Диапазон должен быть одномерным</remarks>
-    Private Function NameIsRangeFunction(ByRef NameRange As String) As Boolean
+    Private Function CheckInputRange(ByRef NameRange As String) As Boolean
         '
-        NameIsRangeFunction = False
+        CheckInputRange = False
         '
         ' Проверка на правильность формата ввода
         If Not (DraviVanManager.CheckNumericData(NameRange)) Then
@@ -2414,7 +2414,7 @@ Public Class GroupRunForm
 
         Else
             '
-            NameIsRangeFunction = True
+            CheckInputRange = True
 
         End If
 
