@@ -86,21 +86,21 @@ Public Class SettingsForm
             Exit Sub
         End If
 
-        Dim Carica As String = Nothing
+        Dim GroupEntry As String = Nothing
 
         For Each T As Structure_Group In VariableStructureGroup
             ' Initialize Variables
             If Len(T.DataGridCurrentGroup) > 0 Then
-                Carica = T.DataGridCurrentGroup & ControlChars.Quote
+                GroupEntry = T.DataGridCurrentGroup & ControlChars.Quote
 
                 ' Initialize Array
                 If T.DataGridCurrentFunctionList IsNot Nothing Then
                     For Each S As String In T.DataGridCurrentFunctionList
-                        Carica = Carica & CStr(CInt(FindEnumFunctions(S))) & "|"
+                        GroupEntry = GroupEntry & CStr(CInt(FindEnumFunctions(S))) & "|"
                     Next
 
                     ' Save Array
-                    ArrayDataGridUserGroup.Add(Carica)
+                    ArrayDataGridUserGroup.Add(GroupEntry)
                 Else
                     ' Save Array
                     ArrayDataGridUserGroup.Add(T.DataGridCurrentGroup)
@@ -141,9 +141,9 @@ Public Class SettingsForm
         RemoveHandler MlRuntime.MlRuntime.LanguageChanged, AddressOf ml_UpdateControls
     End Sub 'SettingsForm_Disposed
 
-    Private Sub SplashForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub SettingsForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ml_UpdateControls()
-    End Sub 'SplashForm_Load
+    End Sub 'SettingsForm_Load
 
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
         MyBase.OnClosing(e)
@@ -303,7 +303,7 @@ Public Class SettingsForm
 
     End Function
 
-    Private Sub LoadButton(ByRef DataGridUserGroup As DataGridView, ByRef ButtonUserFunctions As Button, ByRef ButtonDel As Button, ByRef ButtonDelAll As Button, ByRef ButtonLeftUp As Button)
+    Private Sub LoadButton(ByRef DataGridUserGroup As DataGridView, ByRef ButtonDel As Button, ByRef ButtonDelAll As Button, ByRef ButtonLeft As Button, ByRef ButtonRight As Button)
         Try
             Dim EnabledStyles As Boolean = False, CurrentGroup As String = Nothing
             ' Verify Field
@@ -321,9 +321,9 @@ Public Class SettingsForm
             End With
 
             ' Initialization Button
-            ButtonUserFunctions.Enabled = EnabledStyles
             ButtonDel.Enabled = EnabledStyles
-            ButtonLeftUp.Enabled = EnabledStyles
+            ButtonDelAll.Enabled = EnabledStyles
+            ButtonRight.Enabled = EnabledStyles
 
             ' Update Buttons
             UpdateButtonGroups()
@@ -390,8 +390,8 @@ Public Class SettingsForm
     End Sub
 
     Private Sub SwitchControlFunctionGroup()
-        ' Arguments bind by position, so this enables ButtonDel, ButtonDelAll and ButtonRight from
-        ' the first grid row. ButtonLeft is set only by UpdateButtonGroups.
+        ' This enables ButtonDel, ButtonDelAll and ButtonRight from the first grid row. ButtonLeft
+        ' is set only by UpdateButtonGroups.
         LoadButton(DataGridUserGroup, ButtonDel, ButtonDelAll, ButtonLeft, ButtonRight)
     End Sub
 
@@ -564,9 +564,9 @@ Public Class SettingsForm
     Private Sub CheckBoxNumberFormating_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxNumberFormating.CheckedChanged
         ' This runs only when the state changes. The designer starts the box checked, so a saved
         ' False loaded by LoadProperties disables the decimal places controls.
-        Dim CurrentNull As Boolean = sender.Checked
-        lblDecimalPlaces.Enabled = CurrentNull
-        NumericUpDownPredictionDecimalPlaces.Enabled = CurrentNull
+        Dim CurrentChecked As Boolean = sender.Checked
+        lblDecimalPlaces.Enabled = CurrentChecked
+        NumericUpDownPredictionDecimalPlaces.Enabled = CurrentChecked
     End Sub
 
 #End Region
