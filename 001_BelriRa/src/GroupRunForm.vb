@@ -28,7 +28,7 @@ Public Class GroupRunForm
     ''' DraviVanManager.LoadListFunction fills it, and it is read by the selected index when an
     ''' item is selected.
     ''' </summary>
-    Private _ListCategory As New List(Of String)
+    Private _ListComments As New List(Of String)
     ''' <summary>
     ''' Holds the keyFunctions index for each item of CheckedListBoxFunctions, in item order. Every
     ''' loop in this form reads it by the list item index, so it must always be rebuilt together
@@ -68,7 +68,7 @@ Public Class GroupRunForm
     ''' Receives the averaging method name, or the ExpMovAvg comment fragment, through the ByRef
     ''' NameTypeMovAvg parameter of both builders.
     ''' </summary>
-    Private _Formula As String = Nothing
+    Private _NameTypeMovAvg As String = Nothing
     ''' <summary>
     ''' Every case of both builders sets it, and it is handed to the print routine with the column
     ''' it describes. It is overwritten for each function.
@@ -355,10 +355,10 @@ Public Class GroupRunForm
     Private Sub LoadListFunction(ByRef TypeFunction As axlEnums.TypeFunctions, _
                                  ByVal iIndex As Integer, _
                                  ByVal NameCategory As String)
-        ' The manager refills the function list, _ListCategory and _ListFunctions together, and it
+        ' The manager refills the function list, _ListComments and _ListFunctions together, and it
         ' is given the container string. The count label and the toggle are refreshed afterwards
         ' because the item count changes with the category.
-        Call DraviVanManager.LoadListFunction(_ListCategory, _ListFunctions, CheckedListBoxFunctions, RichTextBoxDescription, _
+        Call DraviVanManager.LoadListFunction(_ListComments, _ListFunctions, CheckedListBoxFunctions, RichTextBoxDescription, _
                                                 TypeFunction, iIndex, NameCategory, strCkeckedAllFunction)
 
         ' количество отмеченных функций
@@ -397,10 +397,10 @@ Public Class GroupRunForm
 
         With CheckedListBoxFunctions
             If .SelectedIndex > -1 Then
-                ' _ListCategory holds one description per visible item, so the selected index
+                ' _ListComments holds one description per visible item, so the selected index
                 ' addresses it directly. The container position below is the enum index plus one
                 ' because Mid positions start at 1.
-                RichTextBoxDescription.Text = _ListCategory.Item(.SelectedIndex)
+                RichTextBoxDescription.Text = _ListComments.Item(.SelectedIndex)
                 ' индекс функции в списке Enum
                 i = (_ListFunctions.Item(.SelectedIndex) + 1)
                 ' проверяем выбрана или нет функция на расчет  
@@ -665,7 +665,7 @@ Public Class GroupRunForm
     Private Sub CalculateAndOutputFormulas()
 
         Dim AddressEmptyRange As String
-        Dim iColumnEnd, iColumBeg As Integer
+        Dim iColumnEnd, iItemEnd As Integer
         Dim iFunction As axlEnums.keyFunctions
         Dim Formula As String
         Dim z, iRowEnd As Integer
@@ -679,10 +679,10 @@ Public Class GroupRunForm
         iRowEnd = MyExcelProperties.MyExcel.Range(_AddressEmptyRange).Rows.Count
 
         ' iColumnEnd is the last zero-based index among checked items and sets the progress
-        ' maximum. iColumBeg is the last index of all items and bounds the loop.
+        ' maximum. iItemEnd is the last index of all items and bounds the loop.
         ' CountCheckedFunctions disables Run when nothing is checked.
         iColumnEnd = (CheckedListBoxFunctions.CheckedIndices.Count - 1)
-        iColumBeg = (CheckedListBoxFunctions.Items.Count - 1)
+        iItemEnd = (CheckedListBoxFunctions.Items.Count - 1)
 
         z = 0
 
@@ -698,7 +698,7 @@ Public Class GroupRunForm
         End With
 
         ' обрабатываем все элементы списка
-        For iCount = 0 To iColumBeg
+        For iCount = 0 To iItemEnd
             ' проверяем отмечен элемент списка или нет
             If CheckedListBoxFunctions.GetItemChecked(iCount) Then
 
@@ -715,7 +715,7 @@ Public Class GroupRunForm
                 _Function = DraviVanManager.ArrayFunctions(iFunction)
 
                 ' проверяем правильность ввода параметров расчетов методов анализа
-                If BuildFunctionFormula(iFunction, Formula, iKeyCategories, _Formula) Then
+                If BuildFunctionFormula(iFunction, Formula, iKeyCategories, _NameTypeMovAvg) Then
 
                     ' адрес для вывода выходного блока c формулой
                     With MyExcelProperties.MyExcel.Range(_AddressEmptyRange)
@@ -1667,7 +1667,7 @@ Public Class GroupRunForm
     Private Sub CalculateAndOutputValues()
 
         Dim AddressEmptyRange As String
-        Dim iColumnEnd, iColumBeg, iField As Integer
+        Dim iColumnEnd, iItemEnd, iField As Integer
         Dim iFunction As axlEnums.keyFunctions
         Dim z As Integer
         Dim Val2 As Double, Val1 As Double
@@ -1702,7 +1702,7 @@ Public Class GroupRunForm
         iRowEnd = MyExcelProperties.MyExcel.Range(_AddressEmptyRange).Rows.Count
 
         iColumnEnd = (CheckedListBoxFunctions.CheckedIndices.Count - 1)
-        iColumBeg = (CheckedListBoxFunctions.Items.Count - 1)
+        iItemEnd = (CheckedListBoxFunctions.Items.Count - 1)
 
         z = 0
         iField = 0
@@ -1723,7 +1723,7 @@ Public Class GroupRunForm
         End With
 
         ' обрабатываем все элементы списка
-        For iCount = 0 To iColumBeg
+        For iCount = 0 To iItemEnd
             ' проверяем отмечен элемент списка или нет
             If CheckedListBoxFunctions.GetItemChecked(iCount) Then
 
@@ -1742,7 +1742,7 @@ Public Class GroupRunForm
 
                 ' расчет методов анализа
                 If CalculateFunctionValues(iFunction, KeyMassDouble, iKeyCategories, _
-                                               Val1, Val2, _Formula) Then
+                                               Val1, Val2, _NameTypeMovAvg) Then
 
                     ' адрес для вывода выходного блока
                     With MyExcelProperties.MyExcel.Range(_AddressEmptyRange)
@@ -2024,7 +2024,7 @@ Public Class GroupRunForm
                 Case axlEnums.keyFunctions.keyExpMovAvg
                     L1 = .ExpMovAvg_L
                     ' For ExpMovAvg, the caller's NameTypeMovAvg receives a comment fragment
-                    ' instead of a method name. The caller binds that parameter to _Formula.
+                    ' instead of a method name. The caller binds that parameter to _NameTypeMovAvg.
                     ResultArray = DraviVanManager.ExpMovAvg(_Close, L1)
                     ' Комментарий для вывода по горизонтали
                     NameTypeMovAvg = Prequel & L1.ToString & "')"
