@@ -252,9 +252,9 @@ Partial Public Class DraviVanManager
 
         Count = rngOutput.Rows.Count
 
-        Dim IsChekBoxNull As Boolean
+        Dim IsCheckBoxNull As Boolean
 
-        IsChekBoxNull = My.Settings.CheckBoxNull
+        IsCheckBoxNull = My.Settings.CheckBoxNull
 
         ' Object rather than Double so that leading zeros can be written as empty strings.
         Dim Output2(,) As Object = Nothing
@@ -263,7 +263,7 @@ Partial Public Class DraviVanManager
 
         For X = LBound(Output) To UBound(Output)
 
-            If IsChekBoxNull = True Then
+            If IsCheckBoxNull = True Then
 
                 If Output(X, 0) = 0 Then
 

@@ -764,7 +764,7 @@ Partial Public Class DraviVanManager
         Dim AddressOpenInt As String = Nothing
         Dim AddressEmptyRange As String = Nothing
 ' Jump target for returning to the wizard when the analysis form asks for step 1.
-ShowForm123:
+ShowWizard:
         ' Reset before the wizard opens. If the wizard leaves it at None, the Select below matches
         ' nothing and the method moves straight on to the update check.
         NumberShowView = axlEnums.EnumFormMatch.None
@@ -797,7 +797,7 @@ SelectView:
                 ' Re-reads NumberShowView as the analysis form left it.
                 GoTo SelectView
             Case axlEnums.EnumFormMatch.ShowStep1
-                GoTo ShowForm123
+                GoTo ShowWizard
         End Select
         ' Reached only when NumberShowView is neither ShowStep1 nor ShowStep2 after a dialog
         ' closes.
