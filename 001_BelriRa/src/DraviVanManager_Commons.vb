@@ -203,13 +203,13 @@ Partial Public Class DraviVanManager
                                 If StrComp(arrGroupDetailItem(arrLBound), NameGroup, vbTextCompare) = 0 AndAlso arrLBound + 1 <= arrUBound AndAlso Len(arrGroupDetailItem(arrLBound + 1)) > 0 Then
                                     Dim arrFunctions() As String = Split(arrGroupDetailItem(arrLBound + 1), "|")
                                     Dim ListFunction As New List(Of String)
-                                    Dim NameLUF As String
-                                    For Each NameLUF In arrFunctions
-                                        If Len(NameLUF) > 0 Then
+                                    Dim IndexText As String
+                                    For Each IndexText In arrFunctions
+                                        If Len(IndexText) > 0 Then
                                             ' Here ListCount is taken from the stored index rather
                                             ' than counted, so items keep the order saved in the
                                             ' group.
-                                            ListCount = CInt(NameLUF)
+                                            ListCount = CInt(IndexText)
                                             NameFunction = FindNameFunctions(ListCount)
                                             ' An index for which FindNameFunctions returns Nothing
                                             ' is skipped, and no comment or index is recorded for

@@ -7,7 +7,7 @@ Imports Microsoft.Office.Interop.Excel
 
 Public Class MyExcelProperties
 
-    Private Shared op As Microsoft.Office.Interop.Excel.Application
+    Private Shared excelApplication As Microsoft.Office.Interop.Excel.Application
 
     ''' <summary>
     ''' Returns Nothing until first set; each assignment replaces the instance seen by every
@@ -15,10 +15,10 @@ Public Class MyExcelProperties
     ''' </summary>
     Public Shared Property MyExcel() As Microsoft.Office.Interop.Excel.Application
         Get
-            Return MyExcelProperties.op
+            Return MyExcelProperties.excelApplication
         End Get
         Set(ByVal Value As Microsoft.Office.Interop.Excel.Application)
-            MyExcelProperties.op = Value
+            MyExcelProperties.excelApplication = Value
         End Set
     End Property
 
