@@ -185,11 +185,11 @@ Partial Public Class DraviVanManager
 
                         'Adding user group here
 
-                        Dim DataGridetail As ArrayList = DraviVanManager.GetInstance.ArrayDataGridUserGroup
+                        Dim UserGroupRows As ArrayList = My.Settings.ArrayDataGridUserGroup
 
                         Dim GroupDetailItem As String
 
-                        For Each GroupDetailItem In DataGridetail
+                        For Each GroupDetailItem In UserGroupRows
                             ' A user-group row is GroupName"i|j|k|. The first field is the name
                             ' and the second is a "|"-separated list of ArrayFunctions indexes.
                             ' Any further fields are ignored.
@@ -203,13 +203,13 @@ Partial Public Class DraviVanManager
                                 If StrComp(arrGroupDetailItem(arrLBound), NameGroup, vbTextCompare) = 0 AndAlso arrLBound + 1 <= arrUBound AndAlso Len(arrGroupDetailItem(arrLBound + 1)) > 0 Then
                                     Dim arrFunctions() As String = Split(arrGroupDetailItem(arrLBound + 1), "|")
                                     Dim ListFunction As New List(Of String)
-                                    Dim NameLUF As String
-                                    For Each NameLUF In arrFunctions
-                                        If Len(NameLUF) > 0 Then
+                                    Dim IndexText As String
+                                    For Each IndexText In arrFunctions
+                                        If Len(IndexText) > 0 Then
                                             ' Here ListCount is taken from the stored index rather
                                             ' than counted, so items keep the order saved in the
                                             ' group.
-                                            ListCount = CInt(NameLUF)
+                                            ListCount = CInt(IndexText)
                                             NameFunction = FindNameFunctions(ListCount)
                                             ' An index for which FindNameFunctions returns Nothing
                                             ' is skipped, and no comment or index is recorded for
@@ -263,15 +263,15 @@ Partial Public Class DraviVanManager
     End Sub
 
     'Return all Group Name + Group User 
-    Public Shared Function ReturnAllGroips() As String()
+    Public Shared Function ReturnAllGroups() As String()
 
         ' Without user groups the shared ArrayGroupFunctions array itself is returned, not a copy.
-        If Not DraviVanManager.GetInstance.ArrayDataGridUserGroup Is Nothing Then
+        If Not My.Settings.ArrayDataGridUserGroup Is Nothing Then
             Dim ilBound As Integer = UBound(ArrayGroupFunctions)
 
             Dim strGroup As String = Nothing
-            Dim DataGridetail As ArrayList = DraviVanManager.GetInstance.ArrayDataGridUserGroup
-            Dim NumGroup As Integer = DataGridetail.Count
+            Dim UserGroupRows As ArrayList = My.Settings.ArrayDataGridUserGroup
+            Dim NumGroup As Integer = UserGroupRows.Count
             ' The array gets one slot per built-in group plus one per user row. For example,
             ' UBound 7 (8 built-ins) and 3 user rows give UBound 10, so indexes 0 to 10.
             Dim ArrayAllGroupFunc(ilBound + NumGroup) As String
@@ -287,7 +287,7 @@ Partial Public Class DraviVanManager
 
             Dim GroupDetailItem As String
 
-            For Each GroupDetailItem In DataGridetail
+            For Each GroupDetailItem In UserGroupRows
                 Dim arrGroupDetailItem() As String = Split(GroupDetailItem, ControlChars.Quote)
                 Dim arrLBound As Integer = LBound(arrGroupDetailItem)
                 Dim arrUBound As Integer = UBound(arrGroupDetailItem)

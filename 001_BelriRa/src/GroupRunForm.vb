@@ -28,7 +28,7 @@ Public Class GroupRunForm
     ''' DraviVanManager.LoadListFunction fills it, and it is read by the selected index when an
     ''' item is selected.
     ''' </summary>
-    Private _ListCategory As New List(Of String)
+    Private _ListComments As New List(Of String)
     ''' <summary>
     ''' Holds the keyFunctions index for each item of CheckedListBoxFunctions, in item order. Every
     ''' loop in this form reads it by the list item index, so it must always be rebuilt together
@@ -68,7 +68,7 @@ Public Class GroupRunForm
     ''' Receives the averaging method name, or the ExpMovAvg comment fragment, through the ByRef
     ''' NameTypeMovAvg parameter of both builders.
     ''' </summary>
-    Private _Formula As String = Nothing
+    Private _NameTypeMovAvg As String = Nothing
     ''' <summary>
     ''' Every case of both builders sets it, and it is handed to the print routine with the column
     ''' it describes. It is overwritten for each function.
@@ -290,7 +290,7 @@ Public Class GroupRunForm
                .ComboBoxTypeMethodGroup)
 
             Call DraviVanManager.LoadListBox(ListBoxCategory, _
-                                                DraviVanManager.ReturnAllGroips, _
+                                                DraviVanManager.ReturnAllGroups, _
                                                 .ListBoxCategoryRunGroup)
             RichTextBoxDescription.Update()
 
@@ -355,10 +355,10 @@ Public Class GroupRunForm
     Private Sub LoadListFunction(ByRef TypeFunction As axlEnums.TypeFunctions, _
                                  ByVal iIndex As Integer, _
                                  ByVal NameCategory As String)
-        ' The manager refills the function list, _ListCategory and _ListFunctions together, and it
+        ' The manager refills the function list, _ListComments and _ListFunctions together, and it
         ' is given the container string. The count label and the toggle are refreshed afterwards
         ' because the item count changes with the category.
-        Call DraviVanManager.LoadListFunction(_ListCategory, _ListFunctions, CheckedListBoxFunctions, RichTextBoxDescription, _
+        Call DraviVanManager.LoadListFunction(_ListComments, _ListFunctions, CheckedListBoxFunctions, RichTextBoxDescription, _
                                                 TypeFunction, iIndex, NameCategory, strCkeckedAllFunction)
 
         ' количество отмеченных функций
@@ -376,7 +376,7 @@ Public Class GroupRunForm
         RemoveHandler CheckedListBoxFunctions.ItemCheck, AddressOf CheckedListBoxFunctions_ItemCheck
         CheckedListBoxFunctions.SetItemCheckState(e.Index, e.NewValue)
         AddHandler CheckedListBoxFunctions.ItemCheck, AddressOf CheckedListBoxFunctions_ItemCheck
-        strCkeckedAllFunction = ChangCkeckedFunction(strCkeckedAllFunction, _ListFunctions(e.Index) + 1, e.NewValue = CheckState.Checked)
+        strCkeckedAllFunction = ChangeCheckedFunction(strCkeckedAllFunction, _ListFunctions(e.Index) + 1, e.NewValue = CheckState.Checked)
         CountCheckedFunctions()
         CheckEnabledChangeMethod()
 
@@ -393,20 +393,20 @@ Public Class GroupRunForm
     Private Sub CheckedListBoxFunctions_SelectedIndexChanged()
 
         ' выбранная функция
-        Dim i As Integer, FunctionRich As Boolean
+        Dim i As Integer, FunctionChecked As Boolean
 
         With CheckedListBoxFunctions
             If .SelectedIndex > -1 Then
-                ' _ListCategory holds one description per visible item, so the selected index
+                ' _ListComments holds one description per visible item, so the selected index
                 ' addresses it directly. The container position below is the enum index plus one
                 ' because Mid positions start at 1.
-                RichTextBoxDescription.Text = _ListCategory.Item(.SelectedIndex)
+                RichTextBoxDescription.Text = _ListComments.Item(.SelectedIndex)
                 ' индекс функции в списке Enum
                 i = (_ListFunctions.Item(.SelectedIndex) + 1)
                 ' проверяем выбрана или нет функция на расчет  
-                FunctionRich = .GetItemChecked(.SelectedIndex)
+                FunctionChecked = .GetItemChecked(.SelectedIndex)
                 ' меняем состояние признака выбора в строке-переключателе
-                strCkeckedAllFunction = ChangCkeckedFunction(strCkeckedAllFunction, i, FunctionRich)
+                strCkeckedAllFunction = ChangeCheckedFunction(strCkeckedAllFunction, i, FunctionChecked)
             End If
 
         End With
@@ -420,33 +420,33 @@ Public Class GroupRunForm
 
     ''' <summary>
     '''  Изменяет признак выбора усреднения в строке-контейнере определяющем выбор
-    ''' усреднения на листе Excel ub-ом SetChekedAllFunctions()
+    ''' усреднения на листе Excel ub-ом SetCheckedAllFunctions()
     ''' при перемещении формы на новый лист.
     ''' </summary>
     ''' <param name="strFunctionCk">Строка контейнер хранения выбора методов усреднения
     ''' </param>
     ''' <param name="j">Позиция в строке-контейнере</param>
-    ''' <param name="FunctionRich">Статус метода</param>
-    Private Function ChangCkeckedFunction(ByVal strFunctionCk As String, _
+    ''' <param name="FunctionChecked">Статус метода</param>
+    Private Function ChangeCheckedFunction(ByVal strFunctionCk As String, _
                                           ByRef j As Integer, _
-                                          ByRef FunctionRich As Boolean) As Object
+                                          ByRef FunctionChecked As Boolean) As Object
         ' Replaces the character at 1-based position j with "1" or "0". For example, "0000" with j
-        ' = 3 and FunctionRich True gives "0010". A j outside 1..length returns the string
+        ' = 3 and FunctionChecked True gives "0010". A j outside 1..length returns the string
         ' unchanged. The result is typed Object, and callers assign it back to a String.
         Dim iLen As Integer = Len(strFunctionCk)
-        Dim Sign As String = IIf(FunctionRich, "1", "0")
+        Dim Sign As String = IIf(FunctionChecked, "1", "0")
 
-        ChangCkeckedFunction = strFunctionCk
+        ChangeCheckedFunction = strFunctionCk
 
         ' The first and last positions are split off because Mid needs a start of at least 1, and
         ' the middle case takes text on both sides of j. A one-character string takes the first
         ' branch, where Mid(strFunctionCk, 2) is empty.
         If j = 1 Then
-            ChangCkeckedFunction = Sign & Mid(strFunctionCk, 2)
+            ChangeCheckedFunction = Sign & Mid(strFunctionCk, 2)
         ElseIf j = iLen Then
-            ChangCkeckedFunction = Mid(strFunctionCk, 1, iLen - 1) & Sign
+            ChangeCheckedFunction = Mid(strFunctionCk, 1, iLen - 1) & Sign
         ElseIf (1 < j And j < iLen) Then
-            ChangCkeckedFunction = Mid(strFunctionCk, 1, (j - 1)) & Sign & Mid(strFunctionCk, j + 1)
+            ChangeCheckedFunction = Mid(strFunctionCk, 1, (j - 1)) & Sign & Mid(strFunctionCk, j + 1)
         End If
     End Function
 
@@ -576,10 +576,10 @@ Public Class GroupRunForm
         ' checks all. Any other caption means the next click clears all, including the caption set
         ' in ml_UpdateControls.
         If ButtonCheckUncheck.Text = GetTextMultilanguage(105, "") Then
-            SetChekedAllFunctions(True)
+            SetCheckedAllFunctions(True)
             ButtonCheckUncheck.Text = GetTextMultilanguage(108, "")  '"Сбросить все функции";
         Else
-            SetChekedAllFunctions(False)
+            SetCheckedAllFunctions(False)
             ButtonCheckUncheck.Text = GetTextMultilanguage(105, "")  '"Проверить все функции";
         End If
     End Sub
@@ -590,18 +590,18 @@ Public Class GroupRunForm
     ''' И перевод проверки из строки-контейнера 
     ''' функций усреднений на листе Excel.
     ''' </summary>
-    ''' <param name="blnCkeckedAll">Статус проверки(снятия))</param>
+    ''' <param name="blnCheckedAll">Статус проверки(снятия))</param>
     ''' <remarks>Необходим чтобы изменения сохранялись при перемешении по листам</remarks>
-    Private Sub SetChekedAllFunctions(ByRef blnCkeckedAll As Boolean)
+    Private Sub SetCheckedAllFunctions(ByRef blnCheckedAll As Boolean)
         Dim j, i As Integer
         With CheckedListBoxFunctions
             ' Each visible item is set, and its container character is updated in the same step,
             ' so checks survive a change of category. Items of other categories keep their stored
             ' state.
             For i = 1 To .Items.Count
-                .SetItemChecked((i - 1), blnCkeckedAll)
+                .SetItemChecked((i - 1), blnCheckedAll)
                 j = _ListFunctions(i - 1) + 1
-                strCkeckedAllFunction = ChangCkeckedFunction(strCkeckedAllFunction, j, blnCkeckedAll)
+                strCkeckedAllFunction = ChangeCheckedFunction(strCkeckedAllFunction, j, blnCheckedAll)
             Next
         End With
 
@@ -626,7 +626,7 @@ Public Class GroupRunForm
 
         ' Addresses are checked first, because the parameter check below reads the row counts of
         ' the same ranges.
-        If NameIsRange() = False Then Exit Sub
+        If CheckInputRanges() = False Then Exit Sub
 
         ' проверка на ошибки в параметрах
         If CheckParamFunctionsManager() = False Then Exit Sub
@@ -650,10 +650,10 @@ Public Class GroupRunForm
         Select Case ComboBoxTypeOutput.SelectedIndex
             ' Index 0 writes live formulas and index 1 writes computed values. Any other index
             ' writes nothing.
-            Case 0 ' Формулами
-                CalculateAndOutputVerticallyStoredFunctionArray()
-            Case 1 ' Значениями
-                CalculateAndOutputHorizontallyStoredFunctionArray()
+            Case axlEnums.typeBuild.BuildFormulaArray ' Формулами
+                CalculateAndOutputFormulas()
+            Case axlEnums.typeBuild.BuildValues ' Значениями
+                CalculateAndOutputValues()
         End Select
     End Sub
 
@@ -662,10 +662,10 @@ Public Class GroupRunForm
     ''' Формирует формулы расчитываемых методов и передает 
     ''' в Excel посредством PrintOutputFormulaArray()
     ''' </summary>
-    Private Sub CalculateAndOutputVerticallyStoredFunctionArray()
+    Private Sub CalculateAndOutputFormulas()
 
         Dim AddressEmptyRange As String
-        Dim iColumnEnd, iColumBeg As Integer
+        Dim iColumnEnd, iItemEnd As Integer
         Dim iFunction As axlEnums.keyFunctions
         Dim Formula As String
         Dim z, iRowEnd As Integer
@@ -679,10 +679,10 @@ Public Class GroupRunForm
         iRowEnd = MyExcelProperties.MyExcel.Range(_AddressEmptyRange).Rows.Count
 
         ' iColumnEnd is the last zero-based index among checked items and sets the progress
-        ' maximum. iColumBeg is the last index of all items and bounds the loop.
+        ' maximum. iItemEnd is the last index of all items and bounds the loop.
         ' CountCheckedFunctions disables Run when nothing is checked.
         iColumnEnd = (CheckedListBoxFunctions.CheckedIndices.Count - 1)
-        iColumBeg = (CheckedListBoxFunctions.Items.Count - 1)
+        iItemEnd = (CheckedListBoxFunctions.Items.Count - 1)
 
         z = 0
 
@@ -698,7 +698,7 @@ Public Class GroupRunForm
         End With
 
         ' обрабатываем все элементы списка
-        For iCount = 0 To iColumBeg
+        For iCount = 0 To iItemEnd
             ' проверяем отмечен элемент списка или нет
             If CheckedListBoxFunctions.GetItemChecked(iCount) Then
 
@@ -715,7 +715,7 @@ Public Class GroupRunForm
                 _Function = DraviVanManager.ArrayFunctions(iFunction)
 
                 ' проверяем правильность ввода параметров расчетов методов анализа
-                If ParametrOutputFunction(iFunction, Formula, iKeyCategories, _Formula) Then
+                If BuildFunctionFormula(iFunction, Formula, iKeyCategories, _NameTypeMovAvg) Then
 
                     ' адрес для вывода выходного блока c формулой
                     With MyExcelProperties.MyExcel.Range(_AddressEmptyRange)
@@ -772,7 +772,7 @@ Public Class GroupRunForm
     ''' <param name="NameTypeMovAvg">название метода усреднения</param>
     '''
     ''' <returns>Возвращает признак успешного расчета формулы и комментария</returns>
-    Private Function ParametrOutputFunction(ByRef Method As axlEnums.keyFunctions, _
+    Private Function BuildFunctionFormula(ByRef Method As axlEnums.keyFunctions, _
                                             ByRef Formula As String, _
                                             ByRef iKeyCategories As axlEnums.EnumTypeFunctionsTA, _
                                             ByRef NameTypeMovAvg As String) As Boolean
@@ -780,7 +780,7 @@ Public Class GroupRunForm
         ' The result stays False unless the Select finishes without an exception. An exception is
         ' swallowed by the empty Catch, and the function is then skipped with no message and no
         ' column.
-        ParametrOutputFunction = False
+        BuildFunctionFormula = False
 
         ' Values is the default category. Only alert and Bill Williams cases change it.
         iKeyCategories = axlEnums.EnumTypeFunctionsTA.Values
@@ -1653,7 +1653,7 @@ Public Class GroupRunForm
             ' The worksheet function is named as in the wizard's GetBodyBuildingFunction, "don" and
             ' the key's name, and the text closes with ")": e.g. "=donRSI(E2:E81,14,0)".
             Formula = "=don" & Replace(Mid(Method.ToString, 4), "SumIndex", "SummationIndex") & "(" & Mid(Formula, 1, Len(Formula) - 2) & ")"
-            ParametrOutputFunction = True
+            BuildFunctionFormula = True
 
         Catch ex As Exception
         End Try
@@ -1664,10 +1664,10 @@ Public Class GroupRunForm
     ''' Рассчитывает методы анализа и передает значения 
     ''' в Excel посредством PrintOutput()
     ''' </summary>
-    Private Sub CalculateAndOutputHorizontallyStoredFunctionArray()
+    Private Sub CalculateAndOutputValues()
 
         Dim AddressEmptyRange As String
-        Dim iColumnEnd, iColumBeg, iField As Integer
+        Dim iColumnEnd, iItemEnd, iField As Integer
         Dim iFunction As axlEnums.keyFunctions
         Dim z As Integer
         Dim Val2 As Double, Val1 As Double
@@ -1702,11 +1702,11 @@ Public Class GroupRunForm
         iRowEnd = MyExcelProperties.MyExcel.Range(_AddressEmptyRange).Rows.Count
 
         iColumnEnd = (CheckedListBoxFunctions.CheckedIndices.Count - 1)
-        iColumBeg = (CheckedListBoxFunctions.Items.Count - 1)
+        iItemEnd = (CheckedListBoxFunctions.Items.Count - 1)
 
         z = 0
         iField = 0
-        ' The longest input range is the row count given to ParametrFunctionFunctionManager inside
+        ' The longest input range is the row count given to CheckFunctionParameters inside
         ' the loop. That call returns each function's minimum row count through iField, and
         ' PrintOutput receives it. Its Boolean result is not checked here, because
         ' CheckParamFunctionsManager ran before output started.
@@ -1723,7 +1723,7 @@ Public Class GroupRunForm
         End With
 
         ' обрабатываем все элементы списка
-        For iCount = 0 To iColumBeg
+        For iCount = 0 To iItemEnd
             ' проверяем отмечен элемент списка или нет
             If CheckedListBoxFunctions.GetItemChecked(iCount) Then
 
@@ -1741,8 +1741,8 @@ Public Class GroupRunForm
                 _Function = DraviVanManager.ArrayFunctions(iFunction)
 
                 ' расчет методов анализа
-                If ParametrOutputFunctionHLOCV(iFunction, KeyMassDouble, iKeyCategories, _
-                                               Val1, Val2, _Formula) Then
+                If CalculateFunctionValues(iFunction, KeyMassDouble, iKeyCategories, _
+                                               Val1, Val2, _NameTypeMovAvg) Then
 
                     ' адрес для вывода выходного блока
                     With MyExcelProperties.MyExcel.Range(_AddressEmptyRange)
@@ -1753,7 +1753,7 @@ Public Class GroupRunForm
                     End With
 
                     ' минимальное количество строк для расчета метода
-                    Call ParametrFunctionFunctionManager(iFunction, iCountArrayOutput, iField, Msg)
+                    Call CheckFunctionParameters(iFunction, iCountArrayOutput, iField, Msg)
 
                     ' вывод массива в выделенный диапазон
                     Call DraviVanManager.PrintOutput(KeyMassDouble, _
@@ -1801,7 +1801,7 @@ Public Class GroupRunForm
     ''' <param name="NameTypeMovAvg">название метода усреднения</param>
     '''
     ''' <returns>Возвращает признак успешного расчета</returns>
-    Private Function ParametrOutputFunctionHLOCV(ByRef Method As axlEnums.keyFunctions, _
+    Private Function CalculateFunctionValues(ByRef Method As axlEnums.keyFunctions, _
                                                  ByRef KeyMassDouble(,) As Double, _
                                                  ByRef iKeyCategories As axlEnums.EnumTypeFunctionsTA, _
                                                  ByRef Val1 As Double, _
@@ -1817,7 +1817,7 @@ Public Class GroupRunForm
 
         ' The result is True only when the chosen case produced a result array. A method with no
         ' case here leaves ResultArray as Nothing and gets no column.
-        ParametrOutputFunctionHLOCV = False
+        CalculateFunctionValues = False
 
         ResultArray = Nothing
         L1 = 0
@@ -1958,7 +1958,7 @@ Public Class GroupRunForm
                     _Comment = _Function & Prequel & L1.ToString & AdressSeparator & _
                                NameTypeMovAvg & "')"
                     ' CCI alert bounds are fixed at -100 and 100 rather than read from settings.
-                    ' ParametrFunctionFunctionManager therefore has no bounds to compare for this
+                    ' CheckFunctionParameters therefore has no bounds to compare for this
                     ' function.
                     Val1 = -100.0
                     Val2 = 100.0
@@ -2024,7 +2024,7 @@ Public Class GroupRunForm
                 Case axlEnums.keyFunctions.keyExpMovAvg
                     L1 = .ExpMovAvg_L
                     ' For ExpMovAvg, the caller's NameTypeMovAvg receives a comment fragment
-                    ' instead of a method name. The caller binds that parameter to _Formula.
+                    ' instead of a method name. The caller binds that parameter to _NameTypeMovAvg.
                     ResultArray = DraviVanManager.ExpMovAvg(_Close, L1)
                     ' Комментарий для вывода по горизонтали
                     NameTypeMovAvg = Prequel & L1.ToString & "')"
@@ -2082,7 +2082,7 @@ Public Class GroupRunForm
 
                 ' MACD
                 Case axlEnums.keyFunctions.keyMACD
-                    ' MACD uses fixed periods 12 and 26. ParametrFunctionFunctionManager requires
+                    ' MACD uses fixed periods 12 and 26. CheckFunctionParameters requires
                     ' 26 rows, which is the longer of the two.
                     ResultArray = DraviVanManager.MACD(_Close, 12, 26)
                     _Comment = _Function & NameTimeCycles
@@ -2221,7 +2221,7 @@ Public Class GroupRunForm
                     ResultArray = DraviVanManager.RSI(_Close, L1)
                     iKeyCategories = axlEnums.EnumTypeFunctionsTA.Alert
                     ' Alert bounds come from settings. Before this point,
-                    ' ParametrFunctionFunctionManager has rejected a run in which the minimum
+                    ' CheckFunctionParameters has rejected a run in which the minimum
                     ' exceeds the maximum.
                     Val1 = .RSI_Min_Alert
                     Val2 = .RSI_Max_Alert
@@ -2351,7 +2351,7 @@ Public Class GroupRunForm
         If ResultArray IsNot Nothing Then
             DraviVanManager.ReplaceValueNanToNull(ResultArray)
             KeyMassDouble = DraviVanManager.ConvertOutputData(ResultArray, Order)
-            ParametrOutputFunctionHLOCV = True
+            CalculateFunctionValues = True
         End If
 
     End Function
@@ -2363,28 +2363,28 @@ Public Class GroupRunForm
     ''' <summary>
     ''' Проверка правильности ввода адресов вводных данных
     ''' </summary>
-    Private Function NameIsRange() As Boolean
+    Private Function CheckInputRanges() As Boolean
         ' Only the five series used by the functions are checked, in the order Open, High, Low,
         ' Close, Volume. The first bad address shows a message and stops the run.
-        NameIsRange = False
+        CheckInputRanges = False
 
         ' Проверяем Open
-        If Not (NameIsRangeFunction(_AddressOpen)) Then Exit Function
+        If Not (CheckInputRange(_AddressOpen)) Then Exit Function
 
         ' Проверяем High
-        If Not (NameIsRangeFunction(_AddressHigh)) Then Exit Function
+        If Not (CheckInputRange(_AddressHigh)) Then Exit Function
 
         ' Проверяем Low
-        If Not (NameIsRangeFunction(_AddressLow)) Then Exit Function
+        If Not (CheckInputRange(_AddressLow)) Then Exit Function
 
         ' Проверяем Close
-        If Not (NameIsRangeFunction(_AddressClose)) Then Exit Function
+        If Not (CheckInputRange(_AddressClose)) Then Exit Function
 
         ' Проверяем Volume
-        If Not (NameIsRangeFunction(_AddressVolume)) Then Exit Function
+        If Not (CheckInputRange(_AddressVolume)) Then Exit Function
 
 
-        NameIsRange = True
+        CheckInputRanges = True
 
 
     End Function
@@ -2394,9 +2394,9 @@ Public Class GroupRunForm
     ''' </summary>
     ''' <param name="NameRange">Адрес с вводными данными</param>
     ''' <remarks>Диапазон должен быть одномерным</remarks>
-    Private Function NameIsRangeFunction(ByRef NameRange As String) As Boolean
+    Private Function CheckInputRange(ByRef NameRange As String) As Boolean
         '
-        NameIsRangeFunction = False
+        CheckInputRange = False
         '
         ' Проверка на правильность формата ввода
         If Not (DraviVanManager.CheckNumericData(NameRange)) Then
@@ -2414,7 +2414,7 @@ Public Class GroupRunForm
 
         Else
             '
-            NameIsRangeFunction = True
+            CheckInputRange = True
 
         End If
 
@@ -2480,7 +2480,7 @@ Public Class GroupRunForm
                 Function_L = _ListFunctions(I)
 
                 ' проверяем значения введенных параметров для расчета Function
-                If ParametrFunctionFunctionManager(Function_L, iCountArrayOutput, _
+                If CheckFunctionParameters(Function_L, iCountArrayOutput, _
                                                    FunctionMethodTA, Msg) = False Then
 
                     ' отобразим диалог с ошибками
@@ -2516,14 +2516,14 @@ Public Class GroupRunForm
     ''' <param name="iCountArrayOutput">количество строк выходного массива.</param> 
     ''' <param name="FunctionMethodTA">минимальное количество строк для расчета метода.</param>
     ''' <param name="Msg">Сообщение об ошибках входных настраиваемых параметров.</param>
-    Private Function ParametrFunctionFunctionManager(ByRef Method As axlEnums.keyFunctions, _
+    Private Function CheckFunctionParameters(ByRef Method As axlEnums.keyFunctions, _
                                                      ByRef iCountArrayOutput As Integer, _
                                                      ByRef FunctionMethodTA As Integer, _
                                                      ByRef Msg As String) As Boolean
 
         ' Returns False with Msg set when a check fails. FunctionMethodTA is the minimum row
         ' count. It stays -1 for a method with no case, and a -1 minimum passes the row check.
-        ParametrFunctionFunctionManager = False
+        CheckFunctionParameters = False
 
         ' Переменные для параметров с входных данных 
         Dim L1 As Integer = 0, L2 As Integer = 0, L3 As Integer = 0
@@ -2724,7 +2724,7 @@ Public Class GroupRunForm
             Exit Function
         End If
 
-        ParametrFunctionFunctionManager = True
+        CheckFunctionParameters = True
 
     End Function
 
