@@ -639,11 +639,11 @@ Partial Public Class DraviVanForm
     End Sub
     Private Sub SetItemStringGotfocus(ByVal sender As Object, ByVal [e] As System.EventArgs)
         Dim index As Integer = CInt(Mid(sender.Tag.ToString(), 9))
-        ' Outlines the range in the sheet; the LostFocus handler puts the old borders back (fi).
-        eu(CStr(sender.Text))
+        ' Outlines the range in the sheet; the LostFocus handler puts the old borders back (ClearOutline).
+        OutlineRange(CStr(sender.Text))
     End Sub
     Private Sub SetItemStringLostfocus(ByVal sender As Object, ByVal [e] As System.EventArgs)
-        fi()
+        ClearOutline()
     End Sub
     Private Sub ChooseColor(ByVal sender As Object, ByVal [e] As System.EventArgs)
         ColorDialog1.Color = Ma_ButtonColor.BackColor

@@ -22,7 +22,7 @@ Partial Public Class DraviVanForm
 
 #Region "Subs"
     'Процедура обновляет значения, отображаемые на форме, при изменении функции
-    Private Sub fh()
+    Private Sub RefreshFormValues()
         Dim i As Integer
         Dim j As Integer
         If (dn.Count > 0) Then
@@ -55,7 +55,7 @@ Partial Public Class DraviVanForm
 
     '-----------------------Обработка диапазонов и адресов--------------------------------------
     'Процедура обновляет адреса исходных диапазонов, растягивая их до максимального числа строк
-    Private Sub fe(ByVal e As System.Object, ByVal as_ As System.EventArgs) '_Click
+    Private Sub ButtonLevelRanges_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim by As String 'X2
         Dim lb As Integer 'Число строк в диапазоне
         Dim maxRows As Integer = 0 'Максимальное число строк в исходных диапазонах
@@ -63,7 +63,7 @@ Partial Public Class DraviVanForm
         Dim arrayIRows As New List(Of Integer) 'Массив с количеством строк в исходных диапазонах
         ' Rows.Count is read from each address text, so every address must pass the format check
         ' first. On a failed check nothing is changed.
-        If (sl() = False) Then Exit Sub 'Проверка корректности адресов
+        If (CheckAddressesValid() = False) Then Exit Sub 'Проверка корректности адресов
         For i As Integer = LBound(dw) To UBound(dw)
             If (dw(i) IsNot Nothing) Then
                 lb = MyExcelProperties.MyExcel.Range(dw(i).Text).Rows.Count
@@ -89,7 +89,7 @@ Partial Public Class DraviVanForm
     End Sub
 
     'Функция проверяет соответствие диапазонов исходных данных
-    Private Function sj() As Boolean
+    Private Function CheckRangesAligned() As Boolean
         Dim ff As Boolean = False
         Dim first As Integer = -1
         Dim lb As Integer 'Число строк в диапазоне
@@ -99,9 +99,9 @@ Partial Public Class DraviVanForm
                 If (first < 0) Then
                     first = lb
                 End If
-                ' si() is the shortest length. Any range longer than the shortest fails here, so
+                ' ShortestRangeRows() is the shortest length. Any range longer than the shortest fails here, so
                 ' the check passes only when all ranges have the same number of rows.
-                If (si() <> lb) Then
+                If (ShortestRangeRows() <> lb) Then
                     MsgBox(DraviVanManager.textErrorAlignmentOfRange, MsgBoxStyle.Critical, RELEASE_VERSION)
                     Exit Function
                 End If
@@ -111,10 +111,10 @@ Partial Public Class DraviVanForm
         Return ff
     End Function
     'Функция проверяет отсутствие буквенных значений в диапазонах, кроме последнего dw
-    Private Function sk() As Boolean
+    Private Function CheckRangesNumeric() As Boolean
         Dim ff As Boolean = False
         Dim intAddress As String = Nothing
-        ' The last combo is not checked for numbers. fh fills dw(dn.Count) with the output address
+        ' The last combo is not checked for numbers. RefreshFormValues fills dw(dn.Count) with the output address
         ' et.
         For i As Integer = LBound(dw) To UBound(dw) - 1
             If (dw(i) IsNot Nothing) Then
@@ -134,14 +134,14 @@ Partial Public Class DraviVanForm
     End Function
 
     'Функция проверяет корректность адресов исходных диапазонов
-    Private Function sl() As Boolean
+    Private Function CheckAddressesValid() As Boolean
         Dim ff As Boolean = False
         Dim first As Integer = -1
         For i As Integer = LBound(dw) To UBound(dw)
             If (dw(i) IsNot Nothing) Then
                 ' Every combo is checked without stopping early, so each bad address gets its own
                 ' error mark. first stays -1 only when none failed.
-                If (ev(dw(i)) = False) Then first += 1
+                If (CheckAddressValid(dw(i)) = False) Then first += 1
             End If
         Next
         If (first = -1) Then
@@ -151,12 +151,12 @@ Partial Public Class DraviVanForm
     End Function
 
     'Функция проверяет количество наблюдений исходных данных
-    Private Function eu(ByRef intCount As Integer) As Boolean
+    Private Function CheckRowCount(ByRef intCount As Integer) As Boolean
         Dim ff As Boolean = False
         Dim i, ilba, ilbb As Integer 'lookback periods
         Dim periods As Integer 'Число строк в диапазоне
         Dim iFunction As keyFunctions = CType(My.Settings.indexFunction, keyFunctions)
-        periods = si()
+        periods = ShortestRangeRows()
         ilba = 0 : ilbb = 0 : i = 0
         Dim averageLag As Integer = 0
         Dim idiv1, idiv2 As Double
@@ -360,7 +360,7 @@ Partial Public Class DraviVanForm
         Return ff
     End Function
     'Функция возвращает минимальную длину исходных диапазонов
-    Private Function si() As Integer
+    Private Function ShortestRangeRows() As Integer
         Dim ff As Integer
         ' Sentinel larger than any sheet's row count. If every dw slot is Nothing, this value is
         ' returned unchanged.
@@ -383,14 +383,14 @@ Partial Public Class DraviVanForm
     End Function
 
     'Проверка заполнения адресов исходных диапазонов
-    Private Function sm() As Boolean
+    Private Function CheckAddressesFilled() As Boolean
         Dim ff As Boolean = False
         Dim first As Integer = -1
         For i As Integer = LBound(dw) To UBound(dw)
             If (dw(i) IsNot Nothing) Then
-                ' Same counting as in sl: all combos are marked, and True means every address is
+                ' Same counting as in CheckAddressesValid: all combos are marked, and True means every address is
                 ' filled in.
-                If (eu(dw(i)) = False) Then first += 1
+                If (CheckAddressFilled(dw(i)) = False) Then first += 1
             End If
         Next
         If (first = -1) Then
@@ -399,7 +399,7 @@ Partial Public Class DraviVanForm
         Return ff
     End Function
     'Функция проверки адресов исходных диапазонов
-    Private Function eu(ByRef intAddress As ComboBox) As Boolean
+    Private Function CheckAddressFilled(ByRef intAddress As ComboBox) As Boolean
         Dim ff As Boolean = False
         Dim strAddress As String = intAddress.Text
         If (String.IsNullOrEmpty(strAddress)) Then
@@ -412,7 +412,7 @@ Partial Public Class DraviVanForm
         End If
         Return ff
     End Function
-    Private Function ev(ByRef intAddress As ComboBox) As Boolean
+    Private Function CheckAddressValid(ByRef intAddress As ComboBox) As Boolean
         Dim ff As Boolean = False
         Dim strAddress As String = intAddress.Text
         ' Same pattern as the empty check, but for address format; the mark is cleared as soon as
@@ -427,21 +427,21 @@ Partial Public Class DraviVanForm
     End Function
 
     'Обводка диапазона данных
-    Private Sub eu(ByVal rangeStr As String)
+    Private Sub OutlineRange(ByVal rangeStr As String)
         Dim iRange As Excel.Range
         Try
             ' Restore the previous outline first. The saved styles in eh are overwritten just
             ' below, and restoring later would bring back the wrong borders.
-            fi()
+            ClearOutline()
             ' A range text containing EXTEND_SYMBOL_S is not outlined. The previous outline has
-            ' already been removed by fi, so no range stays marked.
+            ' already been removed by ClearOutline, so no range stays marked.
             If (InStr(1, rangeStr, EXTEND_SYMBOL_S) > 0) Then
                 Exit Sub
             End If
             iRange = MyExcelProperties.MyExcel.ActiveSheet.Range(rangeStr)
             With iRange
                 With CType(.Borders(Excel.XlBordersIndex.xlEdgeLeft), Excel.Border)
-                    ' Save all four edge styles before changing them; fi puts these values back
+                    ' Save all four edge styles before changing them; ClearOutline puts these values back
                     ' when the outline is cleared.
                     eh(0).LineStyle = (.LineStyle)
                     eh(0).Weight = (.Weight)
@@ -494,7 +494,7 @@ Partial Public Class DraviVanForm
         End Try
     End Sub
     'Удаление обрамления с ранее выделенного диапазона
-    Private Sub fi()
+    Private Sub ClearOutline()
         Dim iRange As Excel.Range
         Try
             ' Nothing to restore when no range is currently outlined.

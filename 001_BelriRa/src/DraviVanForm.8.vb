@@ -79,7 +79,7 @@ Partial Public Class DraviVanForm
         Ma_Application = _app
         Ma_TextEmptyRange = AddressEmptyRange
         _btnLevelRanges = ButtonLevelRanges
-        AddHandler _btnLevelRanges.Click, AddressOf fe
+        AddHandler _btnLevelRanges.Click, AddressOf ButtonLevelRanges_Click
         ConfigFunction()
         SetParameters()
     End Sub

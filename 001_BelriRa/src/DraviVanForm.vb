@@ -452,7 +452,7 @@ Me.ResumeLayout(False)
     End If
 
     If Not _btnLevelRanges Is Nothing Then
-      RemoveHandler _btnLevelRanges.Click, AddressOf fe
+      RemoveHandler _btnLevelRanges.Click, AddressOf ButtonLevelRanges_Click
     End If
 
   End Sub
@@ -486,15 +486,15 @@ Me.ResumeLayout(False)
     ' If one of the input address is empty, the selected range is highlighted
     ' and the execution terminated.
 
-    If Not sm() Then Exit Sub
-    If Not sl() Then Exit Sub
+    If Not CheckAddressesFilled() Then Exit Sub
+    If Not CheckAddressesValid() Then Exit Sub
     ' functionValue is filled during validation and stays 0 otherwise; only case 1 passes it on to
     ' PrintOutput.
-    If Not eu(functionValue) Then Exit Sub
+    If Not CheckRowCount(functionValue) Then Exit Sub
     ' Validators run in this order and the first failure exits, leaving the form open so the user
     ' can correct the inputs.
-    If Not sj() Then Exit Sub
-    If Not sk() Then Exit Sub
+    If Not CheckRangesAligned() Then Exit Sub
+    If Not CheckRangesNumeric() Then Exit Sub
     SaveFunctionParameters()
 
     Dim targetAddress As String = Nothing        ' contains the address where the results and indicators will be written
