@@ -27,16 +27,16 @@ Partial Public Class DraviVanForm
         Dim j As Integer
         If (dn.Count > 0) Then
             For i = 1 To dq.Count
-                Dim comboBox As ComboBox = dw(i - 1)
+                Dim comboBox As ComboBox = Ma_Combobox(i - 1)
                 ' A Nothing entry leaves the combo's text as it is.
                 If (dq(i - 1) IsNot Nothing) Then
                     comboBox.Text = dq(i - 1).ToString
                 End If
                 comboBox = Nothing
             Next
-            ' The combo right after the input-range combos holds the output address, so dw needs
+            ' The combo right after the input-range combos holds the output address, so Ma_Combobox needs
             ' at least dn.Count + 1 elements.
-            dw(dn.Count).Text = et
+            Ma_Combobox(dn.Count).Text = et
         End If
         If (du.Count > 0) Then
             For i = 1 To dv.Count
@@ -64,25 +64,25 @@ Partial Public Class DraviVanForm
         ' Rows.Count is read from each address text, so every address must pass the format check
         ' first. On a failed check nothing is changed.
         If (CheckAddressesValid() = False) Then Exit Sub 'Проверка корректности адресов
-        For i As Integer = LBound(dw) To UBound(dw)
-            If (dw(i) IsNot Nothing) Then
-                lb = MyExcelProperties.MyExcel.Range(dw(i).Text).Rows.Count
+        For i As Integer = LBound(Ma_Combobox) To UBound(Ma_Combobox)
+            If (Ma_Combobox(i) IsNot Nothing) Then
+                lb = MyExcelProperties.MyExcel.Range(Ma_Combobox(i).Text).Rows.Count
                 arrayIRows.Add(lb)
                 If (lb > maxRows) Then maxRows = lb
             End If
         Next
         Dim j As Integer = 1
-        ' arrayIRows has one entry per non-empty dw slot, while dw(i - 1) indexes every slot. The
+        ' arrayIRows has one entry per non-empty Ma_Combobox slot, while Ma_Combobox(i - 1) indexes every slot. The
         ' two line up only while no slot before it is Nothing.
         For i As Integer = 1 To arrayIRows.Count
             If (arrayIRows(i - 1) < maxRows) Then
-                If (dw(i - 1) IsNot Nothing) Then
+                If (Ma_Combobox(i - 1) IsNot Nothing) Then
                     ' Keeps the first cell and takes the cell at position maxRows counted from it,
                     ' even past the current end. Example: A1:A10 with maxRows = 20 becomes "A1" &
                     ' EXTEND_SYMBOL_1 & "A20". Addresses are written without $ signs.
-                    beginX = MyExcelProperties.MyExcel.Range(dw(i - 1).Text).Cells(1).Address(False, False)
-                    by = MyExcelProperties.MyExcel.Range(dw(i - 1).Text).Cells(maxRows).Address(False, False)
-                    dw(i - 1).Text = beginX & EXTEND_SYMBOL_1 & by
+                    beginX = MyExcelProperties.MyExcel.Range(Ma_Combobox(i - 1).Text).Cells(1).Address(False, False)
+                    by = MyExcelProperties.MyExcel.Range(Ma_Combobox(i - 1).Text).Cells(maxRows).Address(False, False)
+                    Ma_Combobox(i - 1).Text = beginX & EXTEND_SYMBOL_1 & by
                 End If
             End If
         Next
@@ -93,9 +93,9 @@ Partial Public Class DraviVanForm
         Dim ff As Boolean = False
         Dim first As Integer = -1
         Dim lb As Integer 'Число строк в диапазоне
-        For i As Integer = LBound(dw) To UBound(dw)
-            If (dw(i) IsNot Nothing) Then
-                lb = MyExcelProperties.MyExcel.Range(dw(i).Text).Rows.Count
+        For i As Integer = LBound(Ma_Combobox) To UBound(Ma_Combobox)
+            If (Ma_Combobox(i) IsNot Nothing) Then
+                lb = MyExcelProperties.MyExcel.Range(Ma_Combobox(i).Text).Rows.Count
                 If (first < 0) Then
                     first = lb
                 End If
@@ -110,15 +110,15 @@ Partial Public Class DraviVanForm
         ff = True
         Return ff
     End Function
-    'Функция проверяет отсутствие буквенных значений в диапазонах, кроме последнего dw
+    'Функция проверяет отсутствие буквенных значений в диапазонах, кроме последнего Ma_Combobox
     Private Function CheckRangesNumeric() As Boolean
         Dim ff As Boolean = False
         Dim intAddress As String = Nothing
-        ' The last combo is not checked for numbers. RefreshFormValues fills dw(dn.Count) with the output address
+        ' The last combo is not checked for numbers. RefreshFormValues fills Ma_Combobox(dn.Count) with the output address
         ' et.
-        For i As Integer = LBound(dw) To UBound(dw) - 1
-            If (dw(i) IsNot Nothing) Then
-                intAddress = dw(i).Text
+        For i As Integer = LBound(Ma_Combobox) To UBound(Ma_Combobox) - 1
+            If (Ma_Combobox(i) IsNot Nothing) Then
+                intAddress = Ma_Combobox(i).Text
                 If CheckNumericData(intAddress) = False Then
                     If (DraviVanManager.ErrorNotNumerickAddress IsNot Nothing) Then
                         MsgBox(DraviVanManager.TextErrorDataValue & vbCrLf & DraviVanext.GetTextString(4) & vbCrLf & DraviVanManager.ErrorNotNumerickAddress, MsgBoxStyle.Critical, RELEASE_VERSION)
@@ -137,11 +137,11 @@ Partial Public Class DraviVanForm
     Private Function CheckAddressesValid() As Boolean
         Dim ff As Boolean = False
         Dim first As Integer = -1
-        For i As Integer = LBound(dw) To UBound(dw)
-            If (dw(i) IsNot Nothing) Then
+        For i As Integer = LBound(Ma_Combobox) To UBound(Ma_Combobox)
+            If (Ma_Combobox(i) IsNot Nothing) Then
                 ' Every combo is checked without stopping early, so each bad address gets its own
                 ' error mark. first stays -1 only when none failed.
-                If (CheckAddressValid(dw(i)) = False) Then first += 1
+                If (CheckAddressValid(Ma_Combobox(i)) = False) Then first += 1
             End If
         Next
         If (first = -1) Then
@@ -168,36 +168,36 @@ Partial Public Class DraviVanForm
         intCount = 0
         Select Case iFunction
             Case keyFunctions.keyAcceleration 'accel period (2)
-                ilba = Convert.ToInt32(dz(0).Value)
+                ilba = Convert.ToInt32(Ma_NumericalUpDown(0).Value)
                 intCount = CountMinLagNull(iFunction, ilba, 0)
                 If (periods < intCount) Then
-                    error2 = dt(0).ToString
+                    error2 = Ma_ListNameDigits(0).ToString
                     error1 = Replace(textErrorOutputArrayLessLag, REPLACE_LAG, error2)
                     ' On error, switch to the first tab and focus the field that caused it, so the
                     ' message points at a visible control.
-                    dr().SelectedIndex = 0
-                    dz(0).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(0).Focus()
                 End If
             Case keyFunctions.keyAroonUp, keyFunctions.keyAroonDown 'lookBackPeriods(1)
-                ilba = Convert.ToInt32(dz(0).Value)
+                ilba = Convert.ToInt32(Ma_NumericalUpDown(0).Value)
                 intCount = CountMinLagNull(iFunction, ilba, 0)
                 If (periods < intCount) Then
-                    error2 = dt(0).ToString
+                    error2 = Ma_ListNameDigits(0).ToString
                     error1 = Replace(textErrorOutputArrayLessLag, REPLACE_LAG, error2)
-                    dr().SelectedIndex = 0
-                    dz(0).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(0).Focus()
                 End If
             Case keyFunctions.keyAroonOscillator, keyFunctions.keyEaseOfMovement, _
             keyFunctions.keyExpMovAvg, _
             keyFunctions.keyMomentum, keyFunctions.keyOBVOscillator, _
             keyFunctions.keyVolatility 'MA (1)
-                ilba = Convert.ToInt32(dz(0).Value)
+                ilba = Convert.ToInt32(Ma_NumericalUpDown(0).Value)
                 intCount = CountMinLagNull(iFunction, ilba, 0)
                 If (periods < intCount) Then
-                    error2 = dt(0).ToString
+                    error2 = Ma_ListNameDigits(0).ToString
                     error1 = Replace(textErrorOutputArrayLessLag, REPLACE_LAG, error2)
-                    dr().SelectedIndex = 0
-                    dz(0).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(0).Focus()
                 End If
             Case keyFunctions.keyAverageChanges, keyFunctions.keyAverageNegativeChanges, keyFunctions.keyAverageTrueRange, _
             keyFunctions.keyBalanceOfPower, keyFunctions.keyBollingerBand, keyFunctions.KeyBollingerBandPercent, keyFunctions.keyBollingerBandWidth, _
@@ -210,43 +210,43 @@ Partial Public Class DraviVanForm
             keyFunctions.keyPositiveChangesSum, keyFunctions.keyPositiveNegativeChangesDiff, keyFunctions.keyQstickIndicator, keyFunctions.keyRSI, _
             keyFunctions.keyStandardDeviation, keyFunctions.keySumLag, keyFunctions.keyVariance, keyFunctions.keyWilderRSI, _
             keyFunctions.keyWilderRSIAlert, keyFunctions.keyWilliamsR 'MA (1)
-                ilba = Convert.ToInt32(dz(0).Value)
+                ilba = Convert.ToInt32(Ma_NumericalUpDown(0).Value)
                 intCount = CountMinLagNull(iFunction, ilba, 0)
                 If (periods < intCount) Then
-                    error2 = dt(0).ToString
+                    error2 = Ma_ListNameDigits(0).ToString
                     error1 = Replace(textErrorOutputArrayLessLag, REPLACE_LAG, error2)
-                    dr().SelectedIndex = 0
-                    dz(0).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(0).Focus()
                 End If
             Case keyFunctions.keyAverageOfVolumeROC, keyFunctions.keyAveragePositiveChanges, keyFunctions.keyDEMA
-                ilba = Convert.ToInt32(dz(0).Value)
+                ilba = Convert.ToInt32(Ma_NumericalUpDown(0).Value)
                 intCount = CountMinLagNull(iFunction, ilba, 0)
                 If (periods < intCount) Then
-                    error2 = dt(0).ToString
+                    error2 = Ma_ListNameDigits(0).ToString
                     error1 = Replace(textErrorOutputArrayLessLag, REPLACE_LAG, error2)
-                    dr().SelectedIndex = 0
-                    dz(0).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(0).Focus()
                 End If
             Case keyFunctions.keyChaikinADOscillator, keyFunctions.keyExpMovAvgDiff, _
             keyFunctions.keyLinearWeightedMovAvgDiff, keyFunctions.keyMovAvgDiff, _
             keyFunctions.keyPriceOscillatorPercentDiff, keyFunctions.keyPriceOscillatorPointsDiff, _
             keyFunctions.keyVolumeOscillatorPercentDiff, keyFunctions.keyVolumeOscillatorPointsDiff 'MA (2)
-                ilba = Convert.ToInt32(dz(0).Value)
-                ilbb = Convert.ToInt32(dz(1).Value)
+                ilba = Convert.ToInt32(Ma_NumericalUpDown(0).Value)
+                ilbb = Convert.ToInt32(Ma_NumericalUpDown(1).Value)
                 intCount = CountMinLagNull(iFunction, ilba, ilbb)
                 ' In the two-period cases, the first period alone must fit and the second needs
                 ' one extra row. Example: 30 rows pass with periods 30 and 29, but fail with a
                 ' second period of 30.
                 If (periods < ilba) Then
-                    error2 = dt(0).ToString
+                    error2 = Ma_ListNameDigits(0).ToString
                     error1 = Replace(textErrorOutputArrayLessLag, REPLACE_LAG, error2)
-                    dr().SelectedIndex = 0
-                    dz(0).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(0).Focus()
                 ElseIf (periods < ilbb + 1) Then
-                    error2 = dt(1).ToString
+                    error2 = Ma_ListNameDigits(1).ToString
                     error1 = Replace(textErrorOutputArrayLessLag, REPLACE_LAG, error2)
-                    dr().SelectedIndex = 0
-                    dz(1).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(1).Focus()
                 End If
             Case keyFunctions.keyMACD
                 ' MACD and McClellan use fixed minimum lengths instead of values from the form.
@@ -255,99 +255,99 @@ Partial Public Class DraviVanForm
                 If (periods < intCount) Then
                     error2 = "26"
                     error1 = Replace(textErrorOutputArrayMin, REPLACE_MIN, error2)
-                    dr().SelectedIndex = 0
+                    TabStep.SelectedIndex = 0
                 End If
             Case keyFunctions.keyMcClellanOscillator, keyFunctions.keyMcClellanSumIndex
                 intCount = 38
                 If (periods < intCount) Then
                     error2 = "38"
                     error1 = Replace(textErrorOutputArrayMin, REPLACE_MIN, error2)
-                    dr().SelectedIndex = 0
+                    TabStep.SelectedIndex = 0
                 End If
             Case keyFunctions.keyOnBalanceVolume, keyFunctions.keyPerformance, keyFunctions.keyTrueRange
                 intCount = 1
                 If (periods < intCount) Then
                     error2 = "02" 'т.к. изменения прироста и на balance 0. Чтобы значение не 0, а как в xls.
                     error1 = Replace(textErrorOutputArrayMin, REPLACE_MIN, error2)
-                    dr().SelectedIndex = 0
+                    TabStep.SelectedIndex = 0
                 End If
             Case keyFunctions.keyStochasticOscillator, keyFunctions.keyVolatilityChaikin
-                ilba = Convert.ToInt32(dz(0).Value)
-                ilbb = Convert.ToInt32(dz(1).Value)
+                ilba = Convert.ToInt32(Ma_NumericalUpDown(0).Value)
+                ilbb = Convert.ToInt32(Ma_NumericalUpDown(1).Value)
                 intCount = CountMinLagNull(iFunction, ilba, ilbb)
                 If (periods < intCount) Then
-                    error2 = dt(0).ToString
-                    error3 = dt(1).ToString
+                    error2 = Ma_ListNameDigits(0).ToString
+                    error3 = Ma_ListNameDigits(1).ToString
                     error1 = Replace(textErrorOutputArrayLagLag2, REPLACE_LAG2, error3)
                     error1 = Replace(error1, REPLACE_LAG, error2)
-                    dr().SelectedIndex = 0
-                    dz(0).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(0).Focus()
                 End If
             Case keyFunctions.KeyTEMA
-                ilba = Convert.ToInt32(dz(0).Value)
+                ilba = Convert.ToInt32(Ma_NumericalUpDown(0).Value)
                 intCount = CountMinLagNull(iFunction, ilba, 0)
                 If (periods < intCount) Then
-                    error2 = dt(0).ToString
+                    error2 = Ma_ListNameDigits(0).ToString
                     error1 = Replace(textErrorOutputArrayTEMA, REPLACE_LAG, error2)
-                    dr().SelectedIndex = 0
-                    dz(0).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(0).Focus()
                 End If
             Case keyFunctions.keyRSIAlert 'RSI (1 2 3)
-                ilba = Convert.ToInt32(dz(0).Value)
+                ilba = Convert.ToInt32(Ma_NumericalUpDown(0).Value)
                 intCount = CountMinLagNull(iFunction, ilba, 0)
                 If (periods < intCount) Then
-                    error2 = dt(0).ToString
+                    error2 = Ma_ListNameDigits(0).ToString
                     error1 = Replace(textErrorOutputArrayLessLag, REPLACE_LAG, error2)
-                    dr().SelectedIndex = 0
-                    dz(0).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(0).Focus()
                 End If
                 ' The lower bound must not exceed the upper bound. This check runs after the
                 ' length check and replaces its message, so only one message is shown.
-                If (Convert.ToDouble(dz(1).Value) > Convert.ToDouble(dz(2).Value)) Then
+                If (Convert.ToDouble(Ma_NumericalUpDown(1).Value) > Convert.ToDouble(Ma_NumericalUpDown(2).Value)) Then
                     error1 = DraviVanManager.TextErrorMinMaxValues
-                    dr().SelectedIndex = 0
-                    dz(1).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(1).Focus()
                 End If
             Case keyFunctions.keyStochasticOscillatorAlert 'STOCH (1 2 3 4)
-                ilba = Convert.ToInt32(dz(0).Value)
-                ilbb = Convert.ToInt32(dz(1).Value)
+                ilba = Convert.ToInt32(Ma_NumericalUpDown(0).Value)
+                ilbb = Convert.ToInt32(Ma_NumericalUpDown(1).Value)
                 intCount = CountMinLagNull(iFunction, ilba, ilbb)
                 If (periods < intCount) Then
-                    error2 = dt(0).ToString
-                    error3 = dt(1).ToString
+                    error2 = Ma_ListNameDigits(0).ToString
+                    error3 = Ma_ListNameDigits(1).ToString
                     error1 = Replace(textErrorOutputArrayLagLag2, REPLACE_LAG2, error3)
                     error1 = Replace(error1, REPLACE_LAG, error2)
-                    dr().SelectedIndex = 0
-                    dz(0).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(0).Focus()
                 End If
                 ' For the stochastic alert the bounds are the third and fourth fields; the first
                 ' two are the periods.
-                If (Convert.ToDouble(dz(2).Value) > Convert.ToDouble(dz(3).Value)) Then
+                If (Convert.ToDouble(Ma_NumericalUpDown(2).Value) > Convert.ToDouble(Ma_NumericalUpDown(3).Value)) Then
                     error1 = DraviVanManager.TextErrorMinMaxValues
-                    dr().SelectedIndex = 0
-                    dz(2).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(2).Focus()
                 End If
             Case keyFunctions.keyWilliamsRAlert 'WILLR (1 2 3)
-                ilba = Convert.ToInt32(dz(0).Value)
+                ilba = Convert.ToInt32(Ma_NumericalUpDown(0).Value)
                 intCount = CountMinLagNull(iFunction, ilba, 0)
                 If (periods < intCount) Then
-                    error2 = dt(0).ToString
+                    error2 = Ma_ListNameDigits(0).ToString
                     error1 = Replace(textErrorOutputArrayLessLag, REPLACE_LAG, error2)
-                    dr().SelectedIndex = 0
-                    dz(0).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(0).Focus()
                 End If
-                If (Convert.ToDouble(dz(1).Value) > Convert.ToDouble(dz(2).Value)) Then
+                If (Convert.ToDouble(Ma_NumericalUpDown(1).Value) > Convert.ToDouble(Ma_NumericalUpDown(2).Value)) Then
                     error1 = DraviVanManager.TextErrorMinMaxValues
-                    dr().SelectedIndex = 0
-                    dz(1).Focus()
+                    TabStep.SelectedIndex = 0
+                    Ma_NumericalUpDown(1).Focus()
                 End If
             Case keyFunctions.keyExpMovAvgFactor, keyFunctions.keyExpMovAvgFactorDiff 'ema, emaDiff (1,0,0)
                 ' No period is read for these factor-based averages; both lags are passed as 0.
                 intCount = CountMinLagNull(iFunction, 0, 0)
                 If (periods < intCount) Then
-                    error2 = dt(0).ToString
+                    error2 = Ma_ListNameDigits(0).ToString
                     error1 = Replace(textErrorOutputArrayLessLag, REPLACE_LAG, error2)
-                    dr().SelectedIndex = 0
+                    TabStep.SelectedIndex = 0
                 End If
         End Select
         ' All cases report through error1, so at most one message box appears and False is
@@ -362,14 +362,14 @@ Partial Public Class DraviVanForm
     'Функция возвращает минимальную длину исходных диапазонов
     Private Function ShortestRangeRows() As Integer
         Dim ff As Integer
-        ' Sentinel larger than any sheet's row count. If every dw slot is Nothing, this value is
+        ' Sentinel larger than any sheet's row count. If every Ma_Combobox slot is Nothing, this value is
         ' returned unchanged.
         Dim lB As Integer = 999999999 'Число строк в диапазоне
         Dim rangeStr As String
         Dim iMaxValue As Excel.Range
-        For i As Integer = LBound(dw) To UBound(dw)
-            If (dw(i) IsNot Nothing) Then
-                rangeStr = dw(i).Text
+        For i As Integer = LBound(Ma_Combobox) To UBound(Ma_Combobox)
+            If (Ma_Combobox(i) IsNot Nothing) Then
+                rangeStr = Ma_Combobox(i).Text
                 ' The address is resolved through the application object, so an address without a
                 ' sheet name refers to the active sheet.
                 iMaxValue = MyExcelProperties.MyExcel.Range(rangeStr)
@@ -386,11 +386,11 @@ Partial Public Class DraviVanForm
     Private Function CheckAddressesFilled() As Boolean
         Dim ff As Boolean = False
         Dim first As Integer = -1
-        For i As Integer = LBound(dw) To UBound(dw)
-            If (dw(i) IsNot Nothing) Then
+        For i As Integer = LBound(Ma_Combobox) To UBound(Ma_Combobox)
+            If (Ma_Combobox(i) IsNot Nothing) Then
                 ' Same counting as in CheckAddressesValid: all combos are marked, and True means every address is
                 ' filled in.
-                If (CheckAddressFilled(dw(i)) = False) Then first += 1
+                If (CheckAddressFilled(Ma_Combobox(i)) = False) Then first += 1
             End If
         Next
         If (first = -1) Then

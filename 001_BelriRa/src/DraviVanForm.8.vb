@@ -11,23 +11,11 @@ Partial Public Class DraviVanForm
     Private Function choice_data() As ComboBox()
         Return Ma_Combobox
     End Function
-    Private Function dw() As ComboBox()
-        Return Ma_Combobox
-    End Function
     Private Function nudEntryIntTA() As NumericUpDown()
         Return Ma_NumericalUpDown
     End Function
     Private Function nupkd_formSelectionElementFunction() As NumericUpDown()
         Return Ma_NumericalUpDown
-    End Function
-    Private Function dz() As NumericUpDown()
-        Return Ma_NumericalUpDown
-    End Function
-    Private Function dt() As List(Of String)
-        Return Ma_ListNameDigits
-    End Function
-    Private Function dr() As TabControl
-        Return TabStep
     End Function
 
 #End Region
