@@ -9,15 +9,14 @@ Partial Public Class DraviVanForm
 
 
 #Region "Fields"
-    Private dn As List(Of String) 'Список диапазонов исходных данных
-    Private dq As List(Of String) 'Список адресов выходных диапазонов
-    Private du As List(Of String) 'Список наименований выходных параметров
-    Private dv As List(Of Integer) 'Список типов выходного диапазона
-    Private eb() As ComboBox  'Массив комбобоксов
-    Private eh(3) As selBorders 'Массив обрамлений выделяемой области
-    Private ei As String 'Последний обрамленный диапазон
-    Private eiSheet As Object 'Лист, на котором он обрамлен
-    Private et As String 'Адрес выходного диапазона в форме
+    Private inputRanges As List(Of String) 'Список диапазонов исходных данных
+    Private rangeAddresses As List(Of String) 'Список адресов выходных диапазонов
+    Private outputNames As List(Of String) 'Список наименований выходных параметров
+    Private outputTypes As List(Of Integer) 'Список типов выходного диапазона
+    Private outputTypeCombos() As ComboBox  'Массив комбобоксов
+    Private outlinedAddress As String 'Последний обрамленный диапазон
+    Private outlinedSheet As Object 'Лист, на котором он обрамлен
+    Private outputAddress As String 'Адрес выходного диапазона в форме
 #End Region
 
 #Region "Subs"
@@ -25,23 +24,23 @@ Partial Public Class DraviVanForm
     Private Sub RefreshFormValues()
         Dim i As Integer
         Dim j As Integer
-        If (dn.Count > 0) Then
-            For i = 1 To dq.Count
+        If (inputRanges.Count > 0) Then
+            For i = 1 To rangeAddresses.Count
                 Dim comboBox As ComboBox = Ma_Combobox(i - 1)
                 ' A Nothing entry leaves the combo's text as it is.
-                If (dq(i - 1) IsNot Nothing) Then
-                    comboBox.Text = dq(i - 1).ToString
+                If (rangeAddresses(i - 1) IsNot Nothing) Then
+                    comboBox.Text = rangeAddresses(i - 1).ToString
                 End If
                 comboBox = Nothing
             Next
             ' The combo right after the input-range combos holds the output address, so Ma_Combobox needs
-            ' at least dn.Count + 1 elements.
-            Ma_Combobox(dn.Count).Text = et
+            ' at least inputRanges.Count + 1 elements.
+            Ma_Combobox(inputRanges.Count).Text = outputAddress
         End If
-        If (du.Count > 0) Then
-            For i = 1 To dv.Count
-                Dim comboBox As ComboBox = eb(i - 1)
-                j = dv(i - 1)
+        If (outputNames.Count > 0) Then
+            For i = 1 To outputTypes.Count
+                Dim comboBox As ComboBox = outputTypeCombos(i - 1)
+                j = outputTypes(i - 1)
                 ' Only indexes 0 to 2 are applied. Any other stored type leaves the combo's
                 ' current selection unchanged.
                 If (j > -1 And j < 3) Then
@@ -114,8 +113,8 @@ Partial Public Class DraviVanForm
     Private Function CheckRangesNumeric() As Boolean
         Dim ff As Boolean = False
         Dim intAddress As String = Nothing
-        ' The last combo is not checked for numbers. RefreshFormValues fills Ma_Combobox(dn.Count) with the output address
-        ' et.
+        ' The last combo is not checked for numbers. RefreshFormValues fills Ma_Combobox(inputRanges.Count) with the output address
+        ' outputAddress.
         For i As Integer = LBound(Ma_Combobox) To UBound(Ma_Combobox) - 1
             If (Ma_Combobox(i) IsNot Nothing) Then
                 intAddress = Ma_Combobox(i).Text
@@ -430,7 +429,7 @@ Partial Public Class DraviVanForm
     Private Sub OutlineRange(ByVal rangeStr As String)
         Dim iRange As Excel.Range
         Try
-            ' Restore the previous outline first. The saved styles in eh are overwritten just
+            ' Restore the previous outline first. The saved styles in borderSelected are overwritten just
             ' below, and restoring later would bring back the wrong borders.
             ClearOutline()
             ' A range text containing EXTEND_SYMBOL_S is not outlined. The previous outline has
@@ -443,24 +442,24 @@ Partial Public Class DraviVanForm
                 With CType(.Borders(Excel.XlBordersIndex.xlEdgeLeft), Excel.Border)
                     ' Save all four edge styles before changing them; ClearOutline puts these values back
                     ' when the outline is cleared.
-                    eh(0).LineStyle = (.LineStyle)
-                    eh(0).Weight = (.Weight)
-                    eh(0).ColorIndex = (.ColorIndex)
+                    borderSelected(0).LineStyle = (.LineStyle)
+                    borderSelected(0).Weight = (.Weight)
+                    borderSelected(0).ColorIndex = (.ColorIndex)
                 End With
                 With CType(.Borders(Excel.XlBordersIndex.xlEdgeTop), Excel.Border)
-                    eh(1).LineStyle = (.LineStyle)
-                    eh(1).Weight = (.Weight)
-                    eh(1).ColorIndex = (.ColorIndex)
+                    borderSelected(1).LineStyle = (.LineStyle)
+                    borderSelected(1).Weight = (.Weight)
+                    borderSelected(1).ColorIndex = (.ColorIndex)
                 End With
                 With CType(.Borders(Excel.XlBordersIndex.xlEdgeBottom), Excel.Border)
-                    eh(2).LineStyle = (.LineStyle)
-                    eh(2).Weight = (.Weight)
-                    eh(2).ColorIndex = (.ColorIndex)
+                    borderSelected(2).LineStyle = (.LineStyle)
+                    borderSelected(2).Weight = (.Weight)
+                    borderSelected(2).ColorIndex = (.ColorIndex)
                 End With
                 With CType(.Borders(Excel.XlBordersIndex.xlEdgeRight), Excel.Border)
-                    eh(3).LineStyle = (.LineStyle)
-                    eh(3).Weight = (.Weight)
-                    eh(3).ColorIndex = (.ColorIndex)
+                    borderSelected(3).LineStyle = (.LineStyle)
+                    borderSelected(3).Weight = (.Weight)
+                    borderSelected(3).ColorIndex = (.ColorIndex)
                 End With
 
                 With CType(.Borders(Excel.XlBordersIndex.xlEdgeLeft), Excel.Border)
@@ -488,8 +487,8 @@ Partial Public Class DraviVanForm
             End With
             ' The range and its sheet are recorded only after every edge has been set. An
             ' exception skips these lines and is swallowed without a message.
-            ei = rangeStr
-            eiSheet = MyExcelProperties.MyExcel.ActiveSheet
+            outlinedAddress = rangeStr
+            outlinedSheet = MyExcelProperties.MyExcel.ActiveSheet
         Catch exc As Exception
         End Try
     End Sub
@@ -498,33 +497,33 @@ Partial Public Class DraviVanForm
         Dim iRange As Excel.Range
         Try
             ' Nothing to restore when no range is currently outlined.
-            If ei IsNot Nothing Then
-                iRange = eiSheet.Range(ei)
+            If outlinedAddress IsNot Nothing Then
+                iRange = outlinedSheet.Range(outlinedAddress)
                 With iRange
                     With CType(.Borders(Excel.XlBordersIndex.xlEdgeLeft), Excel.Border)
-                        .LineStyle = eh(0).LineStyle
-                        .Weight = eh(0).Weight
-                        .ColorIndex = eh(0).ColorIndex
+                        .LineStyle = borderSelected(0).LineStyle
+                        .Weight = borderSelected(0).Weight
+                        .ColorIndex = borderSelected(0).ColorIndex
                     End With
                     With CType(.Borders(Excel.XlBordersIndex.xlEdgeTop), Excel.Border)
-                        .LineStyle = eh(1).LineStyle
-                        .Weight = eh(1).Weight
-                        .ColorIndex = eh(1).ColorIndex
+                        .LineStyle = borderSelected(1).LineStyle
+                        .Weight = borderSelected(1).Weight
+                        .ColorIndex = borderSelected(1).ColorIndex
                     End With
                     With CType(.Borders(Excel.XlBordersIndex.xlEdgeBottom), Excel.Border)
-                        .LineStyle = eh(2).LineStyle
-                        .Weight = eh(2).Weight
-                        .ColorIndex = eh(2).ColorIndex
+                        .LineStyle = borderSelected(2).LineStyle
+                        .Weight = borderSelected(2).Weight
+                        .ColorIndex = borderSelected(2).ColorIndex
                     End With
                     With CType(.Borders(Excel.XlBordersIndex.xlEdgeRight), Excel.Border)
-                        .LineStyle = eh(3).LineStyle
-                        .Weight = eh(3).Weight
-                        .ColorIndex = eh(3).ColorIndex
+                        .LineStyle = borderSelected(3).LineStyle
+                        .Weight = borderSelected(3).Weight
+                        .ColorIndex = borderSelected(3).ColorIndex
                     End With
                 End With
                 ' Clearing the address makes a second call do nothing, so the saved styles are
                 ' applied once.
-                ei = Nothing
+                outlinedAddress = Nothing
             End If
         Catch exc As Exception
         End Try
