@@ -14,9 +14,6 @@ Partial Public Class DraviVanForm
     Private Function nudEntryIntTA() As NumericUpDown()
         Return Ma_NumericalUpDown
     End Function
-    Private Function nupkd_formSelectionElementFunction() As NumericUpDown()
-        Return Ma_NumericalUpDown
-    End Function
 
 #End Region
 
