@@ -1,13 +1,9 @@
 Imports Microsoft.Office.Interop.Excel
-Imports MlRuntimeLib
 Imports System
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports Microsoft.Win32
-Imports EncryptString
-Imports AQCTRFOROFFICEXLib
 Imports BelriRa.axlEnums
-Imports RegistrationLibrary
 Imports AboutLibrary
 Imports System.Timers
 

@@ -7,7 +7,6 @@ Imports TA4Net
 Imports axl = BelriRa
 
 Imports RefEditControl
-Imports axln = BelriRa.DraviVanNames
 
 Imports MlRuntime
 

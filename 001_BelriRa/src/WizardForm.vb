@@ -1,6 +1,5 @@
 Imports Microsoft.Office.Interop
 Imports BelriRa.axlEnums
-Imports KeyFunctions.clsFunction
 Imports System.ComponentModel
 Imports MlRuntime
 
