@@ -11,8 +11,8 @@ Public Class WizardForm
     ''' Holds the syntax text for each entry in ListBoxFunctions, by the same index. The next list
     ''' holds each entry's function id. LoadListFunction refills both lists together.
     ''' </summary>
-    Private GroupSearchString As New List(Of String)
-    Private listFuncSearchString As New List(Of Integer)
+    Private functionDescriptions As New List(Of String)
+    Private functionIds As New List(Of Integer)
     ''' <summary>
     ''' The help workbook, in the product's folder.
     ''' </summary>
@@ -47,7 +47,7 @@ Public Class WizardForm
             If (ListBoxFunctions.SelectedIndex > -1) Then
                 ' Saves the function id as well as the list position, because positions depend on
                 ' which category is loaded.
-                .indexFunction = listFuncSearchString(ListBoxFunctions.SelectedIndex)
+                .indexFunction = functionIds(ListBoxFunctions.SelectedIndex)
                 .SelectedIndexFunction = ListBoxFunctions.SelectedIndex
             End If
 
@@ -128,10 +128,10 @@ Public Class WizardForm
                              ByVal indexGroups As Integer,
                              ByVal SearchText As String)
 
-        ' ListBoxFunctions is refilled here, and GroupSearchString and listFuncSearchString with
+        ' ListBoxFunctions is refilled here, and functionDescriptions and functionIds with
         ' it. Their indices must stay aligned with the list items.
-        DraviVanManager.LoadListFunction(GroupSearchString,
-                                           listFuncSearchString,
+        DraviVanManager.LoadListFunction(functionDescriptions,
+                                           functionIds,
                                            ListBoxFunctions,
                                            RichTextBoxDescription,
                                            TypeSearch,
@@ -151,7 +151,7 @@ Public Class WizardForm
     ''' <remarks></remarks>
     Private Sub ListBoxFunctions_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBoxFunctions.DoubleClick
         ' A double-click on empty space leaves no selection. Next_Click would then index
-        ' listFuncSearchString with -1.
+        ' functionIds with -1.
         If ListBoxFunctions.SelectedIndex = -1 Then Exit Sub
         Next_Click()
     End Sub
@@ -166,7 +166,7 @@ Public Class WizardForm
         ' The index is -1 while the list is cleared or reloaded, so the description is left alone
         ' then.
         If ListBoxFunctions.SelectedIndex > -1 Then
-            RichTextBoxDescription.Text = GroupSearchString(ListBoxFunctions.SelectedIndex)
+            RichTextBoxDescription.Text = functionDescriptions(ListBoxFunctions.SelectedIndex)
             CheckbuttonOK()
         End If
     End Sub
@@ -178,7 +178,7 @@ Public Class WizardForm
         ' Needs a selected function. Next stays disabled otherwise, and the double-click handler
         ' checks first.
         DraviVanManager.NumberShowView = EnumFormMatch.ShowStep2
-        DraviVanManager.CurrentFunction = listFuncSearchString(ListBoxFunctions.SelectedIndex)
+        DraviVanManager.CurrentFunction = functionIds(ListBoxFunctions.SelectedIndex)
         ' Closing runs OnClosing, which saves the current selections.
         MyBase.Close()
     End Sub
