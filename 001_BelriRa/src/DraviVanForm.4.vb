@@ -18,7 +18,7 @@ Partial Public Class DraviVanForm
     'Local variables
     Try
       ' The selected function key decides which ranges, spinners and output kind are used below.
-      Dim etkf As axlEnums.keyFunctions = My.Settings.indexFunction
+      Dim functionKey As axlEnums.keyFunctions = My.Settings.indexFunction
 
       Dim valueTemp() As Double = Nothing
       Dim valueTemp1() As Double = Nothing
@@ -59,7 +59,7 @@ Partial Public Class DraviVanForm
 
       ' A key with no matching case leaves data as Nothing, and the function returns False without
       ' reading any range.
-      Select Case etkf
+      Select Case functionKey
         Case axlEnums.keyFunctions.keyAcceleration
           ' PrepareData fills the array passed to it. When it returns False, the indicator is
           ' skipped and data stays Nothing.

@@ -220,7 +220,7 @@ Partial Public Class DraviVanForm
     ''' <returns></returns>
     ''' <remarks>Comboboxes, RefEdits, Labels</remarks>
     Private Function CreateRowsOption() As Boolean
-        Dim strTemp As Boolean = False
+        Dim rowsCreated As Boolean = False
         Try
             ' Set initial settings
             Dim y_location_title, row_height, line_width, comboboxcolumn1, y_location As Integer
@@ -505,11 +505,11 @@ Partial Public Class DraviVanForm
             AddHandler Ma_ButtonColor.Click, AddressOf ChooseColor
             ' This is True only when every control was built. Any exception is swallowed and False
             ' is returned, with the controls created up to that point left on the forms.
-            strTemp = True
+            rowsCreated = True
         Catch ex As Exception
 
         End Try
-        Return strTemp
+        Return rowsCreated
     End Function
     ''' <summary>
     ''' Remove the empty values of the list

@@ -112,13 +112,13 @@ Partial Public Class DraviVanForm
     'Функция проверяет отсутствие буквенных значений в диапазонах, кроме последнего Ma_Combobox
     Private Function CheckRangesNumeric() As Boolean
         Dim ff As Boolean = False
-        Dim intAddress As String = Nothing
+        Dim address As String = Nothing
         ' The last combo is not checked for numbers. RefreshFormValues fills Ma_Combobox(inputRanges.Count) with the output address
         ' outputAddress.
         For i As Integer = LBound(Ma_Combobox) To UBound(Ma_Combobox) - 1
             If (Ma_Combobox(i) IsNot Nothing) Then
-                intAddress = Ma_Combobox(i).Text
-                If CheckNumericData(intAddress) = False Then
+                address = Ma_Combobox(i).Text
+                If CheckNumericData(address) = False Then
                     If (DraviVanManager.ErrorNotNumerickAddress IsNot Nothing) Then
                         MsgBox(DraviVanManager.TextErrorDataValue & vbCrLf & DraviVanext.GetTextString(4) & vbCrLf & DraviVanManager.ErrorNotNumerickAddress, MsgBoxStyle.Critical, RELEASE_VERSION)
                     Else
@@ -365,15 +365,15 @@ Partial Public Class DraviVanForm
         ' returned unchanged.
         Dim lB As Integer = 999999999 'Число строк в диапазоне
         Dim rangeStr As String
-        Dim iMaxValue As Excel.Range
+        Dim inputRange As Excel.Range
         For i As Integer = LBound(Ma_Combobox) To UBound(Ma_Combobox)
             If (Ma_Combobox(i) IsNot Nothing) Then
                 rangeStr = Ma_Combobox(i).Text
                 ' The address is resolved through the application object, so an address without a
                 ' sheet name refers to the active sheet.
-                iMaxValue = MyExcelProperties.MyExcel.Range(rangeStr)
-                If (iMaxValue.Rows.Count < lB) Then
-                    lB = iMaxValue.Rows.Count
+                inputRange = MyExcelProperties.MyExcel.Range(rangeStr)
+                If (inputRange.Rows.Count < lB) Then
+                    lB = inputRange.Rows.Count
                 End If
             End If
         Next
@@ -398,28 +398,28 @@ Partial Public Class DraviVanForm
         Return ff
     End Function
     'Функция проверки адресов исходных диапазонов
-    Private Function CheckAddressFilled(ByRef intAddress As ComboBox) As Boolean
+    Private Function CheckAddressFilled(ByRef addressCombo As ComboBox) As Boolean
         Dim ff As Boolean = False
-        Dim strAddress As String = intAddress.Text
+        Dim strAddress As String = addressCombo.Text
         If (String.IsNullOrEmpty(strAddress)) Then
             ' An empty address marks the combo through the error provider. A filled one clears any
             ' earlier mark.
-            ErrorProvider.SetError(intAddress, TextEmptyAddres)
+            ErrorProvider.SetError(addressCombo, TextEmptyAddres)
         Else
-            ErrorProvider.SetError(intAddress, String.Empty)
+            ErrorProvider.SetError(addressCombo, String.Empty)
             ff = True
         End If
         Return ff
     End Function
-    Private Function CheckAddressValid(ByRef intAddress As ComboBox) As Boolean
+    Private Function CheckAddressValid(ByRef addressCombo As ComboBox) As Boolean
         Dim ff As Boolean = False
-        Dim strAddress As String = intAddress.Text
+        Dim strAddress As String = addressCombo.Text
         ' Same pattern as the empty check, but for address format; the mark is cleared as soon as
         ' the address passes.
         If (CheckRangeAddress(strAddress) = False) Then
-            ErrorProvider.SetError(intAddress, TextErrorAddres)
+            ErrorProvider.SetError(addressCombo, TextErrorAddres)
         Else
-            ErrorProvider.SetError(intAddress, String.Empty)
+            ErrorProvider.SetError(addressCombo, String.Empty)
             ff = True
         End If
         Return ff

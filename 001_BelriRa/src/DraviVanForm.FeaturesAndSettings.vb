@@ -5,10 +5,10 @@ Partial Class DraviVanForm
 #Region "FeaturesAndSettingsPage"
 
     ''' <summary>
-    ''' Bound to the form's Load event despite its name, so settings are restored or reset every
+    ''' Bound to the form's Load event, so settings are restored or reset every
     ''' time the form opens.
     ''' </summary>
-    Private Sub TabPage3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DraviVanForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ml_UpdateControls()
         setResetSettings()
     End Sub
