@@ -55,7 +55,7 @@ Partial Public Class DraviVanForm
     '-----------------------Обработка диапазонов и адресов--------------------------------------
     'Процедура обновляет адреса исходных диапазонов, растягивая их до максимального числа строк
     Private Sub ButtonLevelRanges_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim by As String 'X2
+        Dim endX As String 'X2
         Dim lb As Integer 'Число строк в диапазоне
         Dim maxRows As Integer = 0 'Максимальное число строк в исходных диапазонах
         Dim beginX As String
@@ -80,8 +80,8 @@ Partial Public Class DraviVanForm
                     ' even past the current end. Example: A1:A10 with maxRows = 20 becomes "A1" &
                     ' EXTEND_SYMBOL_1 & "A20". Addresses are written without $ signs.
                     beginX = MyExcelProperties.MyExcel.Range(Ma_Combobox(i - 1).Text).Cells(1).Address(False, False)
-                    by = MyExcelProperties.MyExcel.Range(Ma_Combobox(i - 1).Text).Cells(maxRows).Address(False, False)
-                    Ma_Combobox(i - 1).Text = beginX & EXTEND_SYMBOL_1 & by
+                    endX = MyExcelProperties.MyExcel.Range(Ma_Combobox(i - 1).Text).Cells(maxRows).Address(False, False)
+                    Ma_Combobox(i - 1).Text = beginX & EXTEND_SYMBOL_1 & endX
                 End If
             End If
         Next
@@ -101,7 +101,7 @@ Partial Public Class DraviVanForm
                 ' ShortestRangeRows() is the shortest length. Any range longer than the shortest fails here, so
                 ' the check passes only when all ranges have the same number of rows.
                 If (ShortestRangeRows() <> lb) Then
-                    MsgBox(DraviVanManager.textErrorAlignmentOfRange, MsgBoxStyle.Critical, RELEASE_VERSION)
+                    MsgBox(DraviVanManager.textErrorAlignmentOfRange, MsgBoxStyle.Critical, TitleProject)
                     Exit Function
                 End If
             End If
@@ -120,9 +120,9 @@ Partial Public Class DraviVanForm
                 address = Ma_Combobox(i).Text
                 If CheckNumericData(address) = False Then
                     If (DraviVanManager.ErrorNotNumerickAddress IsNot Nothing) Then
-                        MsgBox(DraviVanManager.TextErrorDataValue & vbCrLf & DraviVanext.GetTextString(4) & vbCrLf & DraviVanManager.ErrorNotNumerickAddress, MsgBoxStyle.Critical, RELEASE_VERSION)
+                        MsgBox(DraviVanManager.TextErrorDataValue & vbCrLf & DraviVanext.GetTextString(4) & vbCrLf & DraviVanManager.ErrorNotNumerickAddress, MsgBoxStyle.Critical, TitleProject)
                     Else
-                        MsgBox(DraviVanManager.TextErrorDataValue, MsgBoxStyle.Critical, RELEASE_VERSION)
+                        MsgBox(DraviVanManager.TextErrorDataValue, MsgBoxStyle.Critical, TitleProject)
                     End If
                     Exit Function
                 End If
@@ -352,7 +352,7 @@ Partial Public Class DraviVanForm
         ' All cases report through error1, so at most one message box appears and False is
         ' returned.
         If (error1 IsNot Nothing) Then
-            MsgBox(error1, MsgBoxStyle.Critical, RELEASE_VERSION)
+            MsgBox(error1, MsgBoxStyle.Critical, TitleProject)
         Else
             ff = True
         End If

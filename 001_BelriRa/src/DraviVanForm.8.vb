@@ -26,7 +26,6 @@ Partial Public Class DraviVanForm
     Private Const kBy As String = "("
     Private Const kSep3 As String = ","
     Private Const kClosingRoundIxvovo As String = ")"
-    Private Const RELEASE_VERSION As String = DraviVanManager.TitleProject
     Private Const EXTEND_SYMBOL_1 As String = ":"
     ' A list of several ranges, as Finish joins them, is not outlined.
     Private Const EXTEND_SYMBOL_S As String = ";"
