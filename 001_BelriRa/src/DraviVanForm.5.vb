@@ -270,7 +270,7 @@ Partial Public Class DraviVanForm
                         .Size = New Size(comboboxcolumn, 21)
                         .DropDownStyle = Windows.Forms.ComboBoxStyle.DropDown
                         ' Only the last DrawMode assignment stays, so these comboboxes are
-                        ' OwnerDrawFixed and every item is painted by SetString.
+                        ' OwnerDrawFixed and every item is painted by DrawComboboxItem.
                         .DrawMode = Windows.Forms.DrawMode.OwnerDrawFixed
                         ' Nothing entries are dropped for display. Every row offers the same list
                         ' of header addresses.
@@ -302,12 +302,12 @@ Partial Public Class DraviVanForm
 
                     PanelInputs.Controls.Add(Ma_Selector(item - 1))
                     ' Adding the event handlers
-                    AddHandler Ma_Selector(item - 1).RefEditGotFocus, AddressOf SetLabel
+                    AddHandler Ma_Selector(item - 1).RefEditGotFocus, AddressOf Selector_GotFocus
                     AddHandler Ma_Selector(item - 1).RefEditTextChanged, AddressOf SetComboboxSelectedtem
-                    AddHandler Ma_Combobox(item - 1).DrawItem, AddressOf SetString
+                    AddHandler Ma_Combobox(item - 1).DrawItem, AddressOf DrawComboboxItem
                     AddHandler Ma_Combobox(item - 1).TextChanged, AddressOf SetAddress
-                    AddHandler Ma_Combobox(item - 1).GotFocus, AddressOf SetItemStringGotfocus
-                    AddHandler Ma_Combobox(item - 1).LostFocus, AddressOf SetItemStringLostfocus
+                    AddHandler Ma_Combobox(item - 1).GotFocus, AddressOf Combobox_GotFocus
+                    AddHandler Ma_Combobox(item - 1).LostFocus, AddressOf Combobox_LostFocus
                     'Add a height to draw the next item in the label and combobox
                     y_location = y_location + row_height
                 Next
@@ -451,17 +451,17 @@ Partial Public Class DraviVanForm
             PanelOutput.Controls.Add(Ma_Selector(Ma_ListHeaders.Count))
             ' Adding the event handlers
             AddHandler Ma_Selector(Ma_ListHeaders.Count).RefEditGotFocus, _
-                AddressOf SetLabel
+                AddressOf Selector_GotFocus
             AddHandler Ma_Selector(Ma_ListHeaders.Count).RefEditTextChanged, _
                 AddressOf SetComboboxSelectedtem
             AddHandler Ma_Combobox(Ma_ListHeaders.Count).DrawItem, _
-                AddressOf SetString
+                AddressOf DrawComboboxItem
             AddHandler Ma_Combobox(Ma_ListHeaders.Count).TextChanged, _
                 AddressOf SetAddress
             AddHandler Ma_Combobox(Ma_ListHeaders.Count).GotFocus, _
-                AddressOf SetItemStringGotfocus
+                AddressOf Combobox_GotFocus
             AddHandler Ma_Combobox(Ma_ListHeaders.Count).LostFocus, _
-                AddressOf SetItemStringLostfocus
+                AddressOf Combobox_LostFocus
             ' The output-format row goes one row below the title row, at y = 45.
             y_location = y_location_title + row_height
             Dim labelHeaders As New Windows.Forms.Label
@@ -535,7 +535,7 @@ Partial Public Class DraviVanForm
     ''' </summary>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub SetLabel(ByVal [e] As TextBox)
+    Private Sub Selector_GotFocus(ByVal [e] As TextBox)
         ' The TextBox raised the event, and its Parent is the selector, whose Tag is
         ' TextSelectedColumnInputData plus the 1-based row. Mid from position 8 requires that
         ' prefix to be exactly seven characters.
@@ -587,13 +587,13 @@ Partial Public Class DraviVanForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub SetString(ByVal sender As Object, ByVal [e] As System.Windows.Forms.DrawItemEventArgs)
+    Private Sub DrawComboboxItem(ByVal sender As Object, ByVal [e] As System.Windows.Forms.DrawItemEventArgs)
         ' Mid from position 9 keeps everything after the first eight characters, so
         ' TextComboBoxHeadersInputData must be exactly eight characters long. The number left is
         ' the 1-based row, e.g. the prefix plus "3" gives Ma_Combobox(2).
         Dim index As Integer = CInt(Mid(sender.Tag.ToString(), 9))
         Dim font As Drawing.Font = Ma_Combobox(index - 1).Font
-        Dim text As String = SetItemString(sender.Tag, [e].Index)
+        Dim text As String = ComboboxItemText(sender.Tag, [e].Index)
         Dim cmd As String = sender.Name
         ' Set the rectangle background color 
         [e].DrawBackground()
@@ -604,7 +604,7 @@ Partial Public Class DraviVanForm
                                 [e].Bounds.Width, [e].Bounds.Height))
         [e].DrawFocusRectangle()
     End Sub
-    Private Function SetItemString(ByRef [e] As String, ByRef [as] As Integer) As String
+    Private Function ComboboxItemText(ByRef [e] As String, ByRef [as] As Integer) As String
         Dim CadenaFinal As String = Nothing
         Dim index As Integer = CInt(Mid(e, 9))
         Dim cmd As String = Nothing
@@ -637,12 +637,12 @@ Partial Public Class DraviVanForm
         ' the one the TextChanged handler binds to by its signature.
         Me.Ma_Selector(index - 1).RefEditValue = sender.Text.ToString()
     End Sub
-    Private Sub SetItemStringGotfocus(ByVal sender As Object, ByVal [e] As System.EventArgs)
+    Private Sub Combobox_GotFocus(ByVal sender As Object, ByVal [e] As System.EventArgs)
         Dim index As Integer = CInt(Mid(sender.Tag.ToString(), 9))
         ' Outlines the range in the sheet; the LostFocus handler puts the old borders back (ClearOutline).
         OutlineRange(CStr(sender.Text))
     End Sub
-    Private Sub SetItemStringLostfocus(ByVal sender As Object, ByVal [e] As System.EventArgs)
+    Private Sub Combobox_LostFocus(ByVal sender As Object, ByVal [e] As System.EventArgs)
         ClearOutline()
     End Sub
     Private Sub ChooseColor(ByVal sender As Object, ByVal [e] As System.EventArgs)

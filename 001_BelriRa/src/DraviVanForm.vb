@@ -439,13 +439,13 @@ Me.ResumeLayout(False)
         ' The control arrays may not have been built if the form is disposed early, so each array
         ' and slot is checked before any handler is removed.
         If Not Ma_Combobox Is Nothing AndAlso Not Ma_Combobox(index - 1) Is Nothing Then
-          RemoveHandler Ma_Combobox(index - 1).DrawItem, AddressOf SetString
+          RemoveHandler Ma_Combobox(index - 1).DrawItem, AddressOf DrawComboboxItem
           RemoveHandler Ma_Combobox(index - 1).TextChanged, AddressOf SetAddress
-          RemoveHandler Ma_Combobox(index - 1).GotFocus, AddressOf SetItemStringGotfocus
-          RemoveHandler Ma_Combobox(index - 1).LostFocus, AddressOf SetItemStringLostfocus
+          RemoveHandler Ma_Combobox(index - 1).GotFocus, AddressOf Combobox_GotFocus
+          RemoveHandler Ma_Combobox(index - 1).LostFocus, AddressOf Combobox_LostFocus
         End If
         If Not Ma_Selector Is Nothing AndAlso Ma_Selector(index - 1) IsNot Nothing Then
-          RemoveHandler Ma_Selector(index - 1).RefEditGotFocus, AddressOf SetLabel
+          RemoveHandler Ma_Selector(index - 1).RefEditGotFocus, AddressOf Selector_GotFocus
         End If
       Next
     End If
