@@ -7,7 +7,6 @@ Imports TA4Net
 Imports axl = BelriRa
 
 Imports RefEditControl
-Imports axln = BelriRa.DraviVanNames
 
 Imports MlRuntime
 
@@ -440,19 +439,19 @@ Me.ResumeLayout(False)
         ' The control arrays may not have been built if the form is disposed early, so each array
         ' and slot is checked before any handler is removed.
         If Not Ma_Combobox Is Nothing AndAlso Not Ma_Combobox(index - 1) Is Nothing Then
-          RemoveHandler Ma_Combobox(index - 1).DrawItem, AddressOf SetString
+          RemoveHandler Ma_Combobox(index - 1).DrawItem, AddressOf DrawComboboxItem
           RemoveHandler Ma_Combobox(index - 1).TextChanged, AddressOf SetAddress
-          RemoveHandler Ma_Combobox(index - 1).GotFocus, AddressOf SetItemStringGotfocus
-          RemoveHandler Ma_Combobox(index - 1).LostFocus, AddressOf SetItemStringLostfocus
+          RemoveHandler Ma_Combobox(index - 1).GotFocus, AddressOf Combobox_GotFocus
+          RemoveHandler Ma_Combobox(index - 1).LostFocus, AddressOf Combobox_LostFocus
         End If
         If Not Ma_Selector Is Nothing AndAlso Ma_Selector(index - 1) IsNot Nothing Then
-          RemoveHandler Ma_Selector(index - 1).RefEditGotFocus, AddressOf SetLabel
+          RemoveHandler Ma_Selector(index - 1).RefEditGotFocus, AddressOf Selector_GotFocus
         End If
       Next
     End If
 
     If Not _btnLevelRanges Is Nothing Then
-      RemoveHandler _btnLevelRanges.Click, AddressOf fe
+      RemoveHandler _btnLevelRanges.Click, AddressOf ButtonLevelRanges_Click
     End If
 
   End Sub
@@ -486,15 +485,15 @@ Me.ResumeLayout(False)
     ' If one of the input address is empty, the selected range is highlighted
     ' and the execution terminated.
 
-    If Not sm() Then Exit Sub
-    If Not sl() Then Exit Sub
+    If Not CheckAddressesFilled() Then Exit Sub
+    If Not CheckAddressesValid() Then Exit Sub
     ' functionValue is filled during validation and stays 0 otherwise; only case 1 passes it on to
     ' PrintOutput.
-    If Not eu(functionValue) Then Exit Sub
+    If Not CheckRowCount(functionValue) Then Exit Sub
     ' Validators run in this order and the first failure exits, leaving the form open so the user
     ' can correct the inputs.
-    If Not sj() Then Exit Sub
-    If Not sk() Then Exit Sub
+    If Not CheckRangesAligned() Then Exit Sub
+    If Not CheckRangesNumeric() Then Exit Sub
     SaveFunctionParameters()
 
     Dim targetAddress As String = Nothing        ' contains the address where the results and indicators will be written

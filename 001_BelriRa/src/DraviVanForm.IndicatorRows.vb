@@ -11,23 +11,8 @@ Partial Public Class DraviVanForm
     Private Function choice_data() As ComboBox()
         Return Ma_Combobox
     End Function
-    Private Function dw() As ComboBox()
-        Return Ma_Combobox
-    End Function
     Private Function nudEntryIntTA() As NumericUpDown()
         Return Ma_NumericalUpDown
-    End Function
-    Private Function nupkd_formSelectionElementFunction() As NumericUpDown()
-        Return Ma_NumericalUpDown
-    End Function
-    Private Function dz() As NumericUpDown()
-        Return Ma_NumericalUpDown
-    End Function
-    Private Function dt() As List(Of String)
-        Return Ma_ListNameDigits
-    End Function
-    Private Function dr() As TabControl
-        Return TabStep
     End Function
 
 #End Region
@@ -41,7 +26,6 @@ Partial Public Class DraviVanForm
     Private Const kBy As String = "("
     Private Const kSep3 As String = ","
     Private Const kClosingRoundIxvovo As String = ")"
-    Private Const RELEASE_VERSION As String = DraviVanManager.TitleProject
     Private Const EXTEND_SYMBOL_1 As String = ":"
     ' A list of several ranges, as Finish joins them, is not outlined.
     Private Const EXTEND_SYMBOL_S As String = ";"
@@ -79,7 +63,7 @@ Partial Public Class DraviVanForm
         Ma_Application = _app
         Ma_TextEmptyRange = AddressEmptyRange
         _btnLevelRanges = ButtonLevelRanges
-        AddHandler _btnLevelRanges.Click, AddressOf fe
+        AddHandler _btnLevelRanges.Click, AddressOf ButtonLevelRanges_Click
         ConfigFunction()
         SetParameters()
     End Sub
