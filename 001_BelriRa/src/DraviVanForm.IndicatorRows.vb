@@ -1,22 +1,6 @@
 Partial Public Class DraviVanForm
     Inherits System.Windows.Forms.Form
 
-#Region "Names the partial files use for the rows of CreateRowsOption"
-
-    ' The address of an input row is the text of its combo; the selector beside it follows it.
-    ' Index Ma_ListHeaders.Count is the output row.
-    Private Function txtBoxInizioRange() As ComboBox()
-        Return Ma_Combobox
-    End Function
-    Private Function choice_data() As ComboBox()
-        Return Ma_Combobox
-    End Function
-    Private Function nudEntryIntTA() As NumericUpDown()
-        Return Ma_NumericalUpDown
-    End Function
-
-#End Region
-
 #Region "Result names and messages"
 
     Private currentFunction As String
@@ -25,7 +9,7 @@ Partial Public Class DraviVanForm
     ' Result names read "MovAvg(14)" or "BollingerBand(20,2,EMA)".
     Private Const kBy As String = "("
     Private Const kSep3 As String = ","
-    Private Const kClosingRoundIxvovo As String = ")"
+    Private Const kClosingRound As String = ")"
     Private Const EXTEND_SYMBOL_1 As String = ":"
     ' A list of several ranges, as Finish joins them, is not outlined.
     Private Const EXTEND_SYMBOL_S As String = ";"
@@ -34,17 +18,9 @@ Partial Public Class DraviVanForm
     Private Const REPLACE_LAG2 As String = "%LAG2%"
     Private Const REPLACE_MIN As String = "%MIN%"
 
-    ' The result-name keys above are their own text.
-    Private Function GetLanguage(ByVal key As String) As String
-        Return key
-    End Function
-
     ' The indicator's name: its keyFunctions member without "key", e.g. "MovAvg".
     Private Function strFunctionName() As String
         Return Mid(CType(My.Settings.indexFunction, axlEnums.keyFunctions).ToString(), 4)
-    End Function
-    Private Function DEFAULT_RESULT_NAME() As String
-        Return strFunctionName()
     End Function
 
 #End Region

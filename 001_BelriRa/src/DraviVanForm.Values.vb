@@ -63,420 +63,420 @@ Partial Public Class DraviVanForm
         Case axlEnums.keyFunctions.keyAcceleration
           ' PrepareData fills the array passed to it. When it returns False, the indicator is
           ' skipped and data stays Nothing.
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.Acceleration(valueTemp, int_Sample1)
-            ' Result name pattern: DEFAULT_RESULT_NAME, then the kBy text, the period and the
+            ' Result name pattern: strFunctionName, then the kBy text, the period and the
             ' closing text. With a period of 14, the number in the name is "14".
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyAccumulationDistribution
           ' Each range text is placed at a fixed argument position of PrepareDataHLOCV, and
-          ' Nothing marks a column this indicator does not use. choice_data is indexed in the
+          ' Nothing marks a column this indicator does not use. Ma_Combobox is indexed in the
           ' order the form shows its range fields, not by argument position. Moving a text to
           ' another position changes which column it fills.
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, choice_data(3).Text, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Ma_Combobox(3).Text, order) Then
             data = DraviVanManager.AccumulationDistribution(valuesHLOCV)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyAdvanceDeclineLine
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             data = DraviVanManager.AdvanceDeclineLine(valueTemp)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyAroonDown
-          If DraviVanManager.PrepareData(valueTemp1, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp1, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.AroonDown(valueTemp1, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyAroonOscillator
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, Nothing, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Nothing, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.AroonOscillator(valuesHLOCV, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyAroonUp
-          If DraviVanManager.PrepareData(valueTemp2, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp2, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.AroonUp(valueTemp2, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyAverageChanges
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.AverageChanges(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyAverageNegativeChanges
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.AverageNegativeChanges(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyAverageOfVolumeROC
-          If DraviVanManager.PrepareData(valueTempVol, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTempVol, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.AverageOfVolumeROC(valueTempVol, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyAveragePositiveChanges
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.AveragePositiveChanges(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyAverageTrueRange
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.AverageTrueRange(valuesHLOCV, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyBalanceOfPower
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, choice_data(3).Text, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Ma_Combobox(3).Text, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.BalanceOfPower(valuesHLOCV, int_Method, int_Sample1)
             ' In this name the method comes before the period, while CCI puts the period first.
             ' Each case builds its own order, so keep it when you edit one of them.
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & str_Method & GetLanguage(kSep3) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & str_Method & kSep3 & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyBillWilliamsProfitunity
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, Nothing, choice_data(2).Text, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Nothing, Ma_Combobox(2).Text, order) Then
             data = DraviVanManager.BillWilliamsProfitunity(valuesHLOCV)
             ' BillWilliamsProfitunity is the only non-alert indicator that changes the result
             ' kind, so the caller can handle its output differently from plain values.
             ResultFunction = axlEnums.EnumTypeFunctionsTA.BillWilliamsProfitunity
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyBollingerBand
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.BollingerBand(valueTemp, int_Method, int_Sample1, int_Sample2)
             ' With periods 20 and 2, the name holds 20, the kSep3 text, 2, the kSep3 text again,
             ' and then the method name, in that order.
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample2.ToString & GetLanguage(kSep3) & str_Method & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample2.ToString & kSep3 & str_Method & kClosingRound
           End If
         Case axlEnums.keyFunctions.KeyBollingerBandPercent
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.BollingerBandPercent(valueTemp, int_Sample1, int_Sample2)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample2.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample2.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyBollingerBandWidth
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.BollingerBandWidth(valueTemp, int_Sample1, int_Sample2)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample2.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample2.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyBreadthAdvanceDecline
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, choice_data(0).Text, choice_data(1).Text, Nothing, Nothing, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Nothing, Nothing, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.BreadthAdvanceDecline(valuesHLOCV, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyCCI
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.CCI(valuesHLOCV, int_Method, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & str_Method & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & str_Method & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyCCIAlert
           ' The CCI alert reads the same ranges and computes the same CCI as the plain case. Only
           ' the result kind and the bounds differ.
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.CCI(valuesHLOCV, int_Method, int_Sample1)
             ResultFunction = axlEnums.EnumTypeFunctionsTA.Alert
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & str_Method & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & str_Method & kClosingRound
             ' Only the CCI alert uses fixed bounds, -100 and 100. The RSI, Wilder RSI, stochastic
             ' and Williams %R alerts read their bounds from spinners.
             MinValueAlert = -100
             MaxValueAlert = 100
           End If
         Case axlEnums.keyFunctions.keyChaikinADOscillator
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, choice_data(3).Text, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Ma_Combobox(3).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.ChaikinADOscillator(valuesHLOCV, int_Sample1, int_Sample2)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample2.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample2.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyChaikinMoneyFlow
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, choice_data(3).Text, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Ma_Combobox(3).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.ChaikinMoneyFlow(valuesHLOCV, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyChange
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.Change(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyCorrelationCoefficient
           ' Both series must prepare successfully. If either fails, data stays Nothing and the
           ' function returns False. The first range is passed to the calculation as the first
           ' series.
-          If DraviVanManager.PrepareData(valueTemp1, choice_data(0).Text, order) Then
-            If DraviVanManager.PrepareData(valueTemp, choice_data(1).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp1, Ma_Combobox(0).Text, order) Then
+            If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(1).Text, order) Then
               int_Sample1 = Ma_NumericalUpDown(0).Value
               data = DraviVanManager.CorrelationCoefficient(valueTemp1, valueTemp, int_Sample1)
-              str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+              str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
             End If
           End If
         Case axlEnums.keyFunctions.keyCovariance
-          If DraviVanManager.PrepareData(valueTemp1, choice_data(0).Text, order) Then
-            If DraviVanManager.PrepareData(valueTemp, choice_data(1).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp1, Ma_Combobox(0).Text, order) Then
+            If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(1).Text, order) Then
               int_Sample1 = Ma_NumericalUpDown(0).Value
               data = DraviVanManager.Covariance(valueTemp1, valueTemp, int_Sample1)
-              str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+              str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
             End If
           End If
         Case axlEnums.keyFunctions.keyCumulativeSum
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             data = DraviVanManager.CumulativeSum(valueTemp)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyDEMA
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.DEMA(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyEaseOfMovement
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, Nothing, choice_data(2).Text, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Nothing, Ma_Combobox(2).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             ' Unlike most calls, the method is passed after the period here. Keep the argument
             ' order of this call as it is.
             data = DraviVanManager.EaseOfMovement(valuesHLOCV, int_Sample1, int_Method)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & str_Method & GetLanguage(kSep3) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & str_Method & kSep3 & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyEnvelope
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             ' The second parameter of Envelope is read into int_Sample3 and passed as the third
             ' argument, before the method.
             int_Sample3 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.Envelope(valueTemp, int_Sample1, int_Sample3, int_Method)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample3.ToString & GetLanguage(kSep3) & str_Method & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample3.ToString & kSep3 & str_Method & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyExpMovAvg
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.ExpMovAvg(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyExpMovAvgDiff
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.ExpMovAvgDiff(valueTemp, int_Sample1, int_Sample2)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample2.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample2.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyExpMovAvgFactor
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             ' The spinner value is assigned to a Double, so any fractional part of the factor is
             ' kept. The int_Sample assignments in other cases round it to an Integer instead.
             double_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.ExpMovAvgFactor(valueTemp, double_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & double_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & double_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyExpMovAvgFactorDiff
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             double_Sample1 = Ma_NumericalUpDown(0).Value
             double_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.ExpMovAvgFactorDiff(valueTemp, double_Sample1, double_Sample2)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & double_Sample1.ToString & GetLanguage(kSep3) & double_Sample2.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & double_Sample1.ToString & kSep3 & double_Sample2.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyFosbackUnchangedIssues
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, Nothing, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Nothing, Nothing, order) Then
             data = DraviVanManager.FosbackUnchangedIssues(valuesHLOCV)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyHighValue
-          If DraviVanManager.PrepareData(valueTemp2, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp2, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.HighValue(valueTemp2, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyHughesBreadthIndex
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, Nothing, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Nothing, Nothing, order) Then
             data = DraviVanManager.HughesBreadthIndex(valuesHLOCV)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyLinearWeightedMovAvg
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.LinearWeightedMovAvg(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyLinearWeightedMovAvgDiff
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.LinearWeightedMovAvgDiff(valueTemp, int_Sample1, int_Sample2)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample2.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample2.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyLowValue
-          If DraviVanManager.PrepareData(valueTemp3, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp3, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.LowValue(valueTemp3, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyMACD
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             ' The MACD periods are fixed at 12 and 26, and no spinner is read. The name on the
             ' next line repeats those numbers as literal text, so change both together.
             data = DraviVanManager.MACD(valueTemp, 12, 26)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & "EMA(12, 26)" & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & "EMA(12, 26)" & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyMarketFacilitationIndex
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, Nothing, choice_data(2).Text, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Nothing, Ma_Combobox(2).Text, order) Then
             data = DraviVanManager.MarketFacilitationIndex(valuesHLOCV)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyMcClellanOscillator
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             data = DraviVanManager.McClellanOscillator(valueTemp)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyMcClellanSumIndex
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             data = DraviVanManager.McClellanSumIndex(valueTemp)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyMean
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.Mean(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyMedianPrice
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, Nothing, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Nothing, Nothing, order) Then
             data = DraviVanManager.MedianPrice(valuesHLOCV)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyMomentum
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.Momentum(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyMorrisDailyPressure
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, choice_data(3).Text, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Ma_Combobox(3).Text, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.MorrisDailyPressure(valuesHLOCV, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyMovAvg
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.MovAvg(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyMovAvgDiff
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.MovAvgDiff(valueTemp, int_Sample1, int_Sample2)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample2.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample2.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyNegativeChanges
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.NegativeChanges(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyNegativeChangesSum
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.NegativeChangesSum(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyNicoski
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, choice_data(0).Text, choice_data(1).Text, Nothing, Nothing, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Nothing, Nothing, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.Nicoski(valuesHLOCV, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyOBVOscillator
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Nothing, Nothing, choice_data(0).Text, choice_data(1).Text, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Nothing, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.OBVOscillator(valuesHLOCV, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyOBVwithAverageVolume
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Nothing, Nothing, choice_data(0).Text, choice_data(1).Text, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Nothing, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.OBVwithAverageVolume(valuesHLOCV, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyOnBalanceVolume
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Nothing, Nothing, choice_data(0).Text, choice_data(1).Text, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Nothing, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, order) Then
             data = DraviVanManager.OnBalanceVolume(valuesHLOCV)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyPercentChange
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.PercentChange(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyPerformance
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             data = DraviVanManager.Performance(valueTemp)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyPositiveChanges
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.PositiveChanges(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyPositiveChangesSum
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.PositiveChangesSum(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyPositiveNegativeChangesDiff
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.PositiveNegativeChangesDiff(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyPriceOscillatorPercentDiff
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.PriceOscillatorPercentDiff(valueTemp, int_Sample1, int_Sample2, int_Method)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample2.ToString & GetLanguage(kSep3) & str_Method & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample2.ToString & kSep3 & str_Method & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyPriceOscillatorPointsDiff
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.PriceOscillatorPointsDiff(valueTemp, int_Sample1, int_Sample2, int_Method)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample2.ToString & GetLanguage(kSep3) & str_Method & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample2.ToString & kSep3 & str_Method & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyQstickIndicator
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, choice_data(0).Text, Nothing, Nothing, choice_data(1).Text, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Ma_Combobox(0).Text, Nothing, Nothing, Ma_Combobox(1).Text, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.QstickIndicator(valuesHLOCV, int_Sample1, int_Method)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & str_Method & GetLanguage(kSep3) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & str_Method & kSep3 & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyRSI
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.RSI(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         ' The alert variant computes the same RSI as the plain case and only adds the Alert result
         ' kind and the two bounds from the form.
         Case axlEnums.keyFunctions.keyRSIAlert
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.RSI(valueTemp, int_Sample1)
             ResultFunction = axlEnums.EnumTypeFunctionsTA.Alert
@@ -486,25 +486,25 @@ Partial Public Class DraviVanForm
             MaxValueAlert = Ma_NumericalUpDown(2).Value
             ' Double.ToString formats with the current culture. A bound of 30.5 can therefore
             ' appear as "30,5" in the result name on some systems.
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & MinValueAlert.ToString & GetLanguage(kSep3) & MaxValueAlert.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & MinValueAlert.ToString & kSep3 & MaxValueAlert.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyStandardDeviation
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.StandardDeviation(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyStochasticOscillator
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             ' The second stochastic period is held in int_Sample4 and appears after int_Sample1 in
             ' both the call and the name.
             int_Sample4 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.StochasticOscillator(valuesHLOCV, int_Sample1, int_Sample4)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample4.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample4.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyStochasticOscillatorAlert
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample4 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.StochasticOscillator(valuesHLOCV, int_Sample1, int_Sample4)
@@ -514,101 +514,101 @@ Partial Public Class DraviVanForm
             ' this function.
             MinValueAlert = Ma_NumericalUpDown(2).Value
             MaxValueAlert = Ma_NumericalUpDown(3).Value
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample4.ToString & GetLanguage(kSep3) & MinValueAlert.ToString & GetLanguage(kSep3) & MaxValueAlert.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample4.ToString & kSep3 & MinValueAlert.ToString & kSep3 & MaxValueAlert.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keySumLag
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.SumLag(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.KeyTEMA
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.TEMA(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyTrueRange
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, choice_data(3).Text, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Ma_Combobox(3).Text, order) Then
             data = DraviVanManager.TrueRange(valuesHLOCV)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyTypicalPrice
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Nothing, order) Then
             data = DraviVanManager.TypicalPrice(valuesHLOCV)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyVariance
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.Variance(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyVolatility
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.Volatility(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyVolatilityChaikin
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, Nothing, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Nothing, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.VolatilityChaikin(valuesHLOCV, int_Sample1, int_Sample2)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample2.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample2.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyVolumeOscillatorPercentDiff
-          If DraviVanManager.PrepareData(valueTempVol, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTempVol, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.VolumeOscillatorPercentDiff(valueTempVol, int_Sample1, int_Sample2, int_Method)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample2.ToString & GetLanguage(kSep3) & str_Method & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample2.ToString & kSep3 & str_Method & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyVolumeOscillatorPointsDiff
-          If DraviVanManager.PrepareData(valueTempVol, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTempVol, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             int_Sample2 = Ma_NumericalUpDown(1).Value
             data = DraviVanManager.VolumeOscillatorPointsDiff(valueTempVol, int_Sample1, int_Sample2, int_Method)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & int_Sample2.ToString & GetLanguage(kSep3) & str_Method & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & int_Sample2.ToString & kSep3 & str_Method & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyWeightedClose
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Nothing, order) Then
             data = DraviVanManager.WeightedClose(valuesHLOCV)
-            str_ElementName = DEFAULT_RESULT_NAME
+            str_ElementName = strFunctionName
           End If
         Case axlEnums.keyFunctions.keyWilderRSI
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.WilderRSI(valueTemp, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         ' The Wilder RSI alert computes the same series as the plain Wilder RSI; the bounds come
         ' from spinners 1 and 2.
         Case axlEnums.keyFunctions.keyWilderRSIAlert
-          If DraviVanManager.PrepareData(valueTemp, choice_data(0).Text, order) Then
+          If DraviVanManager.PrepareData(valueTemp, Ma_Combobox(0).Text, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.WilderRSI(valueTemp, int_Sample1)
             ResultFunction = axlEnums.EnumTypeFunctionsTA.Alert
             MinValueAlert = Ma_NumericalUpDown(1).Value
             MaxValueAlert = Ma_NumericalUpDown(2).Value
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & MinValueAlert.ToString & GetLanguage(kSep3) & MaxValueAlert.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & MinValueAlert.ToString & kSep3 & MaxValueAlert.ToString & kClosingRound
           End If
         Case axlEnums.keyFunctions.keyWilliamsR
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.WilliamsR(valuesHLOCV, int_Sample1)
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kClosingRound
           End If
         ' The Williams %R alert computes the same series as the plain case; the bounds come from
         ' spinners 1 and 2.
         Case axlEnums.keyFunctions.keyWilliamsRAlert
-          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, choice_data(0).Text, choice_data(1).Text, choice_data(2).Text, Nothing, order) Then
+          If DraviVanManager.PrepareDataHLOCV(valuesHLOCV, Nothing, Ma_Combobox(0).Text, Ma_Combobox(1).Text, Ma_Combobox(2).Text, Nothing, order) Then
             int_Sample1 = Ma_NumericalUpDown(0).Value
             data = DraviVanManager.WilliamsR(valuesHLOCV, int_Sample1)
             ResultFunction = axlEnums.EnumTypeFunctionsTA.Alert
             MinValueAlert = Ma_NumericalUpDown(1).Value
             MaxValueAlert = Ma_NumericalUpDown(2).Value
-            str_ElementName = DEFAULT_RESULT_NAME & GetLanguage(kBy) & int_Sample1.ToString & GetLanguage(kSep3) & MinValueAlert.ToString & GetLanguage(kSep3) & MaxValueAlert.ToString & GetLanguage(kClosingRoundIxvovo)
+            str_ElementName = strFunctionName & kBy & int_Sample1.ToString & kSep3 & MinValueAlert.ToString & kSep3 & MaxValueAlert.ToString & kClosingRound
           End If
       End Select
 
