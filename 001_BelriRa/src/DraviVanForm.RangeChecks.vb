@@ -120,7 +120,7 @@ Partial Public Class DraviVanForm
                 address = Ma_Combobox(i).Text
                 If CheckNumericData(address) = False Then
                     If (DraviVanManager.ErrorNotNumerickAddress IsNot Nothing) Then
-                        MsgBox(DraviVanManager.TextErrorDataValue & vbCrLf & DraviVanext.GetTextString(4) & vbCrLf & DraviVanManager.ErrorNotNumerickAddress, MsgBoxStyle.Critical, TitleProject)
+                        MsgBox(DraviVanManager.TextErrorDataValue & vbCrLf & ProcessUICult.GetString(4, String.Empty) & vbCrLf & DraviVanManager.ErrorNotNumerickAddress, MsgBoxStyle.Critical, TitleProject)
                     Else
                         MsgBox(DraviVanManager.TextErrorDataValue, MsgBoxStyle.Critical, TitleProject)
                     End If

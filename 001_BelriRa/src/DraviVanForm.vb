@@ -393,7 +393,7 @@ Me.ResumeLayout(False)
       GC.Collect()
       GC.WaitForPendingFinalizers()
     Catch ex As Exception
-      MsgBox(ex.Message, MsgBoxStyle.OkOnly, axl.AxlError)
+      MsgBox(ex.Message, MsgBoxStyle.OkOnly, DraviVanManager.TitleProject)
     End Try
   End Sub
 
@@ -411,16 +411,16 @@ Me.ResumeLayout(False)
   ''' Called on every language change to reload captions from the string table by id.
   ''' </summary>
   Protected Overridable Sub ml_UpdateControls()
-    Me.btnRestoreDefaultSettings.Text = axl.RM.GetStringMl(8, "")
-    Me.ButtonBack.Text = axl.RM.GetStringMl(14, "")
-    Me.ButtonCancel.Text = axl.RM.GetStringMl(12, "")           ' Cancel
-    Me.ButtonFinish.Text = axl.RM.GetStringMl(13, "")
-    Me.ButtonLevelRanges.Text = axl.RM.GetStringMl(6, "")       ' ADD INPUT RANGE ...
-    Me.chboxSaveSettings.Text = axl.RM.GetStringMl(10, "")
-    Me.CheckBoxFormatConditions.Text = axl.RM.GetStringMl(43, "")
-    Me.lblDecimalPlaces.Text = axl.RM.GetStringMl(11, "")       ' Minimum decimal places for prediction at 1 day in the future
-    Me.TabPage2.Text = axl.RM.GetStringMl(3, "")                ' Settings
-    Me.TabPageDraviVan.Text = axl.RM.GetStringMl(5, "")       ' &DraviVan
+    Me.btnRestoreDefaultSettings.Text = axl.ProcessUICult.GetString(8, "")
+    Me.ButtonBack.Text = axl.ProcessUICult.GetString(14, "")
+    Me.ButtonCancel.Text = axl.ProcessUICult.GetString(12, "")           ' Cancel
+    Me.ButtonFinish.Text = axl.ProcessUICult.GetString(13, "")
+    Me.ButtonLevelRanges.Text = axl.ProcessUICult.GetString(6, "")       ' ADD INPUT RANGE ...
+    Me.chboxSaveSettings.Text = axl.ProcessUICult.GetString(10, "")
+    Me.CheckBoxFormatConditions.Text = axl.ProcessUICult.GetString(43, "")
+    Me.lblDecimalPlaces.Text = axl.ProcessUICult.GetString(11, "")       ' Minimum decimal places for prediction at 1 day in the future
+    Me.TabPage2.Text = axl.ProcessUICult.GetString(3, "")                ' Settings
+    Me.TabPageDraviVan.Text = axl.ProcessUICult.GetString(5, "")       ' &DraviVan
 
   End Sub
 

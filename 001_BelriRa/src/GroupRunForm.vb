@@ -246,22 +246,22 @@ Public Class GroupRunForm
         ' Runs on each LanguageChanged event. It sets LabelCountOf and ButtonCheckUncheck to fixed
         ' captions, which replaces the count text and the toggle caption until
         ' CountCheckedFunctions or a toggle click sets them again.
-        Me.Text = GetTextMultilanguage(44, "")
-        ButtonCheckUncheck.Text = GetTextMultilanguage(46, "")
-        ButtonRun.Text = GetTextMultilanguage(13, "")
-        CheckBoxFormatConditions.Text = GetTextMultilanguage(43, "")
-        CheckBoxNull.Text = GetTextMultilanguage(62, "")
-        GroupBoxInputRange.Text = GetTextMultilanguage(51, "")
-        LabelCategory.Text = GetTextMultilanguage(41, "")
-        LabelCountOf.Text = GetTextMultilanguage(47, "")
-        LabelDescription.Text = GetTextMultilanguage(40, "")
-        LabelFunction.Text = GetTextMultilanguage(39, "")
-        LabelMethod.Text = GetTextMultilanguage(48, "")
-        LabelOrder.Text = GetTextMultilanguage(58, "")
-        LabelTypeOutput.Text = GetTextMultilanguage(59, "")
-        RichTextBoxDescription.Text = GetTextMultilanguage(38, "")
-        TabPage1.Text = GetTextMultilanguage(45, "")
-        TabPage2.Text = GetTextMultilanguage(61, "")
+        Me.Text = ProcessUICult.GetString(44, "")
+        ButtonCheckUncheck.Text = ProcessUICult.GetString(46, "")
+        ButtonRun.Text = ProcessUICult.GetString(13, "")
+        CheckBoxFormatConditions.Text = ProcessUICult.GetString(43, "")
+        CheckBoxNull.Text = ProcessUICult.GetString(62, "")
+        GroupBoxInputRange.Text = ProcessUICult.GetString(51, "")
+        LabelCategory.Text = ProcessUICult.GetString(41, "")
+        LabelCountOf.Text = ProcessUICult.GetString(47, "")
+        LabelDescription.Text = ProcessUICult.GetString(40, "")
+        LabelFunction.Text = ProcessUICult.GetString(39, "")
+        LabelMethod.Text = ProcessUICult.GetString(48, "")
+        LabelOrder.Text = ProcessUICult.GetString(58, "")
+        LabelTypeOutput.Text = ProcessUICult.GetString(59, "")
+        RichTextBoxDescription.Text = ProcessUICult.GetString(38, "")
+        TabPage1.Text = ProcessUICult.GetString(45, "")
+        TabPage2.Text = ProcessUICult.GetString(61, "")
     End Sub
 
     Private Sub GroupRunForm_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed
@@ -468,13 +468,13 @@ Public Class GroupRunForm
             Next
 
             ' The label counts the checked and total items of the current category only.
-            LabelCountOf.Text = GetTextMultilanguage(103, "") & CStr(.CheckedItems.Count) & _
-                                GetTextMultilanguage(104, "") & CStr(.Items.Count)
+            LabelCountOf.Text = ProcessUICult.GetString(103, "") & CStr(.CheckedItems.Count) & _
+                                ProcessUICult.GetString(104, "") & CStr(.Items.Count)
 
             ' With nothing checked, the toggle is reset to caption 105, so the next click checks
             ' every item.
             If .CheckedItems.Count = 0 Then
-                ButtonCheckUncheck.Text = GetTextMultilanguage(105, "")
+                ButtonCheckUncheck.Text = ProcessUICult.GetString(105, "")
             End If
 
             ' The output preview is widened to one column per checked item.
@@ -575,12 +575,12 @@ Public Class GroupRunForm
         ' The toggle state is carried by the button caption. Caption 105 means the next click
         ' checks all. Any other caption means the next click clears all, including the caption set
         ' in ml_UpdateControls.
-        If ButtonCheckUncheck.Text = GetTextMultilanguage(105, "") Then
+        If ButtonCheckUncheck.Text = ProcessUICult.GetString(105, "") Then
             SetCheckedAllFunctions(True)
-            ButtonCheckUncheck.Text = GetTextMultilanguage(108, "")  '"Сбросить все функции";
+            ButtonCheckUncheck.Text = ProcessUICult.GetString(108, "")  '"Сбросить все функции";
         Else
             SetCheckedAllFunctions(False)
-            ButtonCheckUncheck.Text = GetTextMultilanguage(105, "")  '"Проверить все функции";
+            ButtonCheckUncheck.Text = ProcessUICult.GetString(105, "")  '"Проверить все функции";
         End If
     End Sub
 
@@ -2403,13 +2403,13 @@ Public Class GroupRunForm
             ' Оповещение об ошибках в задании входных параметров
             If DraviVanManager.ErrorNotNumerickAddress Is Nothing = False Then
                 ' Сообщение с кодом ошибки в адресе
-                MsgBox(DraviVanManager.TextErrorDataValue & vbCrLf & GetTextMultilanguage(71, "") & _
+                MsgBox(DraviVanManager.TextErrorDataValue & vbCrLf & ProcessUICult.GetString(71, "") & _
                        DraviVanManager.ErrorNotNumerickAddress, _
-                        MsgBoxStyle.Critical, AnalyzerTitle)
+                        MsgBoxStyle.Critical, DraviVanManager.TitleProject)
 
             Else
                 ' Сообщение без кода ошибки в адресе
-                MsgBox(DraviVanManager.TextErrorDataValue, MsgBoxStyle.Critical, AnalyzerTitle)
+                MsgBox(DraviVanManager.TextErrorDataValue, MsgBoxStyle.Critical, DraviVanManager.TitleProject)
             End If
 
         Else
@@ -2495,8 +2495,8 @@ Public Class GroupRunForm
                     ' функция в таблицу данных с ошибкой
                     NameFunction = DraviVanManager.ArrayFunctions(Function_L)
                     ' Сообщение с указанием ячеек с ошибкой
-                    MsgBox(GetTextMultilanguage(109, "") & NameFunction & vbCrLf & _
-                           Msg, MsgBoxStyle.Critical, AnalyzerTitle)
+                    MsgBox(ProcessUICult.GetString(109, "") & NameFunction & vbCrLf & _
+                           Msg, MsgBoxStyle.Critical, DraviVanManager.TitleProject)
                     ' 
                     Exit Function
                 End If

@@ -30,21 +30,6 @@ Public Class CultureHelper
 End Class
 
 ''' <summary>
-''' The forms' name for the text lookup.
-''' </summary>
-Public Class RM
-    Public Shared Function GetStringMl(ByVal id As Integer, ByVal defaultText As String) As String
-        Return ProcessUICult.GetString(id, defaultText)
-    End Function
-End Class
-
-Public Class DraviVanext
-    Public Shared Function GetTextString(ByVal id As Integer) As String
-        Return ProcessUICult.GetString(id, String.Empty)
-    End Function
-End Class
-
-''' <summary>
 ''' The project's encoded message texts are not part of this source: no number is decoded here.
 ''' </summary>
 Public Class Errors_Messages
@@ -61,24 +46,3 @@ Public Class EncodedStrings
         Return String.Empty
     End Function
 End Class
-
-''' <summary>
-''' The other names under which the files call the text lookup, and the shared message titles.
-''' </summary>
-Public Module TextLookup
-    Public Const AxlError As String = DraviVanManager.TitleProject
-    Public Const AnalyzerTitle As String = DraviVanManager.TitleProject
-
-    Public Function GetTextItem(ByVal id As Integer, ByVal defaultText As String) As String
-        Return ProcessUICult.GetString(id, defaultText)
-    End Function
-    Public Function GetTextMultilanguage(ByVal id As Integer, ByVal defaultText As String) As String
-        Return ProcessUICult.GetString(id, defaultText)
-    End Function
-    Public Function GetResourceValue(ByVal id As Integer, ByVal defaultText As String) As String
-        Return ProcessUICult.GetString(id, defaultText)
-    End Function
-    Public Function ml(ByVal id As Integer, ByVal defaultText As String) As String
-        Return ProcessUICult.GetString(id, defaultText)
-    End Function
-End Module

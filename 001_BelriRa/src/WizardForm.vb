@@ -56,16 +56,16 @@ Public Class WizardForm
     End Sub
 
     Protected Overridable Sub ml_UpdateControls()
-        Me.Text = GetTextItem(37, "DraviVan Functions Wizard")
-        ButtonBack.Text = GetTextItem(14, "Back")
-        ButtonCancel.Text = GetTextItem(12, "Cancel")
-        ButtonNext.Text = GetTextItem(42, "Next >>")
+        Me.Text = ProcessUICult.GetString(37, "DraviVan Functions Wizard")
+        ButtonBack.Text = ProcessUICult.GetString(14, "Back")
+        ButtonCancel.Text = ProcessUICult.GetString(12, "Cancel")
+        ButtonNext.Text = ProcessUICult.GetString(42, "Next >>")
 
-        LabelCategory.Text = GetTextItem(41, "Category :")
-        LabelDescription.Text = GetTextItem(40, "Function :")
-        LabelFunction.Text = GetTextItem(39, "This wizard can help you to find excel formulas")
+        LabelCategory.Text = ProcessUICult.GetString(41, "Category :")
+        LabelDescription.Text = ProcessUICult.GetString(40, "Function :")
+        LabelFunction.Text = ProcessUICult.GetString(39, "This wizard can help you to find excel formulas")
 
-        RichTextBoxDescription.Text = GetTextItem(38, "Please choose which category of function you are searching :")
+        RichTextBoxDescription.Text = ProcessUICult.GetString(38, "Please choose which category of function you are searching :")
     End Sub
 
     Private Sub WizardForm_Dispose(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
