@@ -240,7 +240,7 @@ Public Class WizardTests
                 Finish(form, axlEnums.typeBuild.BuildValues)
                 openAfter.Add(form.Visible)
             End Sub)
-        Assert.Equal(DraviVanManager.TextEmptyAddres, errorText)
+        Assert.Equal(DraviVanManager.TextEmptyAddress, errorText)
         Assert.Equal({True, True, True}, openAfter.ToArray())
         Assert.Contains(seen, Function(s) s.StartsWith(DraviVanManager.TitleProject & "|" & DraviVanManager.TextErrorDataValue) AndAlso s.EndsWith("A2"))
         Assert.Contains(seen, Function(s) s.StartsWith(DraviVanManager.TitleProject & "|" & DraviVanManager.TextErrorDataValue) AndAlso s.EndsWith("E10"))

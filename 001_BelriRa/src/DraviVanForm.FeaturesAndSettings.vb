@@ -45,7 +45,7 @@ Partial Class DraviVanForm
         Dim res As Boolean = Nothing
         Dim arange As String = refObject.RefEditValue
         If String.IsNullOrEmpty(arange) Then
-            ErrorProvider.SetError(refObject, DraviVanManager.TextEmptyAddres)
+            ErrorProvider.SetError(refObject, DraviVanManager.TextEmptyAddress)
         Else
             ' An empty message clears the error icon.
             ErrorProvider.SetError(refObject, String.Empty)
@@ -58,7 +58,7 @@ Partial Class DraviVanForm
         Dim res As Boolean = Nothing
         Dim arange As String = refObject.RefEditValue
         If DraviVanManager.CheckRangeAddress(arange) = False Then
-            ErrorProvider.SetError(refObject, DraviVanManager.TextErrorAddres)
+            ErrorProvider.SetError(refObject, DraviVanManager.TextErrorAddress)
         Else
             ErrorProvider.SetError(refObject, String.Empty)
             res = True

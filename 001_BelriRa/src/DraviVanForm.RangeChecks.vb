@@ -119,8 +119,8 @@ Partial Public Class DraviVanForm
             If (Ma_Combobox(i) IsNot Nothing) Then
                 address = Ma_Combobox(i).Text
                 If CheckNumericData(address) = False Then
-                    If (DraviVanManager.ErrorNotNumerickAddress IsNot Nothing) Then
-                        MsgBox(DraviVanManager.TextErrorDataValue & vbCrLf & ProcessUICult.GetString(4, String.Empty) & vbCrLf & DraviVanManager.ErrorNotNumerickAddress, MsgBoxStyle.Critical, TitleProject)
+                    If (DraviVanManager.ErrorNotNumericAddress IsNot Nothing) Then
+                        MsgBox(DraviVanManager.TextErrorDataValue & vbCrLf & ProcessUICult.GetString(4, String.Empty) & vbCrLf & DraviVanManager.ErrorNotNumericAddress, MsgBoxStyle.Critical, TitleProject)
                     Else
                         MsgBox(DraviVanManager.TextErrorDataValue, MsgBoxStyle.Critical, TitleProject)
                     End If
@@ -404,7 +404,7 @@ Partial Public Class DraviVanForm
         If (String.IsNullOrEmpty(strAddress)) Then
             ' An empty address marks the combo through the error provider. A filled one clears any
             ' earlier mark.
-            ErrorProvider.SetError(addressCombo, TextEmptyAddres)
+            ErrorProvider.SetError(addressCombo, TextEmptyAddress)
         Else
             ErrorProvider.SetError(addressCombo, String.Empty)
             ff = True
@@ -417,7 +417,7 @@ Partial Public Class DraviVanForm
         ' Same pattern as the empty check, but for address format; the mark is cleared as soon as
         ' the address passes.
         If (CheckRangeAddress(strAddress) = False) Then
-            ErrorProvider.SetError(addressCombo, TextErrorAddres)
+            ErrorProvider.SetError(addressCombo, TextErrorAddress)
         Else
             ErrorProvider.SetError(addressCombo, String.Empty)
             ff = True

@@ -563,7 +563,7 @@ Partial Public Class DraviVanForm
         Dim combobox As Windows.Forms.ComboBox = Ma_Combobox([as] - 1)
         ' An empty string comes back unchanged and leaves the error mark as it is. An address that
         ' fails CheckRangeAddress also comes back unchanged but marks the combobox with
-        ' TextErrorAddres.
+        ' TextErrorAddress.
         If Len(e) > 0 Then
             If (DraviVanManager.CheckRangeAddress(e)) Then
                 Dim range As Excel.Range = MyExcelProperties.MyExcel.Range(e)
@@ -576,7 +576,7 @@ Partial Public Class DraviVanForm
                 strTemp = headertop + ":" + headerbottom
                 Me.ErrorProvider.SetError(combobox, String.Empty)
             Else
-                Me.ErrorProvider.SetError(combobox, DraviVanManager.TextErrorAddres)
+                Me.ErrorProvider.SetError(combobox, DraviVanManager.TextErrorAddress)
             End If
         End If
         Return strTemp

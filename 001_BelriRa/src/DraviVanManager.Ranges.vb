@@ -143,7 +143,7 @@ ExitError:
     Public Shared Function CheckNumericData(ByRef InputRange As String) As Boolean
         ' The address is cleared first, so a stale address from an earlier call is never
         ' reported.
-        ErrorNotNumerickAddress = Nothing
+        ErrorNotNumericAddress = Nothing
         CheckNumericData = False
         Try
             Dim CheckData As Object
@@ -167,7 +167,7 @@ ExitError:
                             If Not IsNumeric(CheckData(rij, kol)) OrElse TypeOf CheckData(rij, kol) Is Integer Then
                                 ' Only the first non-numeric cell is recorded, and checking
                                 ' stops there.
-                                ErrorNotNumerickAddress = xlRange.Cells(rij, kol).Address(False, False)
+                                ErrorNotNumericAddress = xlRange.Cells(rij, kol).Address(False, False)
                                 Exit Function
                             End If
                         End If
@@ -176,7 +176,7 @@ ExitError:
                 CheckNumericData = True
             ElseIf Not IsNumeric(CheckData) OrElse TypeOf CheckData Is Integer Then
                 ' For a single cell, the whole input address is reported.
-                ErrorNotNumerickAddress = InputRange
+                ErrorNotNumericAddress = InputRange
                 Exit Function
             Else
                 CheckNumericData = True

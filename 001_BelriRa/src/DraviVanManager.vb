@@ -32,14 +32,14 @@ Partial Public Class DraviVanManager
     Public Shared TextRegistrationError As String = Nothing
     Public Shared TextRegisteredTo As String = Nothing
     Public Shared TextRegisteredEMail As String = Nothing
-    Public Shared TextErrorAddres As String = Nothing
-    Public Shared TextEmptyAddres As String = Nothing
+    Public Shared TextErrorAddress As String = Nothing
+    Public Shared TextEmptyAddress As String = Nothing
     Public Shared TextTrialExpired As String = Nothing
     Public Shared TextTrialPeriod As String = Nothing
     Public Shared TextErrorMinMaxValues As String = Nothing
     Public Shared TextErrorRunGroupFunctions As String = Nothing
 
-    Public Shared ErrorNotNumerickAddress As String = Nothing
+    Public Shared ErrorNotNumericAddress As String = Nothing
     Public Shared TextErrorDataValue As String = Nothing
 
     Public Shared textGroupTA_AllFunctions As String = Nothing
@@ -641,8 +641,8 @@ Partial Public Class DraviVanManager
         ' A fixed string that is not looked up by number; RunRegistration appends the registered
         ' e-mail to it after one more space.
         TextRegisteredEMail = " e-mail: "
-        TextErrorAddres = ProcessUICult.GetString(78, "Диапазон не определено верно.")
-        TextEmptyAddres = ProcessUICult.GetString(79, "Диапазон введите...")
+        TextErrorAddress = ProcessUICult.GetString(78, "Диапазон не определено верно.")
+        TextEmptyAddress = ProcessUICult.GetString(79, "Диапазон введите...")
         TextErrorDataValue = ProcessUICult.GetString(80, "Ошибка! Можно выделить один столбец.")
 
         ' Two looked-up parts joined with one space into a single message.
@@ -915,7 +915,7 @@ SelectView:
     ''' to the filtered list, not the array. A null array or an all-empty array leaves no items and
     ''' sets no text.
     ''' </summary>
-    Public Shared Sub LoadComboBox(ByRef myComboBox As ComboBox, ByRef myArray() As String, ByRef myIndexPozition As Integer)
+    Public Shared Sub LoadComboBox(ByRef myComboBox As ComboBox, ByRef myArray() As String, ByRef myIndexPosition As Integer)
         With myComboBox
             .Items.Clear()
             If myArray IsNot Nothing Then
@@ -929,8 +929,8 @@ SelectView:
             End If
             ' An index below zero or past the last item falls back to item 0. Both sides of And are
             ' evaluated, which is harmless here.
-            If myIndexPozition > -1 And myIndexPozition <= .Items.Count - 1 Then
-                .Text = .Items.Item(myIndexPozition).ToString
+            If myIndexPosition > -1 And myIndexPosition <= .Items.Count - 1 Then
+                .Text = .Items.Item(myIndexPosition).ToString
             Else
                 If .Items.Count > 0 Then
                     .Text = .Items.Item(0).ToString
@@ -943,7 +943,7 @@ SelectView:
     ''' Same filtering and index rules as LoadComboBox, but it sets SelectedIndex instead of Text.
     ''' With no items, nothing is selected after Items.Clear.
     ''' </summary>
-    Public Shared Sub LoadListBox(ByRef myListBox As ListBox, ByRef myArray() As String, ByRef myIndexPozition As Integer)
+    Public Shared Sub LoadListBox(ByRef myListBox As ListBox, ByRef myArray() As String, ByRef myIndexPosition As Integer)
         With myListBox
             .Items.Clear()
             If myArray IsNot Nothing Then
@@ -955,8 +955,8 @@ SelectView:
             End If
             ' Out-of-range indexes select item 0, so a ListBox that has items always ends with one
             ' item selected.
-            If myIndexPozition > -1 And myIndexPozition <= .Items.Count - 1 Then
-                .SelectedIndex = myIndexPozition
+            If myIndexPosition > -1 And myIndexPosition <= .Items.Count - 1 Then
+                .SelectedIndex = myIndexPosition
             Else
                 If .Items.Count > 0 Then
                     .SelectedIndex = 0

@@ -2401,10 +2401,10 @@ Public Class GroupRunForm
         ' Проверка на правильность формата ввода
         If Not (DraviVanManager.CheckNumericData(NameRange)) Then
             ' Оповещение об ошибках в задании входных параметров
-            If DraviVanManager.ErrorNotNumerickAddress Is Nothing = False Then
+            If DraviVanManager.ErrorNotNumericAddress Is Nothing = False Then
                 ' Сообщение с кодом ошибки в адресе
                 MsgBox(DraviVanManager.TextErrorDataValue & vbCrLf & ProcessUICult.GetString(71, "") & _
-                       DraviVanManager.ErrorNotNumerickAddress, _
+                       DraviVanManager.ErrorNotNumericAddress, _
                         MsgBoxStyle.Critical, DraviVanManager.TitleProject)
 
             Else
